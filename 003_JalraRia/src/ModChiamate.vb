@@ -1,0 +1,66 @@
+''' <summary>
+''' Each Do routine creates a new form, so no state carries over from one opening to the next.
+''' </summary>
+Module ModChiamate
+
+    Public Sub DoConteggio(ByVal LocaleKey As String, ByVal ApparecchioKey As String)
+        Dim MyFormConteggio As New dtlConteggio()
+        MyFormConteggio.AttivaForm(LocaleKey, ApparecchioKey)
+        MyFormConteggio.ShowDialog()
+
+    End Sub
+
+    Public Sub DoFoglioMissione()
+        Dim MyFormMissione As New fMissione
+        MyFormMissione.AttivaForm()
+        MyFormMissione.ShowDialog()
+    End Sub
+    Public Sub DoSincronizzazione()
+        Dim MyFormSincronizzazione As New fSincronizzazione
+        MyFormSincronizzazione.AttivaForm(False)
+        MyFormSincronizzazione.ShowDialog()
+    End Sub
+
+    Public Sub DoRiepilogo()
+        Dim MyFormRiepilogo As New fRiepilogo
+        ' No ShowDialog is called here, unlike the other routines.
+        MyFormRiepilogo.AttivaRiepilogo()
+    End Sub
+
+    Public Sub DoListaSacchi()
+        Dim MyFormRiepilogo As New fRiepilogo
+        MyFormRiepilogo.AttivaListaSacchi()
+    End Sub
+
+    Public Sub DoSetup()
+        Dim MyFormSetup As New fSetup
+        MyFormSetup.AttivaForm()
+    End Sub
+    Public Sub DoExit()
+        ' Both log entries are written before Application.Exit starts shutting down the program.
+        MyLocalSettings.Logger.Trace("Programma", "Chiusura programma", "G", 0, "", "")
+        MyLocalSettings.Logger.WriteLog("*) Chiusura Programma")
+        Application.Exit()
+    End Sub
+    ''' <summary>
+    ''' The login form is modal; this call returns only after it has been closed.
+    ''' </summary>
+    Public Sub DoLogin(ByRef frmCaller As System.Windows.Forms.Form)
+        Dim frmLogin As New fLogin
+        frmLogin.ShowDialog()
+
+    End Sub
+
+    Public Sub DoStampaIncassi(ByVal Curlocale As md_clsLocale)
+        Dim MyFormStampaIncassi As New fStampa
+        MyFormStampaIncassi.AttivaStampaIncassi(Curlocale)
+        MyFormStampaIncassi.ShowDialog()
+    End Sub
+
+    Public Sub DoStampa(ByVal Tipo As String, ByVal Elemento As Integer)
+        Dim MyMySelectStampa As New fStampa
+        MyMySelectStampa.AttivaStampaGenerica(Tipo, Elemento)
+        MyMySelectStampa.ShowDialog()
+    End Sub
+
+End Module

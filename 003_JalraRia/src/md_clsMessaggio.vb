@@ -1,0 +1,120 @@
+Public Class md_clsMessaggio
+    Public Key As String
+    Public IdMessaggio, Progressivo As Long
+    Public DataOra, Mittente As String
+    Public Direzione As String = "IN"
+    Public Tipo As String = "Messaggio"""
+    Public Messaggio As String
+    Public Funzione As String
+    Public IdLocale As Long
+    Public Letto As Boolean
+    Public ToSend As Byte
+    Public Sub New()
+        DataOra = Format(Date.Now(), "yyyyMMddHHmm")
+    End Sub
+
+    ''' <summary>
+    ''' Returns "1" for any direction other than "OUT", including an empty one, and "0" for
+    ''' "OUT".
+    ''' </summary>
+    Function getIcona() As String
+        'VOCE _NORMALE = 0
+        'VOCE _USCITA = 1
+
+        Dim s As String = 0
+        If Direzione <> "OUT" Then
+            s = 1
+        End If
+
+        Return s
+    End Function
+    ''' <summary>
+    ''' Outgoing messages show "Tu" as recipient; every other direction shows "Sede".
+    ''' </summary>
+    Function Destinatario() As String
+        Dim s As String = "Sede"
+        If Direzione = "OUT" Then
+            s = "Tu"
+        End If
+        Return s
+    End Function
+
+End Class
+''' <summary>
+''' Keys are "M1", "M2" and so on. NextIndex is not reset by Clear, so a key is never reused
+''' within the same instance.
+''' </summary>
+Public Class md_colMessaggi
+    Private mcol As New Collection
+    Private NextIndex As Integer
+    Public NewMessage As Integer
+
+    Public Function Add(ByVal IdMessaggio As Long, ByVal Progressivo As Long, ByVal Tipo As String) As md_clsMessaggio
+        Dim objNewMember As md_clsMessaggio
+
+        objNewMember = New md_clsMessaggio
+        objNewMember.IdMessaggio = IdMessaggio
+        objNewMember.Progressivo = Progressivo
+        objNewMember.Tipo = Tipo
+        NextIndex += 1
+        objNewMember.Key = "M" & NextIndex
+        mcol.Add(objNewMember, objNewMember.Key)
+        Return objNewMember
+    End Function
+    Public Function Add(ByVal newObj As md_clsMessaggio) As md_clsMessaggio
+
+        NextIndex += 1
+        ' Replaces any Key the object already carried.
+        newObj.Key = "M" & NextIndex
+        mcol.Add(newObj, newObj.Key)
+        Return newObj
+    End Function
+    Public Sub Clear()
+        mcol = New Collection
+    End Sub
+    Public Sub Remove(ByVal Key As String)
+        mcol.Remove(Key)
+    End Sub
+    ''' <summary>
+    ''' Detects a missing key by catching the lookup failure.
+    ''' </summary>
+    Public Function KeyExist(ByVal Key As String) As Boolean
+        Dim objNewMember As md_clsMessaggio
+
+        Try
+            objNewMember = mcol(Key)
+            Return True
+        Catch
+            Return False
+        End Try
+
+    End Function
+    ''' <summary>
+    ''' VB Collection indexes start at 1.
+    ''' </summary>
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As md_clsMessaggio
+        Get
+            Return mcol(Index)
+        End Get
+    End Property
+    Default Public ReadOnly Property Item(ByVal Key As String) As md_clsMessaggio
+        Get
+            Return mcol(Key)
+        End Get
+    End Property
+    Public Function Count()
+        Return mcol.Count
+    End Function
+
+    Public Sub CheckMsgFile()
+
+    End Sub
+
+    Sub loadMsgFile(ByVal sTipo As String)
+
+    End Sub
+    Sub saveMsgFile()
+
+    End Sub
+
+End Class
