@@ -12,4 +12,15 @@ sealed partial class AppState
     {
         Reset();
     }
+
+    /// <summary>
+    /// Возвращает параметры к начальным значениям.
+    /// </summary>
+    internal void Reset()
+    {
+        IsLoaded = false;
+        IsDirty = false;
+        RetryCount = 0;
+        Timeout = 0;
+    }
 }

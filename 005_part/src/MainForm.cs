@@ -63,6 +63,14 @@ public sealed partial class MainForm : System.Windows.Forms.Form
         FormCentering.CenterOnScreen(this);
     }
 
+    /// <summary>
+    /// Очищает строку ответа.
+    /// </summary>
+    private void ResetStatusLine()
+    {
+        textResponse.Text = string.Empty;
+    }
+
     #region Clean up any resources being used.
 
     /// <inheritdoc />
@@ -132,6 +140,28 @@ sealed class XmlController
     {
         this.cmdParams = cmdParams;
         this.portManager = portManager;
+    }
+
+    /// <summary>
+    /// Строит дерево команд из файла Commands.xml рядом с программой.
+    /// Если файла нет или он испорчен, начинает пустое дерево.
+    /// </summary>
+    internal void StartBuildTree()
+    {
+        xDoc = new XmlDocument();
+        try
+        {
+            xDoc.Load(System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "Commands.xml"));
+            cmdParams.IsLoaded = true;
+            cmdParams.IsDirty = false;
+        }
+        catch (System.Exception ex) when (ex is System.IO.IOException || ex is XmlException)
+        {
+            xDoc = new XmlDocument();
+            xDoc.AppendChild(xDoc.CreateElement("Commands"));
+            cmdParams.IsLoaded = false;
+            cmdParams.IsDirty = true;
+        }
     }
 }
 

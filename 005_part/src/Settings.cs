@@ -1,0 +1,6 @@
+/// <summary>
+/// Класс с параметрами COM- порта.
+/// </summary>
+sealed class Settings
+{
+}
