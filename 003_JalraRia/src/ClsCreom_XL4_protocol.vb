@@ -1079,5 +1079,86 @@ Public Class ClsCreom_XL4_protocol
     Public banknotes As Int64
     Public coinDate As DateTime
 
+    ''' <summary>
+    ''' Reads one reply frame, laid out as pack builds it with PKT_ACK as start byte (see
+    ''' simulateRcvPacket): start, length, command, data, CRC high, CRC low, ETX. The CRC is computed
+    ''' as in pack; only its low byte is compared unless CHECK_CRC_HIGH_BYTE_ON_RECEIVE is True. The
+    ''' data fills the RECEIVE fields: the status reply (10) gives deviceStatus, deviceFault and
+    ''' whichHoleStop; every other reply starts with deviceAck. When deviceAck is 0, the totals (16,
+    ''' 17, 48) follow as seven 4-byte values, high byte first, in the order of the BAG_ constants
+    ''' (0.05 to 2.00 euro, then banknotes), and a date (17, 64) follows as day, month, year high,
+    ''' year low, hour, minute, as sendCmd_SetCurrentDateTime sends it. Returns False, with
+    ''' lastError set, for a frame that is short, badly framed or fails the CRC.
+    ''' </summary>
+    Public Function parsePacket(ByVal rxPacket() As Byte) As Boolean
+        Dim i As Int32, lng As Int32, tmp As Int32, pos As Int32
+        Dim data() As Byte
+
+        Me.lastError = ""
+        Try
+            lng = rxPacket(1)
+            If rxPacket(0) <> PKT_ACK Or lng < 6 Or rxPacket.Length < lng Then
+                Me.lastError = "pacchetto non valido: " & Me.bytesToHex(rxPacket)
+                Return False
+            End If
+            If rxPacket(lng - 1) <> PKT_ETX Then
+                Me.lastError = "pacchetto senza ETX: " & Me.bytesToHex(rxPacket)
+                Return False
+            End If
+            Me.newCRC16_init()
+            For i = 1 To lng - 4 Step 1
+                Me.newCRC16(rxPacket(i))
+            Next
+            tmp = CType(Me.newCRC16_get(), Int32)
+            If rxPacket(lng - 2) <> (tmp And 255) Or (CHECK_CRC_HIGH_BYTE_ON_RECEIVE And rxPacket(lng - 3) <> (CType(Int(tmp / 256), Int32) And 255)) Then
+                Me.lastError = "CRC errato: " & Me.bytesToHex(rxPacket)
+                Return False
+            End If
+
+            ReDim data(lng - 7)
+            Buffer.BlockCopy(rxPacket, 3, data, 0, lng - 6)
+            If rxPacket(2) = CMD_STATUS_COMMAND_REQUEST Then
+                Me.deviceStatus = data(0)
+                Me.deviceFault = data(1)
+                Me.whichHoleStop = data(2)
+                If Me.deviceFault <> ST_FAULT_NONE Then Me.lastError = "fault " & Me.deviceFault
+                Return True
+            End If
+
+            Me.deviceAck = data(0)
+            If Me.deviceAck <> ACK_OK Then Return True
+            pos = 1
+            Select Case rxPacket(2)
+                Case CMD_TOTAL_NUMBER_OF_COINS_REQUEST, CMD_TOTAL_NUMBER_OF_COINS_WITH_DATE_REQUEST, CMD_READ_TOTAL_FROM_MEMORY
+                    Me.coin_0_05 = Me.bytesToValue(data, 1)
+                    Me.coin_0_10 = Me.bytesToValue(data, 5)
+                    Me.coin_0_20 = Me.bytesToValue(data, 9)
+                    Me.coin_0_50 = Me.bytesToValue(data, 13)
+                    Me.coin_1_00 = Me.bytesToValue(data, 17)
+                    Me.coin_2_00 = Me.bytesToValue(data, 21)
+                    Me.banknotes = Me.bytesToValue(data, 25)
+                    pos = 29
+            End Select
+            If rxPacket(2) = CMD_TOTAL_NUMBER_OF_COINS_WITH_DATE_REQUEST Or rxPacket(2) = CMD_GET_CURRENT_DATE_TIME Then
+                Me.coinDate = New DateTime(data(pos + 2) * 256 + data(pos + 3), data(pos + 1), data(pos), data(pos + 4), data(pos + 5), 0)
+            End If
+            Return True
+        Catch ex As Exception
+            Me.lastError = "pacchetto incompleto: " & ex.Message
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Four bytes from start, high byte first, as one value.
+    ''' </summary>
+    Private Function bytesToValue(ByVal data() As Byte, ByVal start As Int32) As Int64
+        Dim i As Int32
+        Dim v As Int64 = 0
+        For i = start To start + 3 Step 1
+            v = v * 256 + data(i)
+        Next
+        Return v
+    End Function
 
 End Class

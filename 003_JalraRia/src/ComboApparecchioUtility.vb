@@ -116,7 +116,7 @@ Public Class ComboApparecchioUtility
         myLabel.DesignName = "cmbTitolo"
         myLabel.Location = New System.Drawing.Point(25 * ZoomFactor, 5 * ZoomFactor)
         myLabel.Size = New System.Drawing.Size(180 * ZoomFactor, 14 * ZoomFactor)
-        myLabel.TextFont = New Font("Tahoma", "10", FontStyle.Bold)
+        myLabel.TextFont = New Font("Tahoma", 10, FontStyle.Bold)
         Return myLabel
     End Function
 
@@ -128,7 +128,7 @@ Public Class ComboApparecchioUtility
         myLabel.DesignName = "cmbTitolo"
         myLabel.Location = New System.Drawing.Point(25 * ZoomFactor, 2 * ZoomFactor)
         myLabel.Size = New System.Drawing.Size(180 * ZoomFactor, 16 * ZoomFactor)
-        myLabel.TextFont = New Font("Tahoma", "10", FontStyle.Regular)
+        myLabel.TextFont = New Font("Tahoma", 10, FontStyle.Regular)
         If bSelected Then
             myLabel.ForeColor = Tema.ComboItem.ForeColorTxt.Selected
         Else
@@ -176,7 +176,7 @@ Public Class ComboApparecchioUtility
         myLabel.DesignName = "cmbEtichetta"
         myLabel.Location = New System.Drawing.Point(25 * ZoomFactor, 18 * ZoomFactor)
         myLabel.Size = New System.Drawing.Size(180 * ZoomFactor, 16 * ZoomFactor)
-        myLabel.TextFont = New Font("Tahoma", "9", FontStyle.Regular)
+        myLabel.TextFont = New Font("Tahoma", 9, FontStyle.Regular)
         If bSelected Then
             myLabel.ForeColor = Tema.ComboItem.ForeColorLabel.Selected
         Else

@@ -71,7 +71,7 @@ Public Class ComboConcessionariUtility
         myLabel.Location = New System.Drawing.Point(2 * ZoomFactor, 4 * ZoomFactor)
         ' The title runs from y 4 to 20, which fits the 23-pixel row before scaling.
         myLabel.Size = New System.Drawing.Size(180 * ZoomFactor, 16 * ZoomFactor)
-        myLabel.TextFont = New Font("Tahoma", "10", FontStyle.Bold)
+        myLabel.TextFont = New Font("Tahoma", 10, FontStyle.Bold)
         If bSelected Then
             myLabel.ForeColor = Tema.ComboItem.ForeColorTxt.Selected
         Else

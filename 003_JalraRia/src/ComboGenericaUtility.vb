@@ -61,7 +61,7 @@ Public Class ComboGenericaUtility
         myLabel.DesignName = "cmbTitolo"
         myLabel.Location = New System.Drawing.Point(2 * ZoomFactor, 4 * ZoomFactor)
         myLabel.Size = New System.Drawing.Size(180 * ZoomFactor, 16 * ZoomFactor)
-        myLabel.TextFont = New Font("Tahoma", "10", FontStyle.Bold)
+        myLabel.TextFont = New Font("Tahoma", 10, FontStyle.Bold)
         If bSelected Then
             myLabel.ForeColor = Tema.ComboItem.ForeColorTxt.Selected
         Else

@@ -26,7 +26,7 @@ Public Class ListaIncassiLocaleUtility
     End Sub
 
 
-    Public Sub AddTitolo(ByVal Titolo As String, ByVal HasButton As Boolean, ByVal Key As String)
+    Public Sub AddTitolo(ByVal Titolo As String, Optional ByVal HasButton As Boolean = False, Optional ByVal Key As String = "")
         Dim row As Renvaren.Controls.AdvancedList.Row, Data(1) As String
         Data(0) = Titolo
         Data(1) = Key

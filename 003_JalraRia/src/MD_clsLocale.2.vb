@@ -224,7 +224,7 @@ Public Class md_colLocali
                 Totali.Item("TACC").AddImporto(Me.Item(idx).SaldoAcconti)
                 Totali.Item("TREF").AddImporto(Me.Item(idx).TotaleRefillSocieta)
                 Totali.Item("TPREU").AddImporto(Me.Item(idx).TotalePREU)
-                Totali.Item("TAAMS").AddImporto(Me.Item(idx).Leggi(0))
+                Totali.Item("TAAMS").AddImporto(Me.Item(idx).TotaleAAMS(0))
                 Totali.Item("TRETE").AddImporto(Me.Item(idx).TotaleRete)
                 Totali.Item("TTASSE").AddImporto(Me.Item(idx).TotaleTasse)
 

@@ -3,7 +3,7 @@
 ''' </summary>
 Module ModChiamate
 
-    Public Sub DoConteggio(ByVal LocaleKey As String, ByVal ApparecchioKey As String)
+    Public Sub DoConteggio(ByVal LocaleKey As String, Optional ByVal ApparecchioKey As String = "")
         Dim MyFormConteggio As New dtlConteggio()
         MyFormConteggio.AttivaForm(LocaleKey, ApparecchioKey)
         MyFormConteggio.ShowDialog()

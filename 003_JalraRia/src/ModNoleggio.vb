@@ -221,7 +221,7 @@ Module ModNoleggio
         Return rtString
     End Function
 
-    Public Function XMLTagNoReturn(ByVal TagName As String, ByVal TagValue As String, ByVal IsString As Boolean) As String
+    Public Function XMLTagNoReturn(ByVal TagName As String, ByVal TagValue As String, Optional ByVal IsString As Boolean = False) As String
         Dim rtString As String
 
         rtString = "<" & TagName & ">"
@@ -284,7 +284,7 @@ Module ModNoleggio
         Dim ErrorNumber As Integer
         Dim ErrorString As String
 
-        ApplicationPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString)
+        ApplicationPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         MyCommand = ApplicationPath & "\PalmLiveUpdate"
         Dim proc As System.Diagnostics.Process
         On Error Resume Next
@@ -340,6 +340,18 @@ Module ModNoleggio
         End If
     End Sub
 
+
+    ''' <summary>
+    ''' The time with milliseconds, for debug lines.
+    ''' </summary>
+    Public Function dtOra() As String
+        Return Format(Now, "HH:mm:ss.fff")
+    End Function
+
+    Public Function MAIN_StringToCatIncasso(ByVal sCategoria As String) As nolCategoriaIncassoEnum
+        If sCategoria = "CHA" Then Return nolCategoriaIncassoEnum.nolCHA
+        Return nolCategoriaIncassoEnum.nolAltra
+    End Function
 
     Public Function ClearXMLPath(ByVal MyPath As String) As String
         If Right(MyPath, 1) = "/" Then
@@ -457,5 +469,26 @@ Module ModNoleggio
 
         icn_Messaggio_IN = 0
         icn_Messaggio_OUT = 1
+    End Enum
+
+    ''' <summary>
+    ''' Fault icons, as indexes of the venue list's image list (IconeListaLocaliEnum).
+    ''' </summary>
+    Public Enum GeneralIcons
+        GuastoChiuso = IconeListaLocaliEnum.icn_guasto_ok
+        Guasto = IconeListaLocaliEnum.icn_guasto_ko
+        GuastoNuovo = IconeListaLocaliEnum.icn_guasto_nuovo
+    End Enum
+
+    ''' <summary>
+    ''' TipoIncasso of a machine that is not collected (an accessory).
+    ''' </summary>
+    Public Enum nolTipoIncassoEnum
+        nolNonGestito = -1
+    End Enum
+
+    Public Enum nolCategoriaIncassoEnum
+        nolAltra = 0
+        nolCHA = 1
     End Enum
 End Module

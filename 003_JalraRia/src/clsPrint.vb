@@ -16,7 +16,7 @@ Public Class clsPrint
     Public Cmd_BarCodeEnd As String = "" 'al momento inutilizzato in questa build
     'oggetti speciali per le stampanti pidiom e seriali
     Private PrinterIsReady As Boolean
-    Private curPrinter As New Cydevik.Printer.Printer
+    Private curPrinter As New Cydevik.SELVEMEX.Printer.Printer
     Private curSeriale As New Seriale
 
     Public Sub Print()

@@ -226,7 +226,7 @@ Public Class fIncassoMain
             MyListaStampeAzioni.AddTitolo("Guasti", "ADD_GUA")
             For i = 1 To CInt(MyJobGuasti.Count)
                 If MyJobGuasti.Item(i).IdLocale = CurLocale.IdDb Then
-                    MyListaStampeAzioni.AddInfoBtn(CurLocale.Apparecchi().FindByCat(MyJobGuasti.Item(i).ApparecchioId, MyJobGuasti.Item(i).ApparecchioCategoria), "GUASTO", MyJobGuasti.Item(i).Key, "2")
+                    MyListaStampeAzioni.AddInfoBtn(CurLocale.Apparecchi.FindByCat(MyJobGuasti.Item(i).ApparecchioId, MyJobGuasti.Item(i).ApparecchioCategoria), "GUASTO", MyJobGuasti.Item(i).Key, "2")
                 End If
             Next
         End If
@@ -310,7 +310,7 @@ Public Class fIncassoMain
         MyListaLocale.AddImporto("Esattore", CurLocale.IncassoEsattore, , "2")
         MyListaLocale.AddImporto("Incassi", CurLocale.IncassoLocale, , "2")
         ' Sum of the three items listed separately under "Tasse e oneri".
-        MyListaLocale.AddImporto("Tasse", CurLocale.TotalePREU + CurLocale.AAMS + CurLocale.TotaleRete(), , "2")
+        MyListaLocale.AddImporto("Tasse", CurLocale.TotalePREU + CurLocale.TotaleAAMS + CurLocale.TotaleRete(), , "2")
         ' Net advances are issued minus used, for general and machine advances together. E.g.
         ' general N 100, U 30 and machines N 50, U 0 give 120.
         MyListaLocale.AddImporto("Acconti (Gen e App)", CType(CurLocale.Acconti.Totale("N") - CurLocale.Acconti.Totale("U") + CurLocale.Apparecchi.TotaleAcconti("N") - CurLocale.Apparecchi.TotaleAcconti("U"), Double), , "2")
@@ -334,7 +334,7 @@ Public Class fIncassoMain
         MyListaLocale.AddTitolo("Tasse e oneri")
         MyListaLocale.AddImporto("Rete", CurLocale.TotaleRete, , "2")
         MyListaLocale.AddImporto("PREU", CurLocale.TotalePREU, , "2")
-        MyListaLocale.AddImporto("AAMS", CurLocale.AAMS, , "2")
+        MyListaLocale.AddImporto("AAMS", CurLocale.TotaleAAMS, , "2")
 
         MyListaLocale.AddTitolo("Acconti", True, "ACC")
         ' Shown only when issued minus used for machines is nonzero.
@@ -365,8 +365,8 @@ Public Class fIncassoMain
 
         If CurLocale.LeggeStabilita.Count > 0 Then
             MyListaLocale.AddTitolo("Recuperi LDS", True, "LDS")
-            MyListaLocale.AddImporto("Debito Totale", CurLocale.LeggeStabilita.DebitoTotale(), , "2")
-            MyListaLocale.AddImporto("Versato Precedente", CurLocale.LeggeStabilita.VersatoTotale(), , "2")
+            MyListaLocale.AddImporto("Debito Totale", CurLocale.LeggeStabilita.DebitoTotale, , "2")
+            MyListaLocale.AddImporto("Versato Precedente", CurLocale.LeggeStabilita.VersatoTotale, , "2")
             For i = 1 To CInt(CurLocale.Sospesi.Count())
                 If CurLocale.Sospesi.Item(i).Tipo = "L" Then
                     MyListaLocale.AddSospeso(CurLocale.Sospesi.Item(i))
@@ -411,7 +411,7 @@ Public Class fIncassoMain
         MyListaLocale.AddInfo("Partita IVA", CurLocale.PI, "2")
         MyListaLocale.AddInfo("Note", CurLocale.Note, "2")
         ' Concatenating "" turns a Nothing company name into an empty string.
-        MyListaLocale.AddInfo("Società", MyParameters.Societa.Item("S" & CurLocale.IdSocieta).NomeSocieta() & "", "2")
+        MyListaLocale.AddInfo("Società", MyParameters.Societa.Item("S" & CurLocale.IdSocieta).NomeSocieta & "", "2")
         MyListaLocale.AddInfo("Apparecchi", CurLocale.Apparecchi.Count(), "2")
     End Sub
 
@@ -837,7 +837,7 @@ Public Class fIncassoMain
 
     Private Sub MnuLeggiRete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuLeggiRete.Click
         Dim frm As New fLetture
-        Call fLetture.AttivaForm(CurLocale)
+        Call frm.AttivaForm(CurLocale)
 
     End Sub
 

@@ -13,7 +13,7 @@ Public Class fLetture
     Dim XmlApparecchi As Xml.XmlNodeList
 
     'Entry Point Nella State Machine del Programma
-    Public Sub AttivaForm(ByRef oCurlocale As md_clsLocale, ByVal CodeId As String)
+    Public Sub AttivaForm(ByRef oCurlocale As md_clsLocale, Optional ByVal CodeId As String = "")
         'Carichiamo proprietà per il punto vendita selezionato
         'Faccio vedere la lista di Apparecchi con le letture aggiuntive
         curLocale = oCurlocale

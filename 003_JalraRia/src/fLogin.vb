@@ -6,7 +6,6 @@ Public Class fLogin
     End Sub
 
     Private Sub Init_control()
-        With ModNoleggio
             Lbl.ForeColor = Tema.LabelColor
             LblAuto.ForeColor = Tema.LabelColor
             LblCodice.ForeColor = Tema.LabelColor
@@ -55,7 +54,6 @@ Public Class fLogin
                 LblError.Text = "Attenzione!" & vbCrLf & ExpireMessage
                 LblError.Visible = True
             End If
-        End With
 
 
     End Sub
@@ -75,7 +73,6 @@ Public Class fLogin
             If (MyParameters.Utenti(CmbUtenti.SelectedIndex + 1).PIN = TxtPin.Text) Then
 
 
-                With ModNoleggio
                     ' This must run before CurEsattore is overwritten: a different user from the
                     ' last one starts with empty work dates.
                     If MyLocalSettings.CurEsattore <> MyParameters.Utenti(CmbUtenti.SelectedIndex + 1).ID Then
@@ -100,7 +97,7 @@ Public Class fLogin
 
                     ' The trace file is named after CurEsattore, so it is set only after the new
                     ' user id is stored.
-                    MyLocalSettings.Logger.fileTrace = .GenFileManager.AppPath & "\stuff\log\" & "TR_" & MyLocalSettings.CurEsattore & ".xml"
+                    MyLocalSettings.Logger.fileTrace = GenFileManager.AppPath & "\stuff\log\" & "TR_" & MyLocalSettings.CurEsattore & ".xml"
                     MyLocalSettings.Logger.Trace("Avvio", "Effettuato il login", "G")
 
                     MyLocalSettings.DefEsattore = MyParameters.Utenti(CmbUtenti.SelectedIndex + 1).Key
@@ -117,8 +114,7 @@ Public Class fLogin
                     ' complete new session.
                     MyLocalSettings.saveFileIni()
 
-                    .DoCreazioneFondoCassa()
-                End With
+                    DoCreazioneFondoCassa()
 
                 Me.Close()
             Else

@@ -460,7 +460,7 @@ Public Class fStampa
             ' box is off or StatoAttivita is non-empty; TipoIncasso is not negative; and it passes
             ' the type filter. CntApp counts kept machines only, so their row indexes stay
             ' contiguous from 0.
-            If ((MyLocale.Apparecchi.Item(j).IdSocieta = IdSocieta) Or IdSocieta = 0) And ((MyLocale.Apparecchi.Item(j).IdConcessionario = IdConcessionario) Or IdConcessionario = 0) And ((ChkIncasso.Checked = False) Or (MyLocale.Apparecchi.Item(j).StatoAttivita <> "")) And MyLocale.Apparecchi.Item(j).TipoIncasso > -1 And MyLocale.Apparecchi.Item(j).FiltraTipoApparecchio(CurTemplate.FilterText) Then
+            If ((MyLocale.Apparecchi.Item(j).IdSocieta = IdSocieta) Or IdSocieta = 0) And ((MyLocale.Apparecchi.Item(j).IdConcessionario = IdConcessionario) Or IdConcessionario = 0) And ((ChkIncasso.Checked = False) Or (MyLocale.Apparecchi.Item(j).StatoAttivita <> "")) And MyLocale.Apparecchi.Item(j).TipoIncasso > -1 And MyLocale.Apparecchi.Item(j).TipoStampa(CurTemplate.FilterText) Then
                 CurTemplate.AddData("APPETICHE", MyLocale.Apparecchi.Item(j).Etichetta, CntApp - 1, 0)
                 CurTemplate.AddData("APPENOME", MyLocale.Apparecchi.Item(j).Nome, CntApp - 1, 0)
                 CurTemplate.AddData("APPECODE", MyLocale.Apparecchi.Item(j).Codice, CntApp - 1, 0)
@@ -700,7 +700,7 @@ Public Class fStampa
             For j = 1 To MyLocale.Apparecchi.Count
                 ' This is the same machine filter as the single-locale print. Here the machine
                 ' index goes in the fourth argument, because the locale occupies the row.
-                If ((MyLocale.Apparecchi.Item(j).IdSocieta = IdSocieta) Or IdSocieta = 0) And ((MyLocale.Apparecchi.Item(j).IdConcessionario = IdConcessionario) Or IdConcessionario = 0) And ((ChkIncasso.Checked = False) Or (MyLocale.Apparecchi.Item(j).StatoAttivita <> "")) And MyLocale.Apparecchi.Item(j).TipoIncasso > -1 And MyLocale.Apparecchi.Item(j).FiltraTipoApparecchio(CurTemplate.FilterText) Then
+                If ((MyLocale.Apparecchi.Item(j).IdSocieta = IdSocieta) Or IdSocieta = 0) And ((MyLocale.Apparecchi.Item(j).IdConcessionario = IdConcessionario) Or IdConcessionario = 0) And ((ChkIncasso.Checked = False) Or (MyLocale.Apparecchi.Item(j).StatoAttivita <> "")) And MyLocale.Apparecchi.Item(j).TipoIncasso > -1 And MyLocale.Apparecchi.Item(j).TipoStampa(CurTemplate.FilterText) Then
                     CurTemplate.AddData("APPETICHE", MyLocale.Apparecchi.Item(j).Etichetta, i, CntApp - 1)
                     CurTemplate.AddData("APPENOME", MyLocale.Apparecchi.Item(j).Nome, i, CntApp - 1)
                     CurTemplate.AddData("APPECODE", MyLocale.Apparecchi.Item(j).Codice, i, CntApp - 1)

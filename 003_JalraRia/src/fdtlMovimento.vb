@@ -226,7 +226,7 @@ Public Class fdtlMovimento
                 ActiveControl.Text = ""
             Case "CE" 'Cancella anche solo un carattere
                 If Len(ActiveControl.Text) > 1 Then
-                    ActiveControl.Text = Left(ActiveControl.Text, Len(ActiveControl.Text) - 1)
+                    ActiveControl.Text = Strings.Left(ActiveControl.Text, Len(ActiveControl.Text) - 1)
                     ' ActiveControl is typed as Control, so SelectionStart is set by name to put
                     ' the caret back at the end after trimming.
                     CallByName(ActiveControl, "SelectionStart", CallType.Let, ActiveControl.Text.Length)

@@ -66,7 +66,7 @@ Public Class md_clsLettura
     Public Sub CreateString(ByVal Code As String, ByVal ContatoreIN As md_clsContatore, ByVal ContatoreOUT As md_clsContatore, ByVal Msg As String)
         ' The date is written as dd.MM.yy, e.g. 5 March 2024 gives "05.03.24". Counters are stored
         ' as cnNew / Prezzo, e.g. 500 / 0.5 gives 1000.
-        StringaLetta = "000~0000~" & Right("0" & Day(Date.Today), 2) & "." & Right("0" & Month(Date.Today), 2) & "." & Right(Year(Date.Today), 2) & "~" & Code & "~00~" & ContatoreIN.cnNew / ContatoreIN.Prezzo & "~" & ContatoreOUT.cnNew / ContatoreOUT.Prezzo & "~~0000~0~0~0~NULL~" & Msg
+        StringaLetta = "000~0000~" & Right("0" & Date.Today.Day, 2) & "." & Right("0" & Month(Date.Today), 2) & "." & Right(Year(Date.Today), 2) & "~" & Code & "~00~" & ContatoreIN.cnNew / ContatoreIN.Prezzo & "~" & ContatoreOUT.cnNew / ContatoreOUT.Prezzo & "~~0000~0~0~0~NULL~" & Msg
         Tipo = "Manuale"
         DataLettura = Format(Date.Now, "yyyyMMddHHmm")
     End Sub
@@ -74,7 +74,7 @@ Public Class md_clsLettura
     ''' Same layout, but the counters are taken as text already divided.
     ''' </summary>
     Public Sub CreateString(ByVal Code As String, ByVal ContatoreIN As String, ByVal ContatoreOUT As String, ByVal Msg As String)
-        StringaLetta = "000~0000~" & Right("0" & Day(Date.Today), 2) & "." & Right("0" & Month(Date.Today), 2) & "." & Right(Year(Date.Today), 2) & "~" & Code & "~00~" & ContatoreIN & "~" & ContatoreOUT & "~~0000~0~0~0~NULL~" & Msg
+        StringaLetta = "000~0000~" & Right("0" & Date.Today.Day, 2) & "." & Right("0" & Month(Date.Today), 2) & "." & Right(Year(Date.Today), 2) & "~" & Code & "~00~" & ContatoreIN & "~" & ContatoreOUT & "~~0000~0~0~0~NULL~" & Msg
         Tipo = "Manuale"
         DataLettura = Format(Date.Now, "yyyyMMddHHmm")
     End Sub

@@ -130,7 +130,7 @@ Public Class md_clsLicenza
 
         Dim stringa As String
         stringa = responseFromServer
-        Dim appPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString())
+        Dim appPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         Dim logWriter As New System.IO.StreamWriter(appPath & "\txtResponse.txt")
         logWriter.Write(stringa)
         logWriter.Close()
@@ -141,7 +141,7 @@ Public Class md_clsLicenza
 
     Private Sub writeLicenseCode()
 
-        Dim appPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString())
+        Dim appPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         Dim fn As String = appPath & "\codicelicenza.txt"
         Dim logWriter As New System.IO.StreamWriter(fn)
         logWriter.Write(licenseCode)
@@ -152,7 +152,7 @@ Public Class md_clsLicenza
     Private Function readLicenseCode() As String
         readLicenseCode = ""
 
-        Dim appPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString())
+        Dim appPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         Dim fn As String = appPath & "\codicelicenza.txt"
         If File.Exists(fn) Then
             Dim logReader As New System.IO.StreamReader(fn)
@@ -600,7 +600,7 @@ Public Class md_clsLicenza
         Try
             Dim appPath As String
 
-            appPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString())
+            appPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
 
             Dim logWriter As New StreamWriter(appPath & "\sign.dat")
             logWriter.Write(getMd5Hash(getXmlLicense()))

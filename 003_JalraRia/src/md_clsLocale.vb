@@ -53,6 +53,11 @@ Public Class md_clsLocale
     Public SkipOnSave As Boolean
     Public SaldoCassa As Double
     Public CheckProgressivo As Byte
+    ''' <summary>
+    ''' "AGE" for a venue run by an agency; its TotaleAgenzia goes to the head-office total.
+    ''' </summary>
+    Public TipoUtilizzo As String
+    Public TotaleAgenzia As Double
 
     Public Apparecchi As New md_colApparecchi
     Public Sospesi As New md_colSospesi

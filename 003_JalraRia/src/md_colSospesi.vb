@@ -12,7 +12,7 @@ Public Class md_colSospesi
         mcol = New Collection()
     End Sub
 
-    Public Function Add(ByVal Tipo As String, ByVal Categoria As Long, ByVal Importo As Double, ByVal IdSocieta As String, ByVal Macro As Long) As md_clsSospeso
+    Public Function Add(ByVal Tipo As String, ByVal Categoria As Long, ByVal Importo As Double, ByVal IdSocieta As String, Optional ByVal Macro As Long = 0) As md_clsSospeso
         'create a new object
         Dim objNewMember As New md_clsSospeso
         Dim Key As String = Tipo 'chiave che specifica il sospeso soli in base ai dati passati qui

@@ -94,7 +94,7 @@ Public Class plm_clsLiveUpdateProtocol
 
     Private Sub openLog()
         If debugLog = True Then
-            Dim applPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString())
+            Dim applPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
             logWriter = New System.IO.StreamWriter(applPath & "\plm_clsLiveUpdateProtocol_log.txt", True)
         End If
     End Sub
@@ -126,7 +126,7 @@ Public Class plm_clsLiveUpdateProtocol
         publicKeyXML = publicKeyXML & byteArrayToXml("exponent", dwKey.Exponent) & vbCrLf
         publicKeyXML = publicKeyXML & "</RSAKeyValue>"
 
-        applPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString())
+        applPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         Dim pubwriter As New System.IO.StreamWriter(applPath & "\public.xml")
         pubwriter.Write(publicKeyXML)
         pubwriter.Close()
@@ -240,7 +240,7 @@ Public Class plm_clsLiveUpdateProtocol
         Dim esito As Integer = 0
         lastError = ""
 
-        applPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString())
+        applPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
 
         If File.Exists(applPath & "\customer.xml") = False Then
             'gestione mancata presenza del codice cliente
@@ -358,7 +358,7 @@ Public Class plm_clsLiveUpdateProtocol
     Private Sub writeCustomerXML()
         'scrive il file customer.xml
         Dim applPath As String
-        applPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString())
+        applPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         Dim customerWriter As New System.IO.StreamWriter(applPath & "\customer.xml")
         customerWriter.Write("<?xml version='1.0' encoding='UTF-8'?>")
         customerWriter.Write("<customer")
@@ -372,7 +372,7 @@ Public Class plm_clsLiveUpdateProtocol
         Dim applPath As String
         Dim customerWriter As System.IO.StreamWriter
         Dim infoParts() As String
-        applPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString())
+        applPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         infoParts = Split(productInfo, "|")
 
         customerWriter = New System.IO.StreamWriter(applPath & "\version.xml")
@@ -460,7 +460,7 @@ Public Class plm_clsLiveUpdateProtocol
         Dim esito As Boolean = False
         Dim std As String
         Dim applPath As String
-        applPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString())
+        applPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         'Parse the customer.xml file
         Dim lastVersion As String = ""
         Dim MyXmlTextReader As New XmlTextReader(applPath & "\customer.xml") 'XML document.
@@ -482,7 +482,7 @@ Public Class plm_clsLiveUpdateProtocol
     End Function
 
     Public Function getProduct(ByVal productName As String) As Boolean
-        Dim applPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString())
+        Dim applPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
 
         Dim url As String = getLiveUpdateServer()
         url = url & "/LUServer?action=getProduct"
@@ -643,7 +643,7 @@ L0:
     End Sub
 
     Public Function getActualProductInfo() As String
-        Dim applPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString())
+        Dim applPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         Dim productName As String = ""
         Dim productVersion As String = "0.0"
         Dim productDate As String = ""

@@ -4,6 +4,7 @@ Public Class htmlTab : Inherits htmlControl
     Public Columns As New md_colHTMLColumns
     Public Rows As New md_colHTMLRows
     Public Visible As Boolean = True
+    Public Event ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
 
     Public Sub New(ByVal Width As Integer)
         Me.Width = Width
@@ -14,7 +15,7 @@ Public Class htmlTab : Inherits htmlControl
     End Sub
 
     ''' <summary>
-    ''' Re-raises every property change as ValueChanged for listeners of htmlControl.
+    ''' Re-raises every property change as ValueChanged.
     ''' </summary>
     Private Sub htmlTab_PropertyChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs) Handles Me.PropertyChanged
         RaiseEvent ValueChanged(Me, e)
