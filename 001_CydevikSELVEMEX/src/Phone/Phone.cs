@@ -1,5 +1,6 @@
 using System;
 using System.Runtime.InteropServices;
+using System.Text;
 
 namespace Cydevik.SELVEMEX.Phone
 {
@@ -30,15 +31,14 @@ namespace Cydevik.SELVEMEX.Phone
         private static extern bool _BBPhoneGetModemState(uint m_nPhoneHandle,ref uint pnState);
 
         /// <summary>
-        /// The SYSTEMTIME and string arguments are passed by value. Whatever the native side writes
-        /// into them is not guaranteed to reach the caller's objects, so callers must not assume
-        /// these arguments are filled in on return.
+        /// The native side fills the SYSTEMTIME and the StringBuilder buffers, and what it writes
+        /// comes back to the caller's objects.
         /// </summary>
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneReadVoiceSMS")]
-        private static extern bool _BBPhoneReadVoiceSMS(uint m_nPhoneHandle,SYSTEMTIME  pstCallTime,string lpCallbackNum,uint nSizeNum,string lpMsg,uint nSizeMsg,ref uint pnTI);
+        private static extern bool _BBPhoneReadVoiceSMS(uint m_nPhoneHandle,SYSTEMTIME  pstCallTime,StringBuilder lpCallbackNum,uint nSizeNum,StringBuilder lpMsg,uint nSizeMsg,ref uint pnTI);
 
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneGetRfSts")]
-        private static extern bool _BBPhoneGetRfSts(uint m_nPhoneHandle,string  lpDest,uint nDestSize);
+        private static extern bool _BBPhoneGetRfSts(uint m_nPhoneHandle,StringBuilder lpDest,uint nDestSize);
 
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneGetPrev")]
         private static extern bool _BBPhoneGetPrev(uint m_nPhoneHandle,ref uint pnPrev);
@@ -82,10 +82,10 @@ namespace Cydevik.SELVEMEX.Phone
         private static extern bool _BBPhoneSendSMS(uint m_nPhoneHandle,string lpCallNum,string lpCallbackNum,string lpMsg,uint nPriorityLevel);
 
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneReadNewSMS")]
-        private static extern bool _BBPhoneReadNewSMS(uint m_nPhoneHandle,SYSTEMTIME pstCallTime,string 	lpCallbackNum,uint nSizeNum,string lpMsg,uint nSizeMsg);
+        private static extern bool _BBPhoneReadNewSMS(uint m_nPhoneHandle,SYSTEMTIME pstCallTime,StringBuilder lpCallbackNum,uint nSizeNum,StringBuilder lpMsg,uint nSizeMsg);
 
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneReadOldSMS")]
-        private static extern bool _BBPhoneReadOldSMS(uint m_nPhoneHandle,uint nIndex,SYSTEMTIME pstCallTime,string lpCallbackNum,uint nSizeNum,string lpMsg,uint nSizeMsg);
+        private static extern bool _BBPhoneReadOldSMS(uint m_nPhoneHandle,uint nIndex,SYSTEMTIME pstCallTime,StringBuilder lpCallbackNum,uint nSizeNum,StringBuilder lpMsg,uint nSizeMsg);
 
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneCallUp")]
         private static extern bool _BBPhoneCallUp(uint m_nPhoneHandle,string lpCallNum);
@@ -101,16 +101,16 @@ namespace Cydevik.SELVEMEX.Phone
         private static extern bool _BBPhoneIsTraffic(uint m_nPhoneHandle,ref uint pnRSSIGrade,ref bool pbIsTraffic);
 
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneGetSender")]
-        private static extern bool _BBPhoneGetSender(uint m_nPhoneHandle,string lpDest,uint nDestSize);
+        private static extern bool _BBPhoneGetSender(uint m_nPhoneHandle,StringBuilder lpDest,uint nDestSize);
 
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneGetCallbackNumber")]
-        private static extern bool _BBPhoneGetCallbackNumber(uint m_nPhoneHandle,string lpDest,uint nDestSize);
+        private static extern bool _BBPhoneGetCallbackNumber(uint m_nPhoneHandle,StringBuilder lpDest,uint nDestSize);
 
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneGetRcvMsgCount")]
         private static extern bool _BBPhoneGetRcvMsgCount(uint m_nPhoneHandle,ref uint RcvCnt,ref uint pnUnreadCnt);
 
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneGetModemVersion")]
-        private static extern bool _BBPhoneGetModemVersion(uint m_nPhoneHandle,string lpVersion,uint nDestSize);
+        private static extern bool _BBPhoneGetModemVersion(uint m_nPhoneHandle,StringBuilder lpVersion,uint nDestSize);
 
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneGetTime")]
         private static extern bool _BBPhoneGetTime(uint m_nPhoneHandle,SYSTEMTIME pstTime);
@@ -120,7 +120,7 @@ namespace Cydevik.SELVEMEX.Phone
 
     
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneGetStateInfo")]
-        private static extern bool _BBPhoneGetStateInfo(uint m_nPhoneHandle,string lpDest,uint nDestSize);
+        private static extern bool _BBPhoneGetStateInfo(uint m_nPhoneHandle,StringBuilder lpDest,uint nDestSize);
      
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneSetAutoAnswer")]
         private static extern bool _BBPhoneSetAutoAnswer(uint m_nPhoneHandle,bool bOn);
@@ -147,12 +147,12 @@ namespace Cydevik.SELVEMEX.Phone
         private static extern bool _BBPhoneNamingExit(uint m_nPhoneHandle);
         
         /// <summary>
-        /// This is the only text output declared as char[]. The marshaller copies an array back to
-        /// the caller, so the number written by the native side can be read from lpPhoneNumber
-        /// after the call.
+        /// This is the only text output declared as char[]. [Out] makes the marshaller copy the array
+        /// back to the caller, so the number written by the native side can be read from
+        /// lpPhoneNumber after the call.
         /// </summary>
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneGetPhoneNumber")]
-        private static extern bool _BBPhoneGetPhoneNumber(uint m_nPhoneHandle, char[] lpPhoneNumber, uint nDestSize);
+        private static extern bool _BBPhoneGetPhoneNumber(uint m_nPhoneHandle, [Out] char[] lpPhoneNumber, uint nDestSize);
 
 
         [DllImport("bbappapi.dll", EntryPoint = "BBPhoneSetIMSI")]
@@ -375,7 +375,7 @@ namespace Cydevik.SELVEMEX.Phone
         /// <param name="nSizeMsg">訊息內容中被留訊的時間與語音簡訊信箱號碼間的描述文字Byte數</param>
         /// <param name="pnTI">傳出來的Transaction ID</param>
         /// <returns>true: 成功, false: 失敗</returns>
-        public bool ReadVoiceSMS(SYSTEMTIME pstCallTime, string lpCallbackNum, uint nSizeNum, string lpMsg, uint nSizeMsg, ref uint pnTI)
+        public bool ReadVoiceSMS(SYSTEMTIME pstCallTime, StringBuilder lpCallbackNum, uint nSizeNum, StringBuilder lpMsg, uint nSizeMsg, ref uint pnTI)
         {
             if (!IsOpened())
             {
@@ -391,10 +391,10 @@ namespace Cydevik.SELVEMEX.Phone
         }
 
         /// <summary>
-        /// lpDest is a managed string passed as the output buffer, and nDestSize must not exceed
+        /// lpDest is a StringBuilder passed as the output buffer, and nDestSize must not exceed
         /// its capacity. The same pattern applies to every "lpDest, nDestSize" pair in this class.
         /// </summary>
-        public bool GetRfSts(string lpDest, uint nDestSize)
+        public bool GetRfSts(StringBuilder lpDest, uint nDestSize)
         {
             if (!IsOpened())
             {
@@ -503,7 +503,7 @@ namespace Cydevik.SELVEMEX.Phone
             return true;
         }
 
-        public bool GetCallbackNumber(string lpDest, uint nDestSize)
+        public bool GetCallbackNumber(StringBuilder lpDest, uint nDestSize)
         {
             if (!IsOpened())
             {
@@ -522,7 +522,7 @@ namespace Cydevik.SELVEMEX.Phone
         /// <param name="lpDest">拿來儲存訊息內容的buffer</param>
         /// <param name="nDestSize">此buffer的大小(Byte)</param>
         /// <returns>true: 成功, false: 失敗</returns>
-        public bool GetSender(string lpDest, uint nDestSize)
+        public bool GetSender(StringBuilder lpDest, uint nDestSize)
         {
             if (!IsOpened())
             {
@@ -598,7 +598,7 @@ namespace Cydevik.SELVEMEX.Phone
         /// <param name="lpMsg">簡訊內容</param>
         /// <param name="nSizeMsg">簡訊內容buffer大小(Byte)</param>
         /// <returns>true: 成功, false: 失敗</returns>
-        public bool ReadNewSMS(SYSTEMTIME pstCallTime, string lpCallbackNum, uint nSizeNum, string lpMsg, uint nSizeMsg)
+        public bool ReadNewSMS(SYSTEMTIME pstCallTime, StringBuilder lpCallbackNum, uint nSizeNum, StringBuilder lpMsg, uint nSizeMsg)
         {
             if (!IsOpened())
             {
@@ -623,7 +623,7 @@ namespace Cydevik.SELVEMEX.Phone
         /// <param name="lpMsg">簡訊內容</param>
         /// <param name="nSizeMsg">簡訊內容buffer大小(Byte)</param>
         /// <returns>true: 成功, false: 失敗</returns>
-        public bool ReadOldSMS(uint nIndex, SYSTEMTIME pstCallTime, string lpCallbackNum, uint nSizeNum, string lpMsg, uint nSizeMsg)
+        public bool ReadOldSMS(uint nIndex, SYSTEMTIME pstCallTime, StringBuilder lpCallbackNum, uint nSizeNum, StringBuilder lpMsg, uint nSizeMsg)
         {
             if (!IsOpened())
             {
@@ -668,7 +668,7 @@ namespace Cydevik.SELVEMEX.Phone
         /// <param name="lpVersion">拿來儲存訊息內容的buffer</param>
         /// <param name="nDestSize">此buffer的大小(Byte)</param>
         /// <returns>true: 成功, false: 失敗</returns>
-        public bool GetModemVersion(string lpVersion, uint nDestSize)
+        public bool GetModemVersion(StringBuilder lpVersion, uint nDestSize)
         {
             if (!IsOpened())
             {
@@ -723,7 +723,7 @@ namespace Cydevik.SELVEMEX.Phone
         /// <param name="lpDest">拿來儲存訊息內容的buffer</param>
         /// <param name="nDestSize">此buffer的大小(Byte)</param>
         /// <returns>true: 成功, false: 失敗</returns>
-        public bool GetStateInfo(string lpDest, uint nDestSize)
+        public bool GetStateInfo(StringBuilder lpDest, uint nDestSize)
         {
             if (!IsOpened())
             {

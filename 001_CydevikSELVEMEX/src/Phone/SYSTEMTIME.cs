@@ -1,9 +1,12 @@
+using System.Runtime.InteropServices;
+
 namespace Cydevik.SELVEMEX.Phone
 {
 	/// <summary>
 	/// A class rather than a struct, so it is a reference type; all fields start at zero, which is
 	/// not a valid date until they are set.
 	/// </summary>
+	[StructLayout(LayoutKind.Sequential)]
 	public class SYSTEMTIME
 	{
 		public short wYear;
