@@ -85,10 +85,10 @@ Public Class md_clsLicenza
     End Function
 
     Public Sub removeLicense()
-        Dim ac As md_clsBriretecCrypt
+        Dim ac As md_clsGarveDex
 
         File.Delete(getLicensePathFileName())
-        ac = New md_clsBriretecCrypt
+        ac = New md_clsGarveDex
         ac.removeCryptedFile("key.dat")
     End Sub
 
@@ -132,7 +132,7 @@ Public Class md_clsLicenza
         Call responseReader.Close()
         Call webResponse.Close()
 
-        responsePath = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString)
+        responsePath = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         responseWriter = New System.IO.StreamWriter(responsePath & "\txtResponse.txt")
         responseWriter.Write(response)
         responseWriter.Close()
@@ -145,7 +145,7 @@ Public Class md_clsLicenza
         Dim pathFile As String
         Dim myWriter As System.IO.StreamWriter
 
-        pathFile = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString)
+        pathFile = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         pathFile = pathFile & "\codicelicenza.txt"
 
         myWriter = New System.IO.StreamWriter(pathFile)
@@ -158,7 +158,7 @@ Public Class md_clsLicenza
         Dim result As String = ""
         Dim myReader As System.IO.StreamReader
 
-        pathFile = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString)
+        pathFile = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         pathFile = pathFile & "\codicelicenza.txt"
 
         If File.Exists(pathFile) Then
@@ -179,7 +179,7 @@ Public Class md_clsLicenza
         Dim success As Boolean
         Dim errNumber As Integer
         Dim result As Integer
-        Dim ac As md_clsBriretecCrypt
+        Dim ac As md_clsGarveDex
 
         success = False
         result = 0
@@ -223,7 +223,7 @@ Public Class md_clsLicenza
                     Call outLog("Ricevuta licenza: " & lastValue)
 
                     If parseXmlLicense() Then
-                        ac = New md_clsBriretecCrypt
+                        ac = New md_clsGarveDex
                         Call ac.cryptStringToFile(licenseCode, "key.dat")
                         Call writeLicenseCode()
                         result = 1
@@ -359,7 +359,7 @@ Public Class md_clsLicenza
         Dim result As String
         Dim validate As Integer
         Dim cryptKey As Object
-        Dim ac As md_clsBriretecCrypt
+        Dim ac As md_clsGarveDex
         Dim responseOK As Boolean
         Dim myWriter As System.IO.StreamWriter
 
@@ -419,7 +419,7 @@ Public Class md_clsLicenza
             End Select
 
             Call outLog("isLicenseValid(): controllo dispositivo...")
-            ac = New md_clsBriretecCrypt
+            ac = New md_clsGarveDex
             cryptKey = ac.decryptFileToString("key.dat")
             If cryptKey <> "" Then
                 If cryptKey <> licenseCode Then

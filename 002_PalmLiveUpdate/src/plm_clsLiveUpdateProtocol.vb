@@ -117,7 +117,7 @@ Public Class plm_clsLiveUpdateProtocol
         Dim localdir As String
 
         If debugLog Then
-            localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly.GetName.CodeBase.ToString)
+            localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location)
             logWriter = New StreamWriter(localdir & "\plm_clsLiveUpdateProtocol_log.txt", True)
         End If
 
@@ -165,7 +165,7 @@ Public Class plm_clsLiveUpdateProtocol
         xmlKey = xmlKey & byteArrayToXml("exponent", param.Exponent) & Chr(13) + Chr(10)
         xmlKey = xmlKey & "</RSAKeyValue>"
 
-        localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly.GetName.CodeBase.ToString)
+        localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location)
 
         fileName = localdir + "\public.xml"
 
@@ -326,7 +326,7 @@ Public Class plm_clsLiveUpdateProtocol
         ret = 0
         lastError = ""
 
-        localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName.CodeBase.ToString)
+        localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
 
         'controllo se e' presente il file customer.xml
         If Not File.Exists(localdir & "\customer.xml") Then
@@ -508,7 +508,7 @@ Public Class plm_clsLiveUpdateProtocol
         Dim fileName As String
         Dim localdir As String
 
-        localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly.GetName.CodeBase.ToString)
+        localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location)
 
         fileName = localdir & "\customer.xml"
 
@@ -540,7 +540,7 @@ Public Class plm_clsLiveUpdateProtocol
 
         Dim values() As String
 
-        localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly.GetName.CodeBase.ToString)
+        localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location)
 
         fileName = localdir & "\version.xml"
 
@@ -664,7 +664,7 @@ Public Class plm_clsLiveUpdateProtocol
 
         ret = False
 
-        localDir = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName.CodeBase.ToString)
+        localDir = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
 
         Dim customer As String = ""
 
@@ -704,7 +704,7 @@ Public Class plm_clsLiveUpdateProtocol
     ' ----------------------------------------------------------------------------
     Public Function getProduct(ByVal productName As String) As Boolean
         Dim localdir As String
-        localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName.CodeBase.ToString)
+        localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
 
         Dim ret As Boolean
         Dim errorNum As Integer
@@ -1006,7 +1006,7 @@ ErrorHandling:
         Dim version As String = "0.0"
         Dim date_ As String = ""
 
-        localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly.GetName.CodeBase.ToString)
+        localdir = Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location)
 
         If File.Exists(localdir & "\version.xml") Then
 
