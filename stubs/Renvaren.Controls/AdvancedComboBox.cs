@@ -91,13 +91,15 @@ namespace Renvaren.Controls.AdvancedComboBox
         public ListItem this[int index] { get { return (ListItem)owner.BaseItems[index]; } }
         public int Count { get { return owner.BaseItems.Count; } }
         public ListItem SelectedItem { get { return owner.SelectedItem as ListItem; } }
-        public int Add(ListItem item) { return owner.BaseItems.Add(item); }
+        public int Add(ListItem item) { owner.Fit(item); return owner.BaseItems.Add(item); }
         public void Clear() { owner.BaseItems.Clear(); }
     }
 
     /// <summary>A drop-down list of ListItems drawn by template.</summary>
     public class AdvancedComboBox : ComboBox
     {
+        // Mono's ComboBox neither scrolls nor sizes a list of variable-height items, so there every item takes the tallest height.
+        private static readonly bool fixedHeights = Type.GetType("Mono.Runtime") != null;
         private readonly ListItemCollection items;
         private readonly List<ItemTemplate> templates = new List<ItemTemplate>();
 
@@ -105,7 +107,7 @@ namespace Renvaren.Controls.AdvancedComboBox
         {
             items = new ListItemCollection(this);
             DropDownStyle = ComboBoxStyle.DropDownList;
-            DrawMode = DrawMode.OwnerDrawVariable;
+            DrawMode = fixedHeights ? DrawMode.OwnerDrawFixed : DrawMode.OwnerDrawVariable;
             IntegralHeight = false;
         }
 
@@ -137,8 +139,18 @@ namespace Renvaren.Controls.AdvancedComboBox
 
         protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
         {
-            if ((specified & BoundsSpecified.Height) != 0 && height > 8) ItemHeight = height - 6;
+            if (!fixedHeights && (specified & BoundsSpecified.Height) != 0 && height > 8) ItemHeight = height - 6;
             base.SetBoundsCore(x, y, width, height, specified);
+        }
+
+        internal void Fit(ListItem item)
+        {
+            if (!fixedHeights) return;
+            foreach (int i in new[] { item.TemplateIndex, item.SelectedTemplateIndex })
+            {
+                ItemTemplate t = Template(i);
+                if (t != null && t.Height > ItemHeight) ItemHeight = Math.Min(255, t.Height);
+            }
         }
 
         protected override void OnMeasureItem(MeasureItemEventArgs e)

@@ -1,6 +1,6 @@
 // Stand-in for the outside Renvaren.Controls.AdvancedList namespace: a scrolling list whose rows are drawn
 // with the cells of their row templates, on desktop WinForms. A tap selects the row, then raises the Control
-// MouseUp event, then RowSelect (when the selection moved) and ButtonClick or CellClick.
+// MouseUp event, then RowSelect (when the selection moved) and ButtonClick or CellClick; a drag scrolls.
 // Selecting a row from code raises nothing; a row whose template index is out of range is not drawn.
 using System;
 using System.Collections;
@@ -255,11 +255,11 @@ namespace Renvaren.Controls.AdvancedList
         private readonly VScrollBar bar = new VScrollBar();
         private Row selected;
         private HeaderRow footer;
-        private bool showFooter, gridLines;
+        private bool showFooter, gridLines, barShown;
         private BorderStyle borderStyle;
         private int updating, scroll;
         private Hit down;
-        private bool downMoved, dragging;
+        private bool dragging;
         private Point downPoint;
         private int downScroll;
 
@@ -388,7 +388,7 @@ namespace Renvaren.Controls.AdvancedList
             int b = BorderWidth;
             RowTemplate f = FooterTemplate;
             int fh = f == null ? 0 : f.Height;
-            int w = Width - 2 * b - (bar.Visible ? bar.Width : 0);
+            int w = Width - 2 * b - (barShown ? bar.Width : 0);
             return new Rectangle(b, b, Math.Max(0, w), Math.Max(0, Height - 2 * b - fh));
         }
 
@@ -399,7 +399,8 @@ namespace Renvaren.Controls.AdvancedList
             int view = Math.Max(0, Height - 2 * b - (f == null ? 0 : f.Height));
             int total = TotalHeight();
             bool need = total > view && view > 0;
-            if (bar.Visible != need) bar.Visible = need;
+            barShown = need;
+            bar.Visible = need;
             if (!need) { scroll = 0; return; }
             bar.Maximum = total - 1;
             bar.LargeChange = Math.Max(1, view);
@@ -410,7 +411,7 @@ namespace Renvaren.Controls.AdvancedList
         {
             int max = Math.Max(0, TotalHeight() - RowsArea().Height);
             scroll = Math.Max(0, Math.Min(max, y));
-            if (bar.Visible && bar.Value != scroll && scroll <= bar.Maximum) bar.Value = scroll;
+            if (barShown && bar.Value != scroll && scroll <= bar.Maximum) bar.Value = scroll;
             Invalidate();
         }
 
@@ -494,13 +495,11 @@ namespace Renvaren.Controls.AdvancedList
             if (FocusOnClick && !Focused && CanFocus) Focus();
             base.OnMouseDown(e);
             down = null;
+            dragging = false;
             if (e.Button != MouseButtons.Left) return;
             downPoint = e.Location;
             downScroll = scroll;
-            dragging = false;
             down = HitTest(e.Location);
-            downMoved = down != null && down.Row != selected;
-            if (down != null) Select(down.Row, false);
         }
 
         protected override void OnMouseMove(MouseEventArgs e)
@@ -512,14 +511,17 @@ namespace Renvaren.Controls.AdvancedList
             if (dragging) ScrollTo(downScroll - dy);
         }
 
+        // A tap (not a drag) selects its row before MouseUp is raised, then raises RowSelect when the
+        // selection moved, then ButtonClick on a button cell or CellClick elsewhere.
         protected override void OnMouseUp(MouseEventArgs e)
         {
-            Hit hit = down;
-            bool moved = downMoved, dragged = dragging;
+            Hit hit = dragging || e.Button != MouseButtons.Left ? null : down;
             down = null;
             dragging = false;
+            bool moved = hit != null && hit.Row != selected;
+            if (hit != null) Select(hit.Row, false);
             base.OnMouseUp(e);
-            if (hit == null || dragged || e.Button != MouseButtons.Left || rows.IndexOf(hit.Row) < 0) return;
+            if (hit == null || rows.IndexOf(hit.Row) < 0) return;
             if (moved)
             {
                 EventHandler<RowEventArgs> select = RowSelect;

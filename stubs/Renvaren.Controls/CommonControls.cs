@@ -77,8 +77,6 @@ namespace Renvaren.Controls.CommonControls
 
     public class TouchTextBoxButtonEventArgs : EventArgs
     {
-        public TouchTextBoxButtonEventArgs(TouchTextBoxButton button) { Button = button; }
-        public TouchTextBoxButton Button { get; private set; }
     }
 
     /// <summary>A text box with a drawn frame and optional image buttons at its sides. The typing is done by an
@@ -197,11 +195,11 @@ namespace Renvaren.Controls.CommonControls
             Painter.Border(e.Graphics, ClientSize, borderStyle, BorderColor, BorderCornerSize);
         }
 
-        internal void RaiseButtonClick(TouchTextBoxButton button)
+        internal void RaiseButtonClick()
         {
             if (!box.Focused) box.Focus();
             EventHandler<TouchTextBoxButtonEventArgs> handler = ButtonClick;
-            if (handler != null) handler(this, new TouchTextBoxButtonEventArgs(button));
+            if (handler != null) handler(this, new TouchTextBoxButtonEventArgs());
         }
 
         /// <summary>Shows a button's image; a tap on it never takes the focus.</summary>
@@ -239,7 +237,7 @@ namespace Renvaren.Controls.CommonControls
             protected override void OnMouseUp(MouseEventArgs e)
             {
                 base.OnMouseUp(e);
-                if (e.Button == MouseButtons.Left && ClientRectangle.Contains(e.Location)) owner.RaiseButtonClick(Button);
+                if (e.Button == MouseButtons.Left && ClientRectangle.Contains(e.Location)) owner.RaiseButtonClick();
             }
         }
     }
@@ -304,10 +302,11 @@ namespace Renvaren.Controls.CommonControls
         public int CheckBoxPadding { get; set; }
         public string Group { get; set; }
 
+        // A tap always leaves it checked (Mono's RadioButton toggles on a click when AutoCheck is off).
         protected override void OnClick(EventArgs e)
         {
-            Checked = true;
             base.OnClick(e);
+            Checked = true;
         }
 
         protected override void OnCheckedChanged(EventArgs e)
