@@ -25,7 +25,7 @@ Module ModNoleggio
     Public Const GlbFormatoDataOra As String = "yyyyMMddHHmm"
     Public SeparatoreDecimale As String           ' separatore decimale
     Public SeparatoreMigliaia As String         'separatore delle migliaia
-    Public ZoomFactor As Single
+    Public ZoomFactor As Single = 1
 
     Public Sub CheckSpace()
         Dim MyFreeSpace As Long

@@ -68,7 +68,7 @@ Public Class fMain
             Dim fgMan As New fGatewayMan
             fgMan.ShowDialog()
         End If
-        If Not MyParameters.paramFileLoaded Then DoExit()
+        If Not MyParameters.paramFileLoaded Then DoExit() : Exit Sub
         '************ Fine controlli iniziali , avvio sistema ***************
         Try
             DoLogin(Me)

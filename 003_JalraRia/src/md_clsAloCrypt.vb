@@ -37,7 +37,7 @@ Public Class md_clsAloCrypt
         End Try
     End Function
 
-    Public Function decrypt3DESToXmlDoc(ByVal ChiaveProgramma As Boolean, ByVal FileCriptato As String, ByRef xmlDoc As Xml.XmlDocument) As Boolean
+    Public Function decrypt3DESToXmlDoc(ByVal ChiaveProgramma As Boolean, ByVal FileCriptato As String, ByRef xmlDoc As XmlDocument) As Boolean
         Try
             Using tdes As TripleDESCryptoServiceProvider = CreaTripleDES(), fIn As New FileStream(FileCriptato, FileMode.Open, FileAccess.Read)
                 Dim IV(7) As Byte
