@@ -3,6 +3,15 @@ using System.Drawing.Imaging;
 
 namespace Renvaren.UIElements
 {
+	/// <summary>Draws image parts to a Graphics or straight into a back buffer.</summary>
+	internal interface IImagePrimitives
+	{
+		/// <summary>The Graphics used for fills around the images.</summary>
+		Graphics Graphics { get; }
+
+		void DrawImage(Image img, Rectangle destRect, Rectangle srcRect);
+	}
+
 	/// <summary>
 	/// Draws directly to Graphics with image attributes, such as a colour key, applied.
 	/// </summary>

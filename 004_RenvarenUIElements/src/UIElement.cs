@@ -509,7 +509,7 @@ namespace Renvaren.UIElements
             set
             {
                 // The same value is still written through while DoNotScaleBorders is set.
-                if (m_baseAppearance.Background.BorderThickness != value || (m_baseAppearance.Background.m_internalFlags & UIBrush.InternalFlags.DoNotScaleBorders) != 0)
+                if (m_baseAppearance.Background.BorderThickness != value || (m_baseAppearance.Background.m_internalFlags & InternalBrushFlags.DoNotScaleBorders) != 0)
                 {
 					NormalBackground.BorderThickness = value;
                 }
@@ -3448,7 +3448,7 @@ namespace Renvaren.UIElements
 
             if (m_baseAppearance == null)
             {
-                m_baseAppearance = new UIElementAppearance(null);
+                m_baseAppearance = new UIElementAppearance((Themes.UIStyle)null);
                 m_privateFlags |= ElementInternalFlags.AppearanceCloned;
                 SetDefaultAppearance(m_baseAppearance, Themes.UIStyle.Empty);
                 AddAppearanceEvents(m_baseAppearance.Normal);
@@ -3634,7 +3634,7 @@ namespace Renvaren.UIElements
             string classType = t.FullName;
             writer.WriteStartElement(name);
             if (classType.StartsWith("Renvaren.UIElements."))
-                writer.WriteAttributeString("Type", classType.Substring(17));
+                writer.WriteAttributeString("Type", classType.Substring(20));
             else
             {
                 writer.WriteAttributeString("Type", t.AssemblyQualifiedName);

@@ -4,6 +4,7 @@ using System.Drawing;
 using System.Windows.Forms;
 using Renvaren.Drawing;
 using Renvaren.Controls;
+using Renvaren.UIElements.Controls;
 using System.ComponentModel;
 
 namespace Renvaren.UIElements

@@ -3,6 +3,7 @@ using System.ComponentModel;
 using System.Drawing;
 using Renvaren.Drawing;
 using Renvaren.Controls.CommonControls;
+using Alignment = Renvaren.Drawing.Alignment;
 
 namespace Renvaren.UIElements
 {

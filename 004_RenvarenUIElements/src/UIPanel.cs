@@ -5,7 +5,7 @@ using System.Xml.Serialization;
 using Renvaren.UIElements.Themes;
 using Renvaren.UIElements.Controls;
 using Renvaren.UIElements.Internals;
-using Renvaren.UIElements.Internals.DrawObjects;
+using static Renvaren.UIElements.Internals.DrawObjects;
 
 namespace Renvaren.UIElements {
 /// <summary>

@@ -1102,7 +1102,7 @@ namespace Renvaren.UIElements
 
 		public class UIRollerCollection : UIBaseElementCollection
 		{
-			public UIRollerCollection(UIRollerPanel owner):base((UIElement)owner){}
+			public UIRollerCollection(UIRollerPanel owner):base((UIControl)owner){}
 			#region Methods
 
 			public int Add(UIRoller value)

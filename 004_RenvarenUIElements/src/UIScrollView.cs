@@ -1143,7 +1143,7 @@ namespace Renvaren.UIElements
 			{	// create m_scrollHelper only if needed ==> performance improvement for off-screened UIBoard tabs...
 				// A helper is built only while scrolling or animating; otherwise a plain
 				// invalidate and synchronous update repaints the view.
-				if ((m_flags & ElementInternalFlags.IsAnimating) != 0 || (m_flags & ElementInternalFlags.IsScrolling) != 0)
+				if (HasSomeFlag(ElementInternalFlags.IsAnimating | ElementInternalFlags.IsScrolling))
 				{
                     GetScrollHelper(true);
 				}

@@ -61,7 +61,7 @@ namespace Renvaren.UIElements
 		{
 			// A Normal brush flagged as Changed is left unscaled unless bForce is set, and then no
 			// state is scaled at all, so the four states scale together or not at all.
-			if ((null == Normal.m_brush || 0 == (Normal.m_brush.m_internalFlags & BrushInternalFlags.Changed)) || bForce)
+			if ((null == Normal.m_brush || 0 == (Normal.m_brush.m_internalFlags & InternalBrushFlags.Changed)) || bForce)
 			{
 				UIAppearance.Scale(ref Normal, dx, dy, bForce);
 				UIAppearance.Scale(ref Disabled, dx, dy, bForce);

@@ -295,7 +295,7 @@ namespace Renvaren.UIElements
 			}
 			else
 			{
-				base.WriteAttributeString("Type", TName.Substring(17));
+				base.WriteAttributeString("Type", TName.Substring(20));
 			}
 		}
 

@@ -43,6 +43,8 @@ namespace Renvaren.UIElements.Themes
 		/// Empty is zero, so it can only be tested with equality, never with a bitwise AND.
 		/// </summary>
 		HasUnknownStyles = 0x1,
+		CustomProperty = 0x2,
+		UpdateFromStyleValues = 0x4,
 		Empty = 0x0
 	}
 }
