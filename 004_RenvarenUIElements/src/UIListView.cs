@@ -28,6 +28,7 @@ namespace Renvaren.UIElements
 		internal UIListView(UIStyle style, string name) : base(style, name)
 		{
 			BindingContext = new BindingContext();
+			m_scrollViewFlags |= ScrollViewFlags.AlignCellWidth;
 		}
 
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]

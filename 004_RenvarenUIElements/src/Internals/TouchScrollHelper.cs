@@ -62,7 +62,9 @@ namespace Renvaren.UIElements.Internals
 		{
 			m_gesture = g;
 			m_startPosition = m_view.ScrollPosition;
-			m_startMouse = m_lastMouse = Mouse(e);
+			// The content follows the finger from where it was pressed.
+			m_startMouse = e.Convert(e.MouseDownLocation, CoordinateSystem.Container);
+			m_lastMouse = Mouse(e);
 			m_lastTime = Environment.TickCount;
 			m_velocity = PointF.Empty;
 			SetScrolling(true);
