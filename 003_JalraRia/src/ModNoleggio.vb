@@ -81,7 +81,11 @@ Module ModNoleggio
 
         Dim fMain As New fMain
         MyLocalSettings.Logger.WriteLog("Avvio main form")
-        Application.Run(fMain)
+        Try
+            Application.Run(fMain)
+        Catch ex As ObjectDisposedException
+            ' Mono's Application.Run throws when DoExit closed the maximized main form during its Load.
+        End Try
     End Sub
 
     Public Function MAIN_ByteToString(ByVal bValue As Byte) As Object
