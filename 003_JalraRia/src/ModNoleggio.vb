@@ -289,7 +289,7 @@ Module ModNoleggio
         Dim ErrorString As String
 
         ApplicationPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
-        MyCommand = ApplicationPath & "\PalmLiveUpdate"
+        MyCommand = System.IO.Path.Combine(ApplicationPath, "PalmLiveUpdate.exe")
         Dim proc As System.Diagnostics.Process
         On Error Resume Next
         ' On Error captures a failed Process.Start so the message can be shown. The app exits only

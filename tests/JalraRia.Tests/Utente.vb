@@ -16,6 +16,10 @@ Friend Class Utente
     Private ReadOnly Pronta As Func(Of Form, Boolean)
     Public ReadOnly Messaggi As New List(Of String)
     Public ReadOnly Finestre As New List(Of String)
+    ''' <summary>
+    ''' The button that answers a message box; with none the box is only closed.
+    ''' </summary>
+    Public Risposta As DialogResult = DialogResult.None
 
     Public Sub New(ByVal Copione As Action(Of Form), Optional ByVal Pronta As Func(Of Form, Boolean) = Nothing)
         Me.Copione = Copione
@@ -32,7 +36,7 @@ Friend Class Utente
             Dim testo As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If testo IsNot Nothing Then
                 Messaggi.Add(CStr(testo.GetValue(f)))
-                f.Close()
+                If Risposta = DialogResult.None Then f.Close() Else f.DialogResult = Risposta
             Else
                 Finestre.Add(f.GetType().Name)
                 Dim finestra As Form = f
