@@ -38,7 +38,6 @@ namespace Renvaren.UIElements
 
 		public UIDateTimeRoller()
 		{
-			SelectionChanged += OnRollerSelectionChanged;
 		}
 
 		public DateTimePickerFormat Format
@@ -207,8 +206,8 @@ namespace Renvaren.UIElements
 			Invalidate();
 		}
 
-		/// <summary>Takes the value the rollers now show.</summary>
-		void OnRollerSelectionChanged(object sender, EventArgs e)
+		/// <summary>Takes the value the rollers now show; turning them from code raises nothing.</summary>
+		protected override void OnSelectionChanged(EventArgs e)
 		{
 			if (m_updating)
 				return;
@@ -228,7 +227,8 @@ namespace Renvaren.UIElements
 			day = Math.Min(day, DateTime.DaysInMonth(year, month));
 			m_value = new DateTime(year, month, day, hour, minute, 0);
 			if (m_value < m_min || m_value > m_max)
-				ShowValue();
+				Set(m_value, 0);
+			base.OnSelectionChanged(e);
 		}
 	}
 

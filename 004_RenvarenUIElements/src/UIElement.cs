@@ -3715,6 +3715,9 @@ namespace Renvaren.UIElements
             m_gridPosition.ReadXml(reader);
 
             string value;
+            foreach (PropertyDescriptor pd in new System.ComponentModel.PropertyCache(GetType()).XmlAttributes)
+                if ((value = reader.GetAttribute(pd.Name)) != null)
+                    reader.SetProperty(this, pd.Name, value);
             if (!string.IsNullOrEmpty(value = reader.GetAttribute("Padding")))
                 m_padding.FromShortString(value);
             if (!string.IsNullOrEmpty(value = reader.GetAttribute("TabIndex")))

@@ -199,7 +199,7 @@ namespace Renvaren.UIElements
 			X_DPIUnscale = 1.0f;
 			Y_DPIUnscale = 1.0f;
 			base.WriteAttributeString("DPI", string.Format("{0},{1}", dpi.Width, dpi.Height));
-			element.WriteXml(this, null);
+			element.WriteXml(this, "Element");
 
 			// Must come after the element tree, since images are registered by WriteImageSource
 			// while the properties are written.

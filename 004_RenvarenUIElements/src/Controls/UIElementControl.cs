@@ -24,6 +24,7 @@ namespace Renvaren.UIElements.Controls
 		UIMouseEventArgs m_mouse;
 		bool m_paintLocked;
 		bool m_paintPending;
+		bool m_painting;
 		Graphics m_bbGraphics;
 		VirtualBitmap m_bbImage;
 		// The control whose pixels are now in the shared back buffer, and the part it painted.
@@ -171,9 +172,10 @@ namespace Renvaren.UIElements.Controls
 			}
 		}
 
+		/// <summary>False while the elements paint: what a paint pass changes on its templates needs no new paint.</summary>
 		internal bool CanInvalidate
 		{
-			get { return !IsDisposed; }
+			get { return !IsDisposed && !m_painting; }
 		}
 
 		internal bool CanScroll
@@ -286,9 +288,17 @@ namespace Renvaren.UIElements.Controls
 				g.FillRectangle(b, clip);
 			if (m_elementCtrl == null || !m_elementCtrl.ElementIsVisible)
 				return;
-			using (UIPaintEventArgs e = new UIPaintEventArgs(g, clip, null, m_bbImage))
-				m_elementCtrl.DrawElement(e, m_elementCtrl.Bounds.Location);
-			g.ResetClip();
+			m_painting = true;
+			try
+			{
+				using (UIPaintEventArgs e = new UIPaintEventArgs(g, clip, null, m_bbImage))
+					m_elementCtrl.DrawElement(e, m_elementCtrl.Bounds.Location);
+			}
+			finally
+			{
+				m_painting = false;
+				g.ResetClip();
+			}
 		}
 
 		/// <summary>Dims r by blending the background colour over it with the given alpha.</summary>

@@ -71,15 +71,12 @@ namespace Renvaren.UIElements.Themes
 			return s;
 		}
 
-		/// <summary>Applies the style of the object's type, if the theme has one.</summary>
+		/// <summary>Applies the style of the element's type; the first element of a type makes that style.</summary>
 		public void ApplyStyle(object o)
 		{
 			UIElement e = o as UIElement;
-			if (e == null)
-				return;
-			UIStyle s = GetExistingStyle(e);
-			if (s != null)
-				s.ApplyStyle(e);
+			if (e != null)
+				GetOrCreateStyle(e, null).ApplyStyle(e);
 		}
 
 		/// <summary>Applies the named style, or the type's style when the theme has no style of that name.</summary>
