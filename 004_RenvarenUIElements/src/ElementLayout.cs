@@ -5,8 +5,9 @@ namespace Renvaren.UIElements
 {
 	/// <summary>
 	/// Where an element sits in its parent area: an alignment per axis, a margin and a size. A
-	/// stretched axis fills the area less its margins; Default and Left/Top place the element at
-	/// the near margin.
+	/// stretched axis fills the area less its margins; Left/Top place the element at the near
+	/// margin, and so does Default, except that a Default axis of size 0 fills the area (so Empty
+	/// fills it all).
 	/// </summary>
 	public struct ElementLayout
 	{
@@ -120,7 +121,7 @@ namespace Renvaren.UIElements
 					len = Math.Max(0, length - near - far);
 					break;
 				default:
-					len = size;
+					len = align == 0 && size == 0 ? Math.Max(0, length - near - far) : size;
 					pos = start + near;
 					break;
 			}

@@ -71,6 +71,7 @@ namespace Renvaren.UIElements
 		protected virtual UIControl CreateDefaultDataTemplate(TemplateType type)
 		{
 			UILabel label = new UILabel();
+			label.AutoSize = false;
 			label.Layout = new ElementLayout(HAlignment.Stretch, VAlignment.Stretch, Thickness.Empty, Size.Empty);
 			label.TextAlignment = Renvaren.Drawing.Alignment.MiddleLeft;
 			label.Padding = new Thickness(4, 3);
