@@ -233,7 +233,7 @@ namespace Renvaren.UIElements
 	}
 
 	/// <summary>
-	/// The always visible part of a date-time picker: the picker's text, shown selected while it
+	/// The always visible part of a date-time picker: the picker's value as text, shown selected while it
 	/// is being edited, with Saturdays and Sundays in their own colours.
 	/// </summary>
 	public class UIDateTimeLabel : UILabel
@@ -282,11 +282,12 @@ namespace Renvaren.UIElements
 				fore = SaturdayColor;
 			else if (!m_owner.IsNone && m_owner.Value.DayOfWeek == DayOfWeek.Sunday && SundayColor.A != 0)
 				fore = SundayColor;
+			string text = m_owner.ToString();
 			if (fore.IsEmpty)
-				DrawString(e.Graphics, Text, rect);
+				DrawString(e.Graphics, text, rect);
 			else
 				using (SolidBrush b = new SolidBrush(fore))
-					DrawString(e.Graphics, Text, rect, b);
+					DrawString(e.Graphics, text, rect, b);
 		}
 	}
 }
