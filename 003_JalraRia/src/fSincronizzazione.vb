@@ -203,7 +203,7 @@ Public Class fSincronizzazione
             ' Pending work of any kind is sent first. The receive step is chained from the tick
             ' handler after SendWorkComplete succeeds.
             If MyJobLocali.Count > 0 Or MyMessage.Count > 0 Or MyJobGuasti.Count > 0 Or MyJobLetture.Count > 0 Or _
-                MyJobMovimenti.Count > 0 Or MyJobMove.Count > 0 Or MyJobQrCode.Count > 0 Then
+                MyJobMovimenti.Count > 0 Or MyJobMove.Count > 0 Or MyJobQrCode.Count > 0 Or MyJobRicambiMove.Count > 0 Then
                 MyWaitProcess = "Invio"
                 ShowProgress("Invio dati lavoro alla sede...")
                 MyConnect.SendWorkComplete(GenFileManager.WsSendWorkComplete, GenFileManager.WsCreateDettaglio)
