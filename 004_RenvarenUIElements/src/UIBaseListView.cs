@@ -25,7 +25,7 @@ namespace Renvaren.UIElements
 			// the defaults.
 			BounceMode = BounceMode.HorizontalAndAlwaysVertical;
 			m_allowedScrollDirection = ScrollDirection.BothSingle;
-			m_scrollViewFlags = ScrollViewFlags.ClipToBorders | ScrollViewFlags.StrokeBackground
+			m_scrollViewFlags = ScrollViewFlags.EnableScroll | ScrollViewFlags.DrawScrollers | ScrollViewFlags.ClipToBorders | ScrollViewFlags.StrokeBackground
 							   | ScrollViewFlags.ShowBackground | ScrollViewFlags.EnableTouch
 							   | ScrollViewFlags.ReturnClick | ScrollViewFlags.LoopScrolling;
 		}

@@ -94,8 +94,12 @@ namespace Renvaren.UIElements
 		{
 			if (value < m_min) value = m_min;
 			if (value > m_max) value = m_max;
+			bool changed = m_value != value;
 			m_value = value;
 			ShowValue();
+			// Listeners such as the drop-down title follow a value set from code too.
+			if (changed && !m_updating)
+				base.OnSelectionChanged(EventArgs.Empty);
 		}
 
 		string Pattern

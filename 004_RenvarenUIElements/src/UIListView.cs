@@ -72,6 +72,7 @@ namespace Renvaren.UIElements
 		{
 			UILabel label = new UILabel();
 			label.AutoSize = false;
+			label.WordWrap = false;
 			label.Layout = new ElementLayout(HAlignment.Stretch, VAlignment.Stretch, Thickness.Empty, Size.Empty);
 			label.TextAlignment = Renvaren.Drawing.Alignment.MiddleLeft;
 			label.Padding = new Thickness(4, 3);

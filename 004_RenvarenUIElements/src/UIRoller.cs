@@ -20,7 +20,7 @@ namespace Renvaren.UIElements
 			m_selectedIndex = 0;
 			m_allowedScrollDirection = ScrollDirection.Vertical;
 			// LoopScrollEnabled is set here directly, so a new roller starts with looping on.
-			m_scrollViewFlags = ScrollViewFlags.CalculateThumbWhenDraggingExtent | ScrollViewFlags.UseThumbWhenDragging | ScrollViewFlags.CalculationAfterStopDragging | ScrollViewFlags.HideAutoscrollersDraggingOut | ScrollViewFlags.LoopScrollEnabled;
+			m_scrollViewFlags = ScrollViewFlags.EnableScroll | ScrollViewFlags.CalculateThumbWhenDraggingExtent | ScrollViewFlags.UseThumbWhenDragging | ScrollViewFlags.CalculationAfterStopDragging | ScrollViewFlags.HideAutoscrollersDraggingOut | ScrollViewFlags.LoopScrollEnabled | ScrollViewFlags.AutoResizeCell;
 			// Plain clicks are handled by OnClick below and not by the base list's click handling.
 			SetFlags(ScrollViewFlags.IgnoreClick, true);
 			OnAutoSizeChanged();

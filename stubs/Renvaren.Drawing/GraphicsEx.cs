@@ -56,7 +56,7 @@ namespace Renvaren.Drawing
 
 		public static void DrawImageEx(Graphics g, Image img, Rectangle dst, Rectangle src)
 		{
-			g.DrawImage(img, dst, src, GraphicsUnit.Pixel);
+			DrawImageEx(g, img, dst, src.X, src.Y, src.Width, src.Height, null);
 		}
 
 		public static void DrawImageEx(Graphics g, Image img, Rectangle dst, Rectangle src, ImageAttributes attr)
@@ -66,10 +66,35 @@ namespace Renvaren.Drawing
 
 		public static void DrawImageEx(Graphics g, Image img, Rectangle dst, int srcX, int srcY, int srcW, int srcH, ImageAttributes attr)
 		{
-			if (attr == null)
-				g.DrawImage(img, dst, new Rectangle(srcX, srcY, srcW, srcH), GraphicsUnit.Pixel);
-			else
-				g.DrawImage(img, dst, srcX, srcY, srcW, srcH, GraphicsUnit.Pixel, attr);
+			if (dst.Width == srcW && dst.Height == srcH)
+			{
+				if (attr == null)
+					g.DrawImage(img, dst, new Rectangle(srcX, srcY, srcW, srcH), GraphicsUnit.Pixel);
+				else
+					g.DrawImage(img, dst, srcX, srcY, srcW, srcH, GraphicsUnit.Pixel, attr);
+				return;
+			}
+			if (dst.Width <= 0 || dst.Height <= 0 || srcW <= 0 || srcH <= 0)
+				return;
+			// libgdiplus (Mono) ignores the scale when a source rectangle is given, so the source
+			// part is copied out first and then drawn scaled.
+			if (srcX == 0 && srcY == 0 && srcW == img.Width && srcH == img.Height && attr == null)
+			{
+				g.DrawImage(img, dst);
+				return;
+			}
+			using (Bitmap part = new Bitmap(srcW, srcH))
+			{
+				using (Graphics pg = Graphics.FromImage(part))
+				{
+					Rectangle r = new Rectangle(0, 0, srcW, srcH);
+					if (attr == null)
+						pg.DrawImage(img, r, srcX, srcY, srcW, srcH, GraphicsUnit.Pixel);
+					else
+						pg.DrawImage(img, r, srcX, srcY, srcW, srcH, GraphicsUnit.Pixel, attr);
+				}
+				g.DrawImage(part, dst);
+			}
 		}
 
 		public static void DrawImageEx(Graphics g, VirtualBitmap img, int x, int y)
@@ -84,7 +109,7 @@ namespace Renvaren.Drawing
 
 		public static void DrawImageEx(Graphics g, VirtualBitmap img, Rectangle dst, Rectangle src)
 		{
-			g.DrawImage(img.Bitmap, dst, src, GraphicsUnit.Pixel);
+			DrawImageEx(g, img.Bitmap, dst, src);
 		}
 
 		public static void DrawImageEx(VirtualBitmap dst, Image img, Rectangle dstRect, Rectangle src, ImageAttributes attr)

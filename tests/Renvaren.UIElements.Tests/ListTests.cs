@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Windows.Forms;
 using Renvaren.UIElements;
 using Xunit;
 
@@ -31,15 +32,27 @@ namespace Renvaren.UIElements.Tests
 		}
 
 		[Fact]
-		public void ARollerTurnsToTheSelectedItem()
+		public void DraggingARollerUpByOneRowSelectsTheNextItem()
 		{
 			UIRoller roller = new UIRoller();
 			roller.DataSource = Days;
-			using (new TestHost(roller))
+			using (TestHost host = new TestHost(roller))
 			{
-				roller.Select(4, true, 0);
-				Assert.Equal(4, roller.SelectedIndex);
-				Assert.Equal(4 * roller.CellSize.Height, roller.ScrollPosition.Y);
+				int row = roller.CellSize.Height;
+				// Rows are measured from the text, so each is taller than a line of it.
+				Assert.True(row > roller.Font.Height, "row " + row);
+				Rectangle r = roller.ElementToContainer();
+				int x = r.X + r.Width / 2, y = r.Y + r.Height / 2 + row / 2;
+				host.Down(new Point(x, y));
+				for (int d = 5; d <= row; d += 5)
+					host.Move(new Point(x, y - d));
+				host.Move(new Point(x, y - row));
+				// A pause before release means no glide.
+				System.Threading.Thread.Sleep(150);
+				host.Up(new Point(x, y - row));
+				Application.DoEvents();
+				Assert.Equal(1, roller.SelectedIndex);
+				Assert.Equal(row, roller.ScrollPosition.Y);
 			}
 		}
 	}
