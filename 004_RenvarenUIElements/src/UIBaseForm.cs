@@ -167,6 +167,7 @@ namespace Renvaren.UIElements
 		{
 			readonly UIBaseForm m_form;
 			readonly List<Entry> m_entries = new List<Entry>();
+			readonly Dictionary<FormButtonsType, UIButton> m_buttons = new Dictionary<FormButtonsType, UIButton>();
 			int m_buttonWidth = Constants.DPIScaleX(65);
 			Entry m_pressed;
 
@@ -196,30 +197,43 @@ namespace Renvaren.UIElements
 				set { if (m_buttonWidth != value) { m_buttonWidth = value; Invalidate(); } }
 			}
 
+			/// <summary>Shows the button of type t; a text given to it before (e.g. NoneText) is kept.</summary>
 			public void AddButton(FormButtonsType t, string text, HAlignment a)
 			{
-				UIButton b = new UIButton();
-				b.Text = text;
-				b.IsFocusable = false;
-				b.RegisterAsTemplate(this);
+				UIButton b = Button(t);
+				if (string.IsNullOrEmpty(b.Text))
+					b.Text = text;
 				m_entries.Add(new Entry { Type = t, Button = b, Align = a });
 				Invalidate();
 			}
 
+			/// <summary>The button of type t, made on first use; it shows only once added.</summary>
 			public UIButton Button(FormButtonsType t)
 			{
-				foreach (Entry e in m_entries)
-					if (e.Type == t)
-						return e.Button;
-				return null;
+				UIButton b;
+				if (!m_buttons.TryGetValue(t, out b))
+				{
+					b = new UIButton();
+					b.IsFocusable = false;
+					b.RegisterAsTemplate(this);
+					m_buttons[t] = b;
+				}
+				return b;
 			}
 
 			public void RemoveButtons()
 			{
-				foreach (Entry e in m_entries)
-					e.Button.Dispose();
 				m_entries.Clear();
 				Invalidate();
+			}
+
+			protected override void Dispose(bool disposing)
+			{
+				if (disposing)
+					foreach (UIButton b in m_buttons.Values)
+						b.Dispose();
+				m_buttons.Clear();
+				base.Dispose(disposing);
 			}
 
 			/// <summary>Left buttons from the left edge, right ones from the right, centred ones share the middle.</summary>
