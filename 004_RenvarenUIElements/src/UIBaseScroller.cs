@@ -102,7 +102,7 @@ namespace Renvaren.UIElements
 		void Remeasure()
 		{
 			m_trackerRect = Rectangle.Empty;
-			InvalidateContent();
+			Invalidate();
 		}
 
 		/// <summary>Puts the scroller along one edge of view.</summary>

@@ -122,7 +122,13 @@ namespace Renvaren.UIElements.Themes
 		/// </summary>
 		public override void SetValue(object component, object value, PropertyDescriptor pd)
 		{
-			if (pd != null)
+			if (pd == null)
+				return;
+			// A read-only brush property (e.g. SelectedIndicator) takes a copy of the style's brush.
+			UIBrush brush = pd.IsReadOnly ? pd.GetValue(component) as UIBrush : null;
+			if (brush != null && value is UIBrush)
+				brush.Copy((UIBrush)value);
+			else
 				pd.SetValue(component, value);
 		}
 
