@@ -73,9 +73,39 @@ namespace Renvaren.UIElements
 
 		public DateTime MinDate { get { return m_min; } set { m_min = value; InitializeComponent(); } }
 		public DateTime MaxDate { get { return m_max; } set { m_max = value; InitializeComponent(); } }
-		public Color SaturdayColor { get; set; }
-		public Color SundayColor { get; set; }
-		public Color DefaultValueColor { get; set; }
+		Color m_saturday, m_sunday, m_default;
+		readonly Dictionary<Color, UIControl> m_dayTemplates = new Dictionary<Color, UIControl>();
+
+		/// <summary>Colour of Saturdays on the day roller (transparent: none).</summary>
+		public Color SaturdayColor { get { return m_saturday; } set { m_saturday = value; Invalidate(); } }
+		public Color SundayColor { get { return m_sunday; } set { m_sunday = value; Invalidate(); } }
+		/// <summary>Colour of today on the day roller (transparent: none).</summary>
+		public Color DefaultValueColor { get { return m_default; } set { m_default = value; Invalidate(); } }
+
+		void OnSelectDayTemplate(object sender, SelectTemplateEventArgs e)
+		{
+			UIRoller r = e.Container as UIRoller;
+			int days = DateTime.DaysInMonth(m_value.Year, m_value.Month);
+			if (r == null || e.ItemIndex == r.SelectedIndex || e.ItemIndex < 0 || e.ItemIndex >= days)
+				return;
+			DateTime d = new DateTime(m_value.Year, m_value.Month, e.ItemIndex + 1);
+			Color c = d == DateTime.Today && m_default.A != 0 ? m_default
+				: d.DayOfWeek == DayOfWeek.Saturday ? m_saturday : d.DayOfWeek == DayOfWeek.Sunday ? m_sunday : Color.Empty;
+			if (c.A == 0)
+				return;
+			UIControl t;
+			if (!m_dayTemplates.TryGetValue(c, out t))
+			{
+				UIControl n = r.DataTemplate;
+				UILabel l = new UILabel { AutoSize = false, WordWrap = false, Font = n.Font, ForeColor = c, TextAlignment = n.TextAlignment, Padding = n.Padding };
+				l.Layout = n.Layout;
+				l.SetFlags(ElementInternalFlags.TransparentMouse, true);
+				l.DataBindings.Add("Text", null);
+				l.RegisterAsTemplate(r);
+				m_dayTemplates[c] = t = l;
+			}
+			e.UIControl = t;
+		}
 
 		/// <summary>True when the rollers pick a time only.</summary>
 		public bool IsTimeControl
@@ -139,8 +169,20 @@ namespace Renvaren.UIElements
 					Rollers.Remove(Rollers[Rollers.Count - 1]);
 				while (Rollers.Count < m_parts.Count)
 					Rollers.Add(new UIRoller());
+				foreach (UIControl t in m_dayTemplates.Values)
+					t.Dispose();
+				m_dayTemplates.Clear();
 				for (int i = 0; i < m_parts.Count; i++)
+				{
 					Rollers[i].DataSource = Items(m_parts[i]);
+					Rollers[i].DataTemplateSelector = null;
+					if (m_parts[i] == 'd')
+					{
+						DataTemplateSelector s = new DataTemplateSelector();
+						s.SelectTamplate += OnSelectDayTemplate;
+						Rollers[i].DataTemplateSelector = s;
+					}
+				}
 			}
 			finally
 			{
