@@ -15,13 +15,17 @@ namespace Renvaren.Controls
     }
 
     /// <summary>A list of images kept at ImageSize.</summary>
-    public class ImageListEx : Component
+    public class ImageListEx : Component, ISupportInitialize
     {
         private readonly ImageList list = new ImageList();
 
         public ImageList.ImageCollection Images { get { return list.Images; } }
         public Size ImageSize { get { return list.ImageSize; } set { list.ImageSize = value; } }
         public SizeF AutoScaleDimensions { get; set; }
+
+        // 004's UIReader fills an image list read from XML between these two calls.
+        public void BeginInit() { }
+        public void EndInit() { }
 
         protected override void Dispose(bool disposing)
         {
