@@ -347,7 +347,7 @@ Public Class dtlConteggio
         Try
             Dim l_msg As String = ""
             Dim l_apparecchio As New md_clsApparecchio
-            Dim l_select As Integer = MyCmbAwpUtility.selectedIndex
+            Dim l_select As Integer = cmbApparecchio.SelectedIndex
             ' Index 0 counts as no machine selected.
             If l_select > 0 Then
                 l_apparecchio = MyJobLocali(KeyLocale).Apparecchi(l_select)

@@ -422,7 +422,7 @@ Public Class fIncassoMain
     Private Sub SAVE_Locale()
         If CurLocale.SomeThingAsChanged Then
             'Se è cambiato qualcosa forzo INC per indicare che è un locale incasso
-            If MyLocaliLst.Item("L" & CurLocale.IdDb).TipoUtilizzo = "" Then MyLocaliLst.Item("L" & CurLocale.IdDb).TipoUtilizzo = "INC/"
+            If MyLocaliLst.Item("L" & CurLocale.IdDb).TipoUtilizzo = "" Then MyLocaliLst.Item("L" & CurLocale.IdDb).TipoUtilizzo = "INC\"
             'Confermo il salvataggio della locale
             CurLocale.SkipOnSave = False
             Call GenFileManager.SaveFileWork("Salvataggio Form Locale " & CurLocale.Nome)
@@ -701,7 +701,7 @@ Public Class fIncassoMain
                     NewObject = New clsQRCode
                     NewObject.ReadFromString(MyJobQrCode.Item(LoopLet).Info)
                     CurLocale.Apparecchi.Item(LoopApp).Contatori("C1").cnNew = CSng(NewObject.COININ) / 100 * CurLocale.Apparecchi.Item(LoopApp).Contatori("C1").Prezzo
-                    CurLocale.Apparecchi.Item(LoopApp).Contatori("C2").cnNew = CSng(NewObject.COININ) / 100 * CurLocale.Apparecchi.Item(LoopApp).Contatori("C2").Prezzo
+                    CurLocale.Apparecchi.Item(LoopApp).Contatori("C2").cnNew = CSng(NewObject.COINOUT) / 100 * CurLocale.Apparecchi.Item(LoopApp).Contatori("C2").Prezzo
                     CurLocale.Apparecchi.Item(LoopApp).LetturaAutomatica = 2
                     CurLocale.Apparecchi.Item(LoopApp).Refresh()
                     CurLocale.Apparecchi.Item(LoopApp).SetOn()

@@ -285,7 +285,7 @@ Public Class fStampa
             CurTemplate.AddData("LETTTIPO", O.Tipo, Riga, 0)
             CurTemplate.AddData("LETIDE", O.Identificativo, Riga, 0)
             CurTemplate.AddData("LETCN1", O.CNTOTIN, Riga, 0)
-            CurTemplate.AddData("LETCN1", O.CNTOTOUT, Riga, 0)
+            CurTemplate.AddData("LETCN2", O.CNTOTOUT, Riga, 0)
             Riga = Riga + 1
         Next
         MyLocalSettings.Logger.WriteLog("Print Leture: data loaded for printing")
