@@ -296,7 +296,7 @@ Public Class fRiepilogo
             Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("TOTALE SPESE: ", FormatNumber(MyJobMovimenti.Totale("S"), 2), "R"))
         End If
         If MyJobMovimenti.CountTipo("P") > 0 Then
-            Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("", "FONDI CASSA", "P"))
+            Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("", "FONDI CASSA", "L"))
             For Riga = 1 To MyJobMovimenti.Count
                 If MyJobMovimenti(Riga).Tipo = "P" Then
                     Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("", MyJobMovimenti(Riga).Descrizione, "L"))
@@ -308,7 +308,7 @@ Public Class fRiepilogo
             Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("TOTALE FONDI: ", FormatNumber(MyJobMovimenti.Totale("P"), 2), "R"))
         End If
         If MyJobMovimenti.CountTipo("U") > 0 Then
-            Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("", "UTILIZZI", "P"))
+            Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("", "UTILIZZI", "L"))
             For Riga = 1 To MyJobMovimenti.Count
                 If MyJobMovimenti(Riga).Tipo = "U" Then
                     Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("", MyJobMovimenti(Riga).Descrizione, "L"))

@@ -279,8 +279,8 @@ Public Class IncassiTests
     End Sub
 
     ''' <summary>
-    ''' A use of the float is refused without a venue; for a venue it is saved and raises what the
-    ''' collector carries from it.
+    ''' A use of the float is refused without a venue; for a venue it is saved, raises what the
+    ''' collector carries from it and is listed in the full summary print.
     ''' </summary>
     <Fact>
     Public Sub UsingTheFloatNeedsAVenueAndAddsToWhatTheCollectorCarries()
@@ -298,6 +298,11 @@ Public Class IncassiTests
         Assert.Equal(New String() {"L'utilizzo del fondo è ammesso solo se collegato ad un locale"}, u.Messaggi)
         Assert.Equal(30, bar.SaldoCassa)
         Assert.Equal(30, bar.IncassoEsattore)
+        DoRiepilogo()
+        Using riepilogo As fRiepilogo = Application.OpenForms.OfType(Of fRiepilogo).Single()
+            riepilogo.MnuStampaC.PerformClick()
+        End Using
+        Assert.Contains(vbCrLf & "UTILIZZI" & vbCrLf & "(Indicare)" & vbCrLf & Space(27) & "30,00" & vbCrLf, Stampato())
         GenFileManager.LoadFileWork(0, 100)
         Assert.Equal(30, MyJobMovimenti.TotaleLocale(101, "U"))
     End Sub
