@@ -47,13 +47,18 @@ Public Class Seriale
             MySer.StopBits = System.IO.Ports.StopBits.One
             MySer.DataBits = 8
             MySer.Handshake = System.IO.Ports.Handshake.None
-            MySer.ReceivedBytesThreshold = 1
+            Try
+                MySer.ReceivedBytesThreshold = 1
+            Catch ex As NotImplementedException
+                ' Mono does not implement it; 1 is the default.
+            End Try
             MySer.ReadTimeout = 1000
             MySer.WriteTimeout = 1000
 
             ' For example, PortNumber "3" gives "COM3".
             MySer.PortName = "COM" & PortNumber
             MySer.Open()
+            Ascolto.Enabled = True
             MyLocalSettings.Logger.WriteLog("SERIALE OPEN [" & PortNumber & "]: " & MySer.IsOpen & " BaudRate:[" & baudrate & "]")
             Return MySer.IsOpen
         Catch ex As Exception
@@ -64,8 +69,17 @@ Public Class Seriale
     End Function
 
     Private Sub MySer_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles MySer.DataReceived
+        ' ReadContatori collects its reply itself; the scanner's code comes in here.
+        If CurProcedura <> "RXSCANNER" Then Exit Sub
+        DataReceived &= MySer.ReadExisting()
+        RaiseEvent OnReadComplete(LastError, DataReceived)
+    End Sub
 
-
+    ' Mono never raises SerialPort.DataReceived, so an open port is polled for it.
+    Private WithEvents Ascolto As New System.Windows.Forms.Timer With {.Interval = 100}
+    Private Sub Ascolto_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ascolto.Tick
+        Ascolto.Enabled = MySer.IsOpen
+        If MySer.IsOpen AndAlso MySer.BytesToRead > 0 Then MySer_DataReceived(MySer, Nothing)
     End Sub
 
     Private Sub MySer_ErrorReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialErrorReceivedEventArgs) Handles MySer.ErrorReceived

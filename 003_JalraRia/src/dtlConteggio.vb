@@ -200,6 +200,13 @@ Public Class dtlConteggio
 
     End Sub
 
+    ' Mono never raises SerialPort.DataReceived, so an open port is polled for it.
+    Private WithEvents TmrRicevi As New Timer With {.Interval = 100}
+    Private Sub TmrRicevi_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles TmrRicevi.Tick
+        TmrRicevi.Enabled = serialPort.IsOpen
+        If serialPort.IsOpen AndAlso serialPort.BytesToRead > 0 Then DataReceived(serialPort, Nothing)
+    End Sub
+
     Private Sub ShowProgress(ByVal Info As String, ByVal isError As Boolean)
         Try
             ' Newest messages go on top. "hh" gives a 12-hour clock.
@@ -252,11 +259,13 @@ Public Class dtlConteggio
                 End With
 
                 serialPort.Open()
+                TmrRicevi.Enabled = True
 
                 ' At this point creom_ready only reflects whether the status request could be
                 ' built. The status reply (case 10 in DataReceived) later sets it from the device
                 ' state.
                 If creom.sendCmd_StatusCommandRequest Then
+                    serialPort.Write(creom.txPacket, 0, creom.txPacket.Length)
                     creom_ready = True
                     ShowProgress("Inzializzazione dispositivo ", True)
 

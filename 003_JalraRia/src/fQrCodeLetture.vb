@@ -100,7 +100,7 @@ Public Class fQrCodeLetture
         End If
 
     End Sub
-    Private Sub fqrCode_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+    Private Sub fqrCode_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus, Me.Activated
         ' The flag is cleared before refilling, so each pending change reloads the list only once.
         If ToLoad Then
             ToLoad = False

@@ -95,7 +95,7 @@ Public Class fdtlQrCode
     End Sub
 
     Private Sub MySeriale_OnReadComplete(ByVal bError As String, ByVal Data As String) Handles MySeriale.OnReadComplete
-        If Not bError Then txtLettura.Text = Data
+        If bError = "" Then txtLettura.Text = Data
         ' The port is closed one second later, whether or not the read succeeded.
         TmrClose.Enabled = True
     End Sub
