@@ -158,7 +158,36 @@ Public Class ListaLocaliUtility
         curLista.DataRows.Add(CurRow)
     End Sub
     Public Sub AddTodo(ByRef CurObj As md_clsToDo)
+        Dim CurMapping As Mapping
+        Dim CurRow As Row
+        Dim Friendly(8) As String
+        Dim Values(8) As String
 
+        Friendly(0) = "Icona"
+        Friendly(1) = "NomeLocale"
+        Friendly(2) = "LblData"
+        Friendly(3) = "Data"
+        Friendly(4) = "LblEsito"
+        Friendly(5) = "Esito"
+        Friendly(6) = "Descrizione"
+        Friendly(7) = "Note"
+        Friendly(8) = "Key"
+
+        CurMapping = New Mapping(Friendly)
+
+        ' The venue of a to-do item is not pulled into the job, so its name comes from the list.
+        Values(0) = IconeListaLocaliEnum.isc_todo_ok
+        Values(1) = MyLocaliLst.Item("L" & CurObj.Idlocale).Nome & " (" & MyLocaliLst.Item("L" & CurObj.Idlocale).Localita & ")"
+        Values(2) = "Data:"
+        Values(3) = MAIN_FormatDataShort(CurObj.DataOra)
+        Values(4) = "Esito:"
+        Values(5) = CurObj.Esito
+        Values(6) = CurObj.Descrizione
+        Values(7) = CurObj.Note
+        Values(8) = CurObj.Key
+
+        CurRow = New Row(1, 2, Values, CurMapping)
+        curLista.DataRows.Add(CurRow)
     End Sub
     ''' <summary>
     ''' Collection rows use templates 1 and 2, so the list must have been set up with Init("I").
@@ -356,7 +385,30 @@ Public Class ListaLocaliUtility
                 CurTemplate.CellTemplates.Add(CurCellUtility.CellBtn("Modifica", "E", 140, 53, 72, 24))
                 CurTemplate.BackColor = TemaMain.BackColor.Selected
                 CurTemplate.Height = 80 * ZoomFactor
-            Case "ToDoItem", "ToDoItemSel"
+            Case "ToDoItem"
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellImage(0))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellTextBig("Locale", False, 1, 40, 2, 196, 18, TemaMain))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellEtichetta("DataLbl", False, 2, 40, 18, 38, 18, TemaMain))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellTextSmall("Data", False, 3, 74, 18, 72, 18, TemaMain))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellEtichetta("EsitoLbl", False, 4, 144, 18, 38, 18, TemaMain))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellTextSmall("Esito", False, 5, 177, 18, 60, 18, TemaMain))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellTextSmall("Descrizione", False, 6, 40, 32, 196, 18, TemaMain))
+                CurTemplate.BackColor = TemaMain.BackColor.Normal
+                CurTemplate.Height = 54 * ZoomFactor
+            ' A to-do item has no detail form: the selected look adds its notes and a Cancella
+            ' button at cell 8, the delete index InitForm sets.
+            Case "ToDoItemSel"
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellImage(0))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellTextBig("Locale", True, 1, 40, 2, 196, 18, TemaMain))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellEtichetta("DataLbl", True, 2, 40, 18, 38, 18, TemaMain))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellTextSmall("Data", True, 3, 74, 18, 72, 18, TemaMain))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellEtichetta("EsitoLbl", True, 4, 144, 18, 38, 18, TemaMain))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellTextSmall("Esito", True, 5, 177, 18, 60, 18, TemaMain))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellTextSmall("Descrizione", True, 6, 40, 32, 196, 18, TemaMain))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellTextSmall("Note", True, 7, 40, 48, 196, 18, TemaMain))
+                CurTemplate.CellTemplates.Add(CurCellUtility.CellBtn("Cancella", "D", 142, 68, 72, 24))
+                CurTemplate.BackColor = TemaMain.BackColor.Selected
+                CurTemplate.Height = 96 * ZoomFactor
             Case "SpostamentoItem"
                 CurTemplate.CellTemplates.Add(CurCellUtility.CellImage(0))
                 CurTemplate.CellTemplates.Add(CurCellUtility.CellEtichetta("LblProvenienza", False, 1, 40, 2, 30, 18, TemaMain))

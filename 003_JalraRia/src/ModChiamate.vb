@@ -40,7 +40,13 @@ Module ModChiamate
         ' Both log entries are written before Application.Exit starts shutting down the program.
         MyLocalSettings.Logger.Trace("Programma", "Chiusura programma", "G", 0, "", "")
         MyLocalSettings.Logger.WriteLog("*) Chiusura Programma")
+        ' Mono's Application.Exit ends only the innermost message loop, so each open dialog's loop
+        ' gets one more quit for the loop under it.
+        Dim Dialoghi As Integer = Application.OpenForms.Cast(Of Form)().Count(Function(f) f.Modal)
         Application.Exit()
+        For i As Integer = 1 To Dialoghi
+            Application.ExitThread()
+        Next
     End Sub
     ''' <summary>
     ''' The login form is modal; this call returns only after it has been closed.

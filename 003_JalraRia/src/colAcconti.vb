@@ -317,6 +317,12 @@ Public Class md_colToDo
         End Get
     End Property
 
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As md_clsToDo
+        Get
+            Return mcol.Item(Index)
+        End Get
+    End Property
+
     Public Function Count()
         Return mcol.Count
     End Function

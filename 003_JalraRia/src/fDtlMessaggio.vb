@@ -77,6 +77,7 @@ Public Class fDtlMessaggio
         End If
 
         ModNoleggio.GenFileManager.SaveFileWork("Salvataggio messaggio")
+        ModNoleggio.MyMessage.saveMsgFile()
 
         Return True
 

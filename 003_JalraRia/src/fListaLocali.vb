@@ -57,6 +57,7 @@ Public Class fListaLocali
                     Next
                 Case "S"
                     For I = 1 To MyJobMove.Count
+                        LData = MyJobMove(I).ProvenienzaText & " " & MyJobMove(I).DestinazioneText
                         If ((Not (LDataTxt = "") And (InStr(LData, LDataTxt, CompareMethod.Text) > 0)) Or LDataTxt = "") Then
                             MyListaObjUtility.AddSpostamento(MyJobMove(I))
                             lCount += 1
@@ -72,9 +73,9 @@ Public Class fListaLocali
                     Next
                 Case "T"
                     For I = 1 To MyJobTodo.Count
-                        LData = MyLocaliLst("L" & MyJobTodo(CStr(I)).Idlocale).Nome
+                        LData = MyLocaliLst("L" & MyJobTodo(I).Idlocale).Nome
                         If ((Not (LDataTxt = "") And (InStr(LData, LDataTxt, CompareMethod.Text) > 0)) Or LDataTxt = "") Then
-                            MyListaObjUtility.AddTodo(MyJobTodo(CStr(I)))
+                            MyListaObjUtility.AddTodo(MyJobTodo(I))
                             lCount += 1
                         End If
                     Next
@@ -235,6 +236,8 @@ Public Class fListaLocali
                 btnIndexDelete = 8
             Case "T"
                 Me.Text = "To Do (" & MyJobTodo.Count & ")"
+                btnIndexEdit = 7
+                btnIndexDelete = 8
         End Select
 
         ' A fresh utility is bound to the list and images every time, so rows are drawn with the

@@ -122,7 +122,7 @@ Public Class fMovimenti
         End Select
     End Sub
 
-    Private Sub fMovimenti_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+    Private Sub fMovimenti_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus, Me.Activated
         If ToLoad Then
             ' Cleared before refilling so each save or cancel in the detail form causes one
             ' rebuild only.

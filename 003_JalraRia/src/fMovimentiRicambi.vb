@@ -97,7 +97,7 @@ Public Class fMovimentiRicambi
     End Sub
 
 
-    Private Sub fMovimentiRicambi_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+    Private Sub fMovimentiRicambi_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus, Me.Activated
         If ToLoad Then
             ToLoad = False
             ListaFill()

@@ -461,7 +461,7 @@ Public Class md_clsFileManager
 				If MyJobTodo.Count > 0 Then
 					w_XmlWr.WriteStartElement("TD")
 					For LsLoop = 1 To MyJobTodo.Count
-						SetXMLClsToDo(MyJobTodo(CStr(LsLoop)), w_XmlWr)
+						SetXMLClsToDo(MyJobTodo(LsLoop), w_XmlWr)
 					Next
 					w_XmlWr.WriteEndElement()
 				End If
@@ -1772,7 +1772,7 @@ Public Class md_clsFileManager
 
 		'Contatori
 		If CurGuasto.Contatori.Count > 0 Then
-			Writer.WriteStartElement("GUI")
+			Writer.WriteStartElement("CNT")
 			Dim CurInteger As Integer
 			For CurInteger = 1 To CurGuasto.Contatori.Count
 				SetXMLClsContatore(CurGuasto.Contatori(CurInteger), Writer)
@@ -2194,8 +2194,8 @@ Public Class md_clsFileManager
 			If MyJobTodo.Count > 0 Then
 				w_Writer.WriteStartElement("TD")
 				For CurGua = 1 To MyJobTodo.Count
-					If MyJobTodo(CStr(CurGua)).ToSend = 1 Then
-						SetXMLClsToDo(MyJobTodo(CStr(CurGua)), w_Writer)
+					If MyJobTodo(CurGua).ToSend = 1 Then
+						SetXMLClsToDo(MyJobTodo(CurGua), w_Writer)
 					End If
 				Next
 				w_Writer.WriteEndElement()
@@ -2294,8 +2294,8 @@ Public Class md_clsFileManager
 
 		If MyJobTodo.Count > 0 Then
 			For CurItem = 1 To MyJobTodo.Count
-				If MyJobTodo(CStr(CurItem)).ToSend = CurVal Then
-					MyJobTodo(CStr(CurItem)).ToSend = NewVal
+				If MyJobTodo(CurItem).ToSend = CurVal Then
+					MyJobTodo(CurItem).ToSend = NewVal
 				End If
 			Next
 		End If
@@ -2849,6 +2849,12 @@ Public Class md_clsFileManager
 	Public ReadOnly Property PathInterventiFile() As String
 		Get
 			Return AppPath & fn_Interventi
+		End Get
+	End Property
+
+	Public ReadOnly Property PathMsgFile() As String
+		Get
+			Return AppPath & fn_Msg
 		End Get
 	End Property
 

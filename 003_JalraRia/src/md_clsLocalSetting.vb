@@ -19,6 +19,7 @@ Public Class md_clsLocalSetting
         Dim xmlDoc As Xml.XmlDocument
 
         FileName = sFileName
+        LettoreQR = "Integrato"
         Try
             If Not IO.File.Exists(FileName) Then
                 Return

@@ -106,15 +106,65 @@ Public Class md_colMessaggi
         Return mcol.Count
     End Function
 
+    ''' <summary>
+    ''' Loads the message file, stuff\msgin.lst: the package import writes the head office's
+    ''' messages there and saveMsgFile keeps every message of the device there.
+    ''' </summary>
     Public Sub CheckMsgFile()
-
+        Clear()
+        If IO.File.Exists(GenFileManager.PathMsgFile) Then loadMsgFile("OUT")
     End Sub
 
+    ''' <summary>
+    ''' Adds the MSG/MSGI items of the message file; sTipo is the direction of those that carry
+    ''' none, as the head office's do.
+    ''' </summary>
     Sub loadMsgFile(ByVal sTipo As String)
-
+        Try
+            Dim xDoc As New Xml.XmlDocument
+            xDoc.XmlResolver = Nothing
+            xDoc.Load(GenFileManager.PathMsgFile)
+            For Each xNode As Xml.XmlNode In xDoc.SelectNodes("MSG/MSGI")
+                Dim newObj As New md_clsMessaggio
+                newObj.IdMessaggio = CLng(XMLGetValueNum(xNode, "ID"))
+                newObj.Progressivo = CLng(XMLGetValueNum(xNode, "PROG"))
+                newObj.DataOra = XMLGetValue(xNode, "DATA")
+                newObj.Mittente = XMLGetValue(xNode, "MITT")
+                newObj.Direzione = XMLGetValue(xNode, "DIR")
+                If newObj.Direzione = "" Then newObj.Direzione = sTipo
+                newObj.Tipo = XMLGetValue(xNode, "TP")
+                newObj.Messaggio = XMLGetValue(xNode, "TEXT")
+                newObj.ToSend = CByte(XMLGetValueNum(xNode, "TOS"))
+                Add(newObj)
+            Next
+        Catch ex As Exception
+            Dim er As New md_clsErrore("Messaggi", "Errore sul file messaggi", True, Err)
+        End Try
     End Sub
-    Sub saveMsgFile()
 
+    Sub saveMsgFile()
+        Dim w_Setting As New Xml.XmlWriterSettings
+        w_Setting.Indent = True
+        Try
+            Using w_XmlWr As Xml.XmlWriter = Xml.XmlWriter.Create(GenFileManager.PathMsgFile, w_Setting)
+                w_XmlWr.WriteStartElement("MSG")
+                For Each CurMsg As md_clsMessaggio In mcol
+                    w_XmlWr.WriteStartElement("MSGI")
+                    w_XmlWr.WriteElementString("ID", CStr(CurMsg.IdMessaggio))
+                    w_XmlWr.WriteElementString("PROG", CStr(CurMsg.Progressivo))
+                    w_XmlWr.WriteElementString("DATA", CurMsg.DataOra)
+                    w_XmlWr.WriteElementString("MITT", CurMsg.Mittente)
+                    w_XmlWr.WriteElementString("DIR", CurMsg.Direzione)
+                    w_XmlWr.WriteElementString("TP", CurMsg.Tipo)
+                    w_XmlWr.WriteElementString("TEXT", CurMsg.Messaggio)
+                    w_XmlWr.WriteElementString("TOS", CStr(CurMsg.ToSend))
+                    w_XmlWr.WriteEndElement()
+                Next
+                w_XmlWr.WriteEndElement()
+            End Using
+        Catch ex As Exception
+            Dim er As New md_clsErrore("Messaggi", "Errore salvataggio messaggi", True, Err)
+        End Try
     End Sub
 
 End Class

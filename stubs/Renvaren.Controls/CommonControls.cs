@@ -541,6 +541,14 @@ namespace Renvaren.Controls.CommonControls
             ShowSelected();
         }
 
+        // Designers add the pages under SuspendLayout and end with ResumeLayout(false), after which
+        // Mono lays out no child until the next resize; the strip and pages are docked on showing.
+        protected override void OnCreateControl()
+        {
+            base.OnCreateControl();
+            PerformLayout();
+        }
+
         private void ShowSelected()
         {
             strip.SelectedIndex = selectedIndex;
