@@ -36,17 +36,25 @@ Module ModChiamate
         Dim MyFormSetup As New fSetup
         MyFormSetup.AttivaForm()
     End Sub
+    Private Dialoghi As Form()
+    Private Sub EsciSenzaDialoghi(ByVal sender As Object, ByVal e As EventArgs)
+        If Dialoghi.Any(Function(f) f.IsHandleCreated) Then Exit Sub
+        RemoveHandler Application.Idle, AddressOf EsciSenzaDialoghi
+        Application.Exit()
+    End Sub
     Public Sub DoExit()
         ' Both log entries are written before Application.Exit starts shutting down the program.
         MyLocalSettings.Logger.Trace("Programma", "Chiusura programma", "G", 0, "", "")
         MyLocalSettings.Logger.WriteLog("*) Chiusura Programma")
-        ' Mono's Application.Exit ends only the innermost message loop, so each open dialog's loop
-        ' gets one more quit for the loop under it.
-        Dim Dialoghi As Integer = Application.OpenForms.Cast(Of Form)().Count(Function(f) f.Modal)
-        Application.Exit()
-        For i As Integer = 1 To Dialoghi
-            Application.ExitThread()
+        ' Under Mono, Application.Exit in a dialog's loop ends only that loop and the program goes
+        ' on running: the open dialogs are closed, and the exit waits until their loops have ended.
+        RemoveHandler Application.Idle, AddressOf EsciSenzaDialoghi
+        Dialoghi = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).Reverse().ToArray()
+        If Dialoghi.Length = 0 Then Application.Exit() : Exit Sub
+        For Each f As Form In Dialoghi
+            f.Close()
         Next
+        AddHandler Application.Idle, AddressOf EsciSenzaDialoghi
     End Sub
     ''' <summary>
     ''' The login form is modal; this call returns only after it has been closed.

@@ -59,8 +59,8 @@ Public Class fMessaggi
             o1.AttivaForm(nMsg)
 
         Else
-            ' Cell 11 opens the message and cell 12 deletes it; clicks on other cells do nothing.
-            If e.CellIndex = 11 Then
+            ' Cell 7 opens the message and cell 8 deletes it; clicks on other cells do nothing.
+            If e.CellIndex = 7 Then
                 If strKey = "" Then Exit Sub
                 ToLoad = True
                 Cursor.Current = Cursors.WaitCursor
@@ -73,7 +73,7 @@ Public Class fMessaggi
                 o1.AttivaForm(myMsg)
                 Cursor.Current = Cursors.Default
 
-            ElseIf e.CellIndex = 12 Then
+            ElseIf e.CellIndex = 8 Then
 
                 If MsgBox("Vuoi cancellare l'elelemento selezionato?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     ' The message is removed, the file is saved, and then the list is rebuilt, so

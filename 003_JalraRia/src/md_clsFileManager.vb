@@ -170,8 +170,8 @@ Public Class md_clsFileManager
 	End Function
 
 	Public Sub ResetParameters()
-		DeleteFile(AppPath & fn_Parameter)
-		DeleteFile(AppPath & fn_Magazzino)
+		DeleteFile(AppPath & fn_Parameter & "c")
+		DeleteFile(AppPath & fn_Magazzino & "c")
 		DeleteFile(AppPath & fn_Msg)
 		MyParameters.ResetParametri()
 	End Sub
