@@ -184,6 +184,8 @@ Public Class LavoriTests
             scheda.txtLettura.Text = CodiceQr
             Attendi(Function() scheda.txtString.Text <> "")
             scheda.cmdSalva.PerformClick()
+            lista.GetType().GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(lista, New Object() {EventArgs.Empty})
+            Assert.Equal(2, lista.aListMenu.DataRows.Count)
         End Using
         GenFileManager.LoadFileWork(0, 0)
         Assert.Equal(New String() {"CS0000000HG", "QRPER", CodiceQr}, New String() {MyJobQrCode(1).Identificativo, MyJobQrCode(1).Tipo, MyJobQrCode(1).Info})
@@ -298,11 +300,15 @@ Public Class LavoriTests
             u.Risposta = DialogResult.Yes
             Dim lista As New fMessaggi
             lista.AttivaForm()
-            Assert.Equal("Sede", lista.aListMenu.DataRows(1)(6))
-            ToccaBottone(lista, lista.aListMenu, 0, 1)
+            ToccaBottone(lista, lista.aListMenu, 1, 7)
             Dim scheda As fDtlMessaggio = Aperta(Of fDtlMessaggio)()
+            Assert.Equal(New Object() {"Sede", "Passare in ufficio", False}, New Object() {scheda.txtMittente.Text, scheda.txtMsg.Text, scheda.cmdSalva.Visible})
+            scheda.cmdAnnulla.PerformClick()
+            ToccaBottone(lista, lista.aListMenu, 0, 1)
+            scheda = Aperta(Of fDtlMessaggio)()
             scheda.txtMsg.Text = "Serve un ricambio"
             scheda.cmdSalva.PerformClick()
+            Assert.Contains("Serve un ricambio", File.ReadAllText(GenFileManager.PathMsgFile))
             ToccaBottone(lista, lista.aListMenu, 1, 8)
         End Using
         MyMessage = New md_colMessaggi
