@@ -36,10 +36,11 @@ Module ModChiamate
         Dim MyFormSetup As New fSetup
         MyFormSetup.AttivaForm()
     End Sub
-    Private Dialoghi As Form()
+    Private Dialoghi As Form() = New Form() {}
     Private Sub EsciSenzaDialoghi(ByVal sender As Object, ByVal e As EventArgs)
         If Dialoghi.Any(Function(f) f.IsHandleCreated) Then Exit Sub
         RemoveHandler Application.Idle, AddressOf EsciSenzaDialoghi
+        Dialoghi = New Form() {}
         Application.Exit()
     End Sub
     Public Sub DoExit()
@@ -48,7 +49,7 @@ Module ModChiamate
         MyLocalSettings.Logger.WriteLog("*) Chiusura Programma")
         ' Under Mono, Application.Exit in a dialog's loop ends only that loop and the program goes
         ' on running: the open dialogs are closed, and the exit waits until their loops have ended.
-        RemoveHandler Application.Idle, AddressOf EsciSenzaDialoghi
+        If Dialoghi.Length > 0 Then Exit Sub
         Dialoghi = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).Reverse().ToArray()
         If Dialoghi.Length = 0 Then Application.Exit() : Exit Sub
         For Each f As Form In Dialoghi

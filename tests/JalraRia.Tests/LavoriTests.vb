@@ -9,6 +9,18 @@ Imports Xunit
 ''' printer.
 ''' </summary>
 Public Class LavoriTests
+    Implements IDisposable
+
+    ''' <summary>
+    ''' Closes the test's windows, and a new file manager drops the venues file that the package's
+    ''' import keeps decrypted.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            f.Dispose()
+        Next
+        GenFileManager = New md_clsFileManager
+    End Sub
 
     <Fact>
     Public Sub UnGuastoApertoDaUnLocaleFinisceNelLavoroConIlSuoStorico()
@@ -501,12 +513,9 @@ Friend Module Pacchetto
         </ASO>
 
     ''' <summary>
-    ''' Empties the device, closes the windows a test left open and imports the package.
+    ''' Empties the device and imports the package.
     ''' </summary>
     Public Sub Importa()
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            f.Dispose()
-        Next
         Azzera()
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
         SeparatoreDecimale = ","
