@@ -61,14 +61,15 @@ Public Class LavoriTests
             Utente.ToccaRiga(lista, lista.aListMenu, 0)
             Dim scheda As fdtlGuasto = Aperta(Of fdtlGuasto)()
             scheda.OptStatoGuastoC.Checked = True
+            scheda.OptStatoMF.Checked = True
             scheda.cmdSalva.PerformClick()
             Utente.ToccaRiga(lista, lista.aListMenu, 2)
             Aperta(Of fdtlGuasto)().cmdSalva.PerformClick()
         End Using
         GenFileManager.LoadFileWork(0, 0)
         Dim chiuso As md_clsGuasto = MyJobGuasti(1), aperto As md_clsGuasto = MyJobGuasti(2)
-        Assert.Equal(New Object() {"Chiuso", 12, CStr(GeneralIcons.Guasto), "Aperto", "", CStr(GeneralIcons.GuastoChiuso)},
-                     New Object() {chiuso.StatoGuasto, chiuso.DataOraChiusura.Length, chiuso.getIcona, aperto.StatoGuasto, aperto.DataOraChiusura, aperto.getIcona})
+        Assert.Equal(New Object() {"Chiuso", 12, "(OK)", "Aperto", "", "(KO)"},
+                     New Object() {chiuso.StatoGuasto, chiuso.DataOraChiusura.Length, chiuso.StatoMacchinaText, aperto.StatoGuasto, aperto.DataOraChiusura, aperto.StatoMacchinaText})
         Assert.Equal(New Double() {1000, 1100}, New Double() {chiuso.Contatori(1).cnOld, chiuso.Contatori(1).cnNew})
     End Sub
 
