@@ -212,8 +212,6 @@ Public Class CellUtility
         Cella.ButtonStyle = ButtonCell.ButtonType.Contained
 
         Cella.Text = Caption
-        ' The size is passed as the string "10". Only Option Strict Off lets it convert to the
-        ' Single the Font constructor expects.
         Cella.TextFont = New System.Drawing.Font("Tahoma", 10, System.Drawing.FontStyle.Bold)
 
         ' Tipo picks the colour scheme. Any value other than "N", "E" or "D", including Nothing,
@@ -254,7 +252,6 @@ Public Class CellUtility
         Cella.ButtonStyle = ButtonCell.ButtonType.Contained
         Cella.Text = Caption
         Cella.CellSource.ColumnIndex = Index
-        ' Relies on Option Strict Off to convert "10" to a Single, as in CellBtn.
         Cella.TextFont = New System.Drawing.Font("Tahoma", 10, System.Drawing.FontStyle.Bold)
         Select Case Tipo
             Case "N"
