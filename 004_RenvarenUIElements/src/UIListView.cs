@@ -108,13 +108,6 @@ namespace Renvaren.UIElements
 			return t;
 		}
 
-		[DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
-		public Color SelectedColor
-		{
-			get { return m_colorInterface.GetSelectedColor(BindingManager); }
-			set { m_colorInterface.SelectColor(BindingManager, value, true, 0); }
-		}
-
 		protected internal override void OnClick(UIMouseEventArgs e)
 		{
 			base.OnClick(e);

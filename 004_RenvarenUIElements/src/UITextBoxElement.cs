@@ -114,12 +114,6 @@ namespace Renvaren.UIElements
 			get { return Text.Substring(m_caret, m_selectionLength); }
 		}
 
-		public void SelectAll()
-		{
-			m_caret = 0;
-			SelectionLength = Text.Length;
-		}
-
 		string Shown
 		{
 			get { return m_passwordChar != '\0' ? new string(m_passwordChar, Text.Length) : Text; }
