@@ -4,11 +4,8 @@
 ''' </summary>
 Public Class md_clsErrore
 
-    Public Procedura, Messaggio, Descrizione As String
-
     Public Sub New(ByVal Procedura As String, ByVal Messaggio As String, ByVal MostraMessaggio As Boolean, ByVal Errore As ErrObject)
-        Me.Procedura = Procedura
-        Me.Messaggio = Messaggio
+        Dim Descrizione As String = ""
         If Errore IsNot Nothing Then Descrizione = Errore.Description
         MyLocalSettings.Logger.WriteLog("ERRORE " & Procedura & ": " & Messaggio & " [" & Descrizione & "]")
         If MostraMessaggio Then MsgBox(Messaggio & vbCrLf & Descrizione, MsgBoxStyle.Critical, Procedura)
