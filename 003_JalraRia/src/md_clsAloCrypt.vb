@@ -3,8 +3,8 @@ Imports System.Security.Cryptography
 
 ''' <summary>
 ''' Triple DES for the program's .lstc data files. An encrypted file is the 8-byte IV followed by
-''' the encrypted bytes of the clear file; the key is the program's own, so only this device's
-''' files are read back.
+''' the encrypted bytes of the clear file, under the program's own key, so only this program reads
+''' them back.
 ''' </summary>
 Public Class md_clsAloCrypt
 
