@@ -371,6 +371,7 @@ Public Class dtlConteggio
                     If l_apparecchio.Progressivo Then
                         l_apparecchio.Scarto = l_apparecchio.IncassoConScarto - MAIN_GetNumber(txtTot.Text)
                         l_apparecchio.DisplayCassetto = MAIN_GetNumber(txtTot.Text)
+                        l_apparecchio.SetOn()
                     Else
                         l_msg = l_msg & "Apparecchio non ancora incassato"
                     End If
@@ -380,6 +381,7 @@ Public Class dtlConteggio
                     l_apparecchio.SetOn()
                 Case "AHOP"
                     l_apparecchio.DisplaySaldoHopper = MAIN_GetNumber(txtTot.Text)
+                    l_apparecchio.SetOn()
                 Case "AREE"
                     l_apparecchio.RefillSocieta = MAIN_GetNumber(txtTot.Text)
                     l_apparecchio.SetOn()
@@ -387,6 +389,7 @@ Public Class dtlConteggio
                     ' A refill returned is stored as a negative refill, so a total of 30 becomes
                     ' -30.
                     l_apparecchio.RefillSocieta = MAIN_GetNumber(txtTot.Text) * (-1)
+                    l_apparecchio.SetOn()
                 Case "LACC"
                     ' A venue advance books against the venue, so l_msg is cleared and no machine
                     ' selection is required.
@@ -423,13 +426,13 @@ Public Class dtlConteggio
 
     Private Sub dtlConteggio_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         Try
-            BasePanel.Width = Me.Width - 2
-            BasePanel.Height = Me.Height - 2
+            BasePanel.Width = Me.ClientSize.Width - 2
+            BasePanel.Height = Me.ClientSize.Height - 2
 
             ' This height replaces the one set just above and leaves room for two button rows plus
             ' 6 px. With a 320 px form and 38 and 36 px buttons, that gives 320 - 2 - 74 - 6 =
             ' 238.
-            BasePanel.Height = Me.Height - 2 - (cmdSalva.Height + cmdStart.Height) - 6
+            BasePanel.Height = Me.ClientSize.Height - 2 - (cmdSalva.Height + cmdStart.Height) - 6
             cmdStart.Top = BasePanel.Bottom + 2
             cmdStop.Top = BasePanel.Bottom + 2
             cmdLeggi.Top = BasePanel.Bottom + 2

@@ -163,8 +163,8 @@ Public Class fRiepilogo
         Try
             ' The list starts at x = 2, so width minus 2 keeps it inside the form. Height runs
             ' from its top to the form's bottom. Sizing errors are ignored.
-            Me.aListMenu.Width = Me.Width - 2
-            Me.aListMenu.Height = Me.Height - Me.aListMenu.Top
+            Me.aListMenu.Width = Me.ClientSize.Width - 2
+            Me.aListMenu.Height = Me.ClientSize.Height - Me.aListMenu.Top
         Catch
         End Try
     End Sub
@@ -246,15 +246,13 @@ Public Class fRiepilogo
                 quotaMov = MyJobMovimenti.TotaleLocale(MyJobLocali(Locale).IdDb, "V")
                 totRow = MyJobMovimenti.TotaleLocale(MyJobLocali(Locale).IdDb, "U")
                 Dim totSpese As Double = MyJobMovimenti.TotaleLocale(MyJobLocali(Locale).IdDb, "S")
-                ' Versamenti, Utilizzi Fon and Spese lines print only when nonzero, but they
-                ' always enter Tot Esattore.
+                ' Versamenti, Utilizzi Fon and Spese lines print only when nonzero; Tot Esattore
+                ' already holds them through the venue's SaldoCassa.
                 If quotaMov <> 0 Then Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString(" Versamenti: ", FormatNumber(quotaMov, 2), "R"))
                 If totRow <> 0 Then Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString(" Utilizzi Fon: ", FormatNumber(totRow, 2), "R"))
                 If totSpese <> 0 Then Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString(" Spese: ", FormatNumber(totSpese, 2), "R"))
 
-                ' Worked example: IncassoEsattore 100, Spese 5, Utilizzi 20 and Versamenti 30 give
-                ' 100 - 5 + 20 - 30 = 85.
-                Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("Tot Esattore: ", FormatNumber(MyJobLocali(Locale).IncassoEsattore(0, 0) - totSpese + totRow - quotaMov, 2), "R"))
+                Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("Tot Esattore: ", FormatNumber(MyJobLocali(Locale).IncassoEsattore(0, 0), 2), "R"))
                 Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("", "---------------", "L"))
 
             End If

@@ -279,13 +279,16 @@ Public Class IncassiTests
     End Sub
 
     ''' <summary>
-    ''' A use of the float is refused without a venue; for a venue it is saved, raises what the
-    ''' collector carries from it and is listed in the full summary print.
+    ''' A use of the float is refused without a venue; for a collected venue it is saved, raises
+    ''' what the collector carries from it and is listed in the full summary print, whose venue
+    ''' total is the sheet's.
     ''' </summary>
     <Fact>
     Public Sub UsingTheFloatNeedsAVenueAndAddsToWhatTheCollectorCarries()
         Prepara()
         Dim bar As md_clsLocale = Prendi(101)
+        Leggi(bar.Apparecchi(1), 1500, 1150)
+        bar.SomeThingAsChanged()
         Dim u As New Utente(Copione(Sub(f)
                                 Dim d As fdtlMovimento = f
                                 d.txtImporto.Text = "30"
@@ -297,12 +300,13 @@ Public Class IncassiTests
         End Using
         Assert.Equal(New String() {"L'utilizzo del fondo è ammesso solo se collegato ad un locale"}, u.Messaggi)
         Assert.Equal(30, bar.SaldoCassa)
-        Assert.Equal(30, bar.IncassoEsattore)
+        Assert.Equal(130, bar.IncassoEsattore)
         DoRiepilogo()
         Using riepilogo As fRiepilogo = Application.OpenForms.OfType(Of fRiepilogo).Single()
             riepilogo.MnuStampaC.PerformClick()
         End Using
         Assert.Contains(vbCrLf & "UTILIZZI" & vbCrLf & "(Indicare)" & vbCrLf & Space(27) & "30,00" & vbCrLf, Stampato())
+        Assert.Contains(vbCrLf & "Tot Esattore:" & Space(13) & "130,00" & vbCrLf, Stampato())
         GenFileManager.LoadFileWork(0, 100)
         Assert.Equal(30, MyJobMovimenti.TotaleLocale(101, "U"))
     End Sub
@@ -351,14 +355,16 @@ Public Class IncassiTests
     End Sub
 
     ''' <summary>
-    ''' "Conta Soldi" from the venue sheet: the coins typed in are booked on the machine chosen in
-    ''' the list as its real collection, and saved as one bag per coin.
+    ''' "Conta Soldi" from the venue sheet (already saved): the coins typed in are booked on the
+    ''' machine chosen in the list as its real collection, written to the work file at once, and
+    ''' saved as one bag per coin.
     ''' </summary>
     <Fact>
     Public Sub CountingMoneyByHandBooksTheChosenMachineAndMakesBags()
         Prepara()
         Dim bar As md_clsLocale = Prendi(101)
         Leggi(bar.Apparecchi(1), 1500, 1150)
+        bar.ResetChanges()
         Using u As New Utente(Sub(f)
                               End Sub), conta As New dtlConteggio
             conta.AttivaForm(bar.Key, "")
@@ -370,10 +376,12 @@ Public Class IncassiTests
             conta.cmdSalva.PerformClick()
             Assert.Equal(New String() {"Operazione effettuata"}, u.Messaggi)
         End Using
-        Assert.Equal(New Double() {2.5, 147.5}, {bar.Apparecchi(1).Scarto, bar.Apparecchi(1).Incasso})
         Dim sacchi As md_clsSacco() = Enumerable.Range(1, MyJobSacchi.Count).Select(Function(i) MyJobSacchi(i)).ToArray()
         Assert.Equal(New Double() {25, 120, 2.5}, sacchi.Select(Function(s) s.ImportoUnitario * s.Quantità))
         Assert.All(sacchi, Sub(s) Assert.True(s.Progressivo > 0 And s.IdApparecchio = 5001))
+        GenFileManager.LoadFileWork(0, 100)
+        bar = MyJobLocali("L101")
+        Assert.Equal(New Double() {2.5, 147.5}, {bar.Apparecchi(1).Scarto, bar.Apparecchi(1).Incasso})
     End Sub
 
     ''' <summary>
