@@ -69,9 +69,11 @@ Public Class fLetture
             MyLettura.CreateString(MyCodeId, MyCNIN, MyCNOUT, _
                                    "Lettura da rete: " & XMLGetValue(MyCharNode, "PROG_RICHIESTA"))
             MyLettura.Tipo = "Rete"
+            MyLettura.ToSend = 1
             'Aggiorno solo se non esiste
             If nx = 0 Then MyJobLetture.Add(MyLettura)
         Next
+        GenFileManager.SaveFileWork("Salvataggio Letture da rete")
     End Sub
 
 

@@ -47,8 +47,8 @@ Public Class fSincronizzazione
 
         If Not ModNoleggio.IsRegistered Then
             LblInizializza.Text = "Non sei abilitato a ricevere dati perchè NON hai una licenza valida."
-            ' Setting Checked raises ChkSoloInvio_CheckStateChanged, which changes the button text
-            ' to "Invia", even when FirstTime set it to "Ricevi".
+            ' Setting Checked raises ChkSoloInvio_CheckStateChanged (CheckedChanged under Mono), which
+            ' changes the button text to "Invia", even when FirstTime set it to "Ricevi".
             ChkSoloInvio.Checked = True
             ChkSoloInvio.Enabled = False
         End If
@@ -202,8 +202,8 @@ Public Class fSincronizzazione
             TmrOK.Enabled = True
             ' Pending work of any kind is sent first. The receive step is chained from the tick
             ' handler after SendWorkComplete succeeds.
-            If MyJobLocali.Count > 0 Or MyMessage.Count > 0 Or MyJobGuasti.Count > 0 Or MyJobLetture.Count > 0 Or _
-                MyJobMovimenti.Count > 0 Or MyJobMove.Count > 0 Or MyJobQrCode.Count > 0 Or MyJobRicambiMove.Count > 0 Then
+            If MyJobLocali.Count > 0 Or MyMessage.DaInviare > 0 Or MyJobGuasti.Count > 0 Or MyJobLetture.Count > 0 Or _
+                MyJobMovimenti.Count > 0 Or MyJobMove.Count > 0 Or MyJobQrCode.Count > 0 Or MyJobRicambiMove.Count > 0 Or MyJobAttivita.Count > 0 Then
                 MyWaitProcess = "Invio"
                 ShowProgress("Invio dati lavoro alla sede...")
                 MyConnect.SendWorkComplete(GenFileManager.WsSendWorkComplete, GenFileManager.WsCreateDettaglio)
@@ -319,7 +319,8 @@ Public Class fSincronizzazione
     End Sub
 
 
-    Private Sub MnuLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuLog.Click
+    ' Mono raises Popup, not Click, for a menu item that holds subitems.
+    Private Sub MnuLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuLog.Click, MnuLog.Popup
 
         If Not ShowLog Then
             ShowLog = True
@@ -332,7 +333,7 @@ Public Class fSincronizzazione
             Lstlog.Top = 190
             MnuLog.Text = "Log"
         End If
-        Lstlog.Height = Me.Height - Lstlog.Top - 5
+        Lstlog.Height = Me.ClientSize.Height - Lstlog.Top - 5
     End Sub
 
     Private Sub MnuOrario_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuOrario.Click
@@ -354,7 +355,7 @@ Public Class fSincronizzazione
         MsgBox("Gateway: " & Tmp.Etichetta & vbCrLf & "Indirizzo: " & Tmp.URL, MsgBoxStyle.Information)
     End Sub
 
-    Private Sub ChkSoloInvio_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkSoloInvio.CheckStateChanged
+    Private Sub ChkSoloInvio_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkSoloInvio.CheckStateChanged, ChkSoloInvio.CheckedChanged
         If ChkSoloInvio.Checked Then
             CmdInizializza.Text = "Invia"
         Else

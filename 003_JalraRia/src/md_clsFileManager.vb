@@ -234,10 +234,18 @@ Public Class md_clsFileManager
 			MyLocalSettings.Logger.WriteLog("ASO End creazione [Interventi]")
 
 			If Not ASOFile.SelectSingleNode("ASO/MSG") Is Nothing Then
-				DeleteFile(AppPath & fn_Msg)
 				strXML = "<?xml version=""1.0"" ?><MSG>" & ASOFile.SelectSingleNode("ASO/MSG").InnerXml & "</MSG>"
 				fXMLDoc = New XmlDocument()
 				fXMLDoc.LoadXml(strXML)
+				' The device's messages not yet sent stay until a send carries them.
+				If FileExist(AppPath & fn_Msg) Then
+					Dim VecchiMsg As New XmlDocument
+					VecchiMsg.Load(AppPath & fn_Msg)
+					For Each MsgNode As XmlNode In VecchiMsg.SelectNodes("MSG/MSGI[TOS='1']")
+						fXMLDoc.DocumentElement.AppendChild(fXMLDoc.ImportNode(MsgNode, True))
+					Next
+				End If
+				DeleteFile(AppPath & fn_Msg)
 				fXMLDoc.Save(AppPath & fn_Msg)
 			End If
 
@@ -513,6 +521,8 @@ Public Class md_clsFileManager
 					Next
 					w_XmlWr.WriteEndElement()
 				End If
+
+				If MyMessage.DaInviare > 0 Then MyMessage.SetXMLMsg(w_XmlWr, True)
 
 				' Profiles come from MyParameters, not from the work data. They are written only
 				' to the work file: WsSendWorkData sends neither PR nor SAC.
@@ -2258,6 +2268,7 @@ Public Class md_clsFileManager
 				Next
 				w_Writer.WriteEndElement()
 			End If
+			If MyMessage.DaInviare > 0 Then MyMessage.SetXMLMsg(w_Writer, True)
 			w_Writer.WriteEndElement()
 			w_Writer.WriteEndDocument()
 
@@ -2347,6 +2358,11 @@ Public Class md_clsFileManager
 				End If
 			Next
 		End If
+
+		For CurItem = 1 To MyMessage.Count
+			If MyMessage(CurItem).ToSend = CurVal Then MyMessage(CurItem).ToSend = NewVal
+		Next
+		MyMessage.saveMsgFile()
 	End Sub
 
 	''' <summary>

@@ -147,24 +147,43 @@ Public Class md_colMessaggi
         w_Setting.Indent = True
         Try
             Using w_XmlWr As Xml.XmlWriter = Xml.XmlWriter.Create(GenFileManager.PathMsgFile, w_Setting)
-                w_XmlWr.WriteStartElement("MSG")
-                For Each CurMsg As md_clsMessaggio In mcol
-                    w_XmlWr.WriteStartElement("MSGI")
-                    w_XmlWr.WriteElementString("ID", CStr(CurMsg.IdMessaggio))
-                    w_XmlWr.WriteElementString("PROG", CStr(CurMsg.Progressivo))
-                    w_XmlWr.WriteElementString("DATA", CurMsg.DataOra)
-                    w_XmlWr.WriteElementString("MITT", CurMsg.Mittente)
-                    w_XmlWr.WriteElementString("DIR", CurMsg.Direzione)
-                    w_XmlWr.WriteElementString("TP", CurMsg.Tipo)
-                    w_XmlWr.WriteElementString("TEXT", CurMsg.Messaggio)
-                    w_XmlWr.WriteElementString("TOS", CStr(CurMsg.ToSend))
-                    w_XmlWr.WriteEndElement()
-                Next
-                w_XmlWr.WriteEndElement()
+                SetXMLMsg(w_XmlWr, False)
             End Using
         Catch ex As Exception
             Dim er As New md_clsErrore("Messaggi", "Errore salvataggio messaggi", True, Err)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Writes the MSG section in the package's form: every message, or with SoloDaInviare only
+    ''' those still to send.
+    ''' </summary>
+    Sub SetXMLMsg(ByVal w_XmlWr As Xml.XmlWriter, ByVal SoloDaInviare As Boolean)
+        w_XmlWr.WriteStartElement("MSG")
+        For Each CurMsg As md_clsMessaggio In mcol
+            If Not SoloDaInviare Or CurMsg.ToSend = 1 Then
+                w_XmlWr.WriteStartElement("MSGI")
+                w_XmlWr.WriteElementString("ID", CStr(CurMsg.IdMessaggio))
+                w_XmlWr.WriteElementString("PROG", CStr(CurMsg.Progressivo))
+                w_XmlWr.WriteElementString("DATA", CurMsg.DataOra)
+                w_XmlWr.WriteElementString("MITT", CurMsg.Mittente)
+                w_XmlWr.WriteElementString("DIR", CurMsg.Direzione)
+                w_XmlWr.WriteElementString("TP", CurMsg.Tipo)
+                w_XmlWr.WriteElementString("TEXT", CurMsg.Messaggio)
+                w_XmlWr.WriteElementString("TOS", CStr(CurMsg.ToSend))
+                w_XmlWr.WriteEndElement()
+            End If
+        Next
+        w_XmlWr.WriteEndElement()
+    End Sub
+
+    ''' <summary>
+    ''' The messages written on the device and not yet sent.
+    ''' </summary>
+    Public Function DaInviare() As Integer
+        For Each CurMsg As md_clsMessaggio In mcol
+            If CurMsg.ToSend = 1 Then DaInviare += 1
+        Next
+    End Function
 
 End Class

@@ -81,21 +81,40 @@ Public Class MoneyGateTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub InviaERiceviSendsSparePartMovesMadeOnADayWithoutVenues()
+    ''' <summary>
+    ''' Work made on a day without venues is sent before the day is received again: a spare-part
+    ''' move, two activities or a message written on the device. The head office's own messages
+    ''' are not sent back, and alone they send nothing.
+    ''' </summary>
+    <Theory>
+    <InlineData("MA/MAI", 1)>
+    <InlineData("AT/ATI", 2)>
+    <InlineData("MSG/MSGI", 1)>
+    <InlineData("MSG/MSGI", 0)>
+    Public Sub InviaERiceviSendsWorkMadeOnADayWithoutVenues(ByVal Voci As String, ByVal Quante As Integer)
         Using u As New Utente(Sub(f)
                               End Sub)
             Sede.Modifica("GUASTI", Function(x) "<GUASTI/>")
             Sede.Modifica("MOVE", Function(x) "<MOVE/>")
             Ricevi()
-            MyJobRicambiMove.Add(New md_clsRicambioMovimento With {.CodiceRicambio = "R77", .CodiceProvenienza = "MAG", .ToSend = 1})
+            If Voci = "MSG/MSGI" Then MyMessage.Add(New md_clsMessaggio With {.Direzione = "OUT", .Messaggio = "Passare in ufficio"})
+            For i As Integer = 1 To Quante
+                Select Case Voci
+                    Case "MA/MAI" : MyJobRicambiMove.Add(New md_clsRicambioMovimento With {.CodiceRicambio = "R77", .CodiceProvenienza = "MAG", .ToSend = 1})
+                    Case "AT/ATI" : MyJobAttivita.Add(New md_clsAttivita With {.Idlocale = 101, .Descrizione = "Pulizia " & i})
+                    Case "MSG/MSGI" : MyMessage.Add(New md_clsMessaggio With {.Messaggio = "Serve un ricambio", .ToSend = 1})
+                End Select
+            Next
             GenFileManager.SaveFileWork("Test")
             Dim s As fSincronizzazione = Sincronizzazione()
             Sincronizza(s.CmdInizializza)
             Attendi(Function() Fine(s))
-            Dim inviato As New XmlDocument
-            inviato.Load(Sede.Ricevuti().Single())
-            Assert.Equal("R77", inviato.SelectSingleNode("UPLOAD/WORK/MA/MAI/CODER").InnerText)
+            Assert.Equal(Quante > 0, Sede.Ricevuti().Any())
+            If Quante > 0 Then
+                Dim inviato As New XmlDocument
+                inviato.Load(Sede.Ricevuti().Single())
+                Assert.Equal(Quante, inviato.SelectNodes("UPLOAD/WORK/" & Voci & "[TOS='1']").Count)
+            End If
             s.Close()
         End Using
     End Sub
@@ -110,6 +129,7 @@ Public Class MoneyGateTests
             Dim s As fSincronizzazione = Sincronizzazione()
             Assert.True(s.ChkSoloInvio.Checked)
             Assert.False(s.ChkSoloInvio.Enabled)
+            Assert.Equal("Invia", s.CmdInizializza.Text)
             s.CmdInizializza.PerformClick()
             Attendi(Function() Not s.TmrOK.Enabled)
             Assert.Equal(New String() {"0001_SendWorkComplete.xml"}, Sede.Ricevuti().Select(Function(x) Path.GetFileName(x)))
@@ -139,12 +159,17 @@ Public Class MoneyGateTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The Log menu, opened, enlarges the log; its Verifica Orario asks the head office's time.
+    ''' </summary>
     <Fact>
     Public Sub VerificaOrarioShowsTheServerTime()
         Using u As New Utente(Sub(f)
                               End Sub)
             Ricevi()
             Dim s As fSincronizzazione = Sincronizzazione()
+            GetType(MenuItem).GetMethod("OnPopup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(s.MnuLog, New Object() {EventArgs.Empty})
+            Assert.Equal(New Object() {40, "Funzioni"}, New Object() {s.Lstlog.Top, s.MnuLog.Text})
             s.MnuOrario.PerformClick()
             Attendi(Function() u.Messaggi.Any(Function(m) m.StartsWith("Orario Server: ")))
             Assert.Matches("^Orario Server: \d\d/\d\d/\d{4} \d\d:\d\d ver:MoneyGate stand-in", u.Messaggi.Last())
@@ -246,6 +271,9 @@ Public Class MoneyGateTests
         Assert.Equal(1, MyJobLetture.Count)
         Assert.Equal(New String() {"Rete", "ID5001", "123456", "98765"},
                      New String() {MyJobLetture(1).Tipo, MyJobLetture(1).Identificativo, MyJobLetture(1).CNTOTIN, MyJobLetture(1).CNTOTOUT})
+        ' Saved to be sent, as a reading by cable is.
+        GenFileManager.LoadFileWork(0, 100)
+        Assert.Equal(1, MyJobLetture(1).ToSend)
         Assert.EndsWith("~Lettura da rete: 1", MyJobLetture(1).StringaLetta)
     End Sub
 
