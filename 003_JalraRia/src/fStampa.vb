@@ -221,7 +221,7 @@ Public Class fStampa
                 O = MyJobMovimenti.Item(i)
                 CurTemplate.AddData("MOVDATA", MAIN_FormatData(O.Data), Riga, 0)
                 If O.IdLocale <> 0 Then
-                    CurTemplate.AddData("MOVLOC", MyJobLocali.Item("L" & O.IdLocale).Nome, Riga, 0)
+                    CurTemplate.AddData("MOVLOC", MyLocaliLst.Item("L" & O.IdLocale).Nome, Riga, 0)
                 Else
                     CurTemplate.AddData("MOVLOC", "", Riga, 0)
                 End If

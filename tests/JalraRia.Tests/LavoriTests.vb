@@ -231,19 +231,23 @@ Public Class LavoriTests
 
     ''' <summary>
     ''' Two bank deposits through the editor, one changed and one deleted, with the footer total
-    ''' following the list.
+    ''' following the list; the deposit left names a venue with no collection, and prints.
     ''' </summary>
     <Fact>
     Public Sub IVersamentiSiAggiungonoCambianoECancellanoColTotale()
         Importa()
+        Environment.SetEnvironmentVariable("DEVICE_DIR", Percorso("stuff", "device"))
+        MyLocalSettings.Stampante = "Interna"
         Dim importi As New Queue(Of String)(New String() {"250,50", "100", "120"})
         Using u As New Utente(Sub(f)
                                   If TypeOf f Is fdtlMovimento Then
                                       Dim scheda As fdtlMovimento = f
                                       scheda.CmbCausale.SelectedIndex = 1
+                                      scheda.cmbLocale.SelectedIndex = 2
                                       scheda.txtImporto.Text = importi.Dequeue()
                                       scheda.cmdSalva.PerformClick()
                                   End If
+                                  Stampa(f)
                               End Sub)
             u.Risposta = DialogResult.Yes
             Dim lista As New fMovimenti
@@ -254,7 +258,9 @@ Public Class LavoriTests
             ToccaBottone(lista, lista.aListMenu, 2, 8)
             ToccaBottone(lista, lista.aListMenu, 1, 9)
             Assert.Equal(New Object() {2, FormatCurrency(120, 2)}, New Object() {lista.aListMenu.DataRows.Count, Piede(lista.aListMenu)(1)})
+            lista.MnuStampaAll.PerformClick()
         End Using
+        Assert.Matches("MOVLOC: +Tabacchi Sole", File.ReadAllText(Percorso("stuff", "device", "printer.txt")))
         GenFileManager.LoadFileWork(0, 0)
         Assert.Equal(New Object() {1, "V", 120.0, 5L, "Banca Uno"}, New Object() {MyJobMovimenti.Count, MyJobMovimenti(1).Tipo, MyJobMovimenti(1).Importo, MyJobMovimenti(1).IdCausale, MyJobMovimenti(1).Descrizione})
     End Sub
@@ -510,6 +516,8 @@ Friend Module Pacchetto
                     <ELI><KY>E1</KY><TG>GUATXT</TG><CP>GUATXT: </CP><AL>L</AL><FS>N</FS></ELI></EL></BKI></BK></PRN>
                 <PRN><TITLE>Letture</TITLE><AREA>LET</AREA><BK><BKI><KY>B1</KY><TG>DM</TG><EL>
                     <ELI><KY>E1</KY><TG>LETCN2</TG><CP>LETCN2: </CP><AL>L</AL><FS>N</FS></ELI></EL></BKI></BK></PRN>
+                <PRN><TITLE>Versamenti</TITLE><AREA>VER</AREA><BK><BKI><KY>B1</KY><TG>DM</TG><EL>
+                    <ELI><KY>E1</KY><TG>MOVLOC</TG><CP>MOVLOC: </CP><AL>L</AL><FS>N</FS></ELI></EL></BKI></BK></PRN>
             </PRNT></TEMPLATE>
         </ASO>
 
