@@ -89,8 +89,8 @@ Public Class plm_clsLiveUpdateProtocol
                         If product = whichProduct Then
                             versionCurrent = reader.GetAttribute("version")
 
-                            If CDbl(versionCurrent) > versionLast Then
-                                versionLast = CDbl(versionCurrent)
+                            If Val(versionCurrent) > versionLast Then
+                                versionLast = Val(versionCurrent)
 
                                 version = versionCurrent
                                 date_ = reader.GetAttribute("date")

@@ -72,8 +72,8 @@ Public Class plm_clsLiveUpdateProtocol
                         strProduct = MyXmlTextReader.GetAttribute("name")
                         If strProduct = whichProduct Then
                             strVersion = MyXmlTextReader.GetAttribute("version")
-                            If CDbl(strVersion) > lastVersionNumber Then
-                                lastVersionNumber = CDbl(strVersion)
+                            If Val(strVersion) > lastVersionNumber Then
+                                lastVersionNumber = Val(strVersion)
                                 lastVersion = strVersion
                                 lastVersionString = MyXmlTextReader.GetAttribute("date")
                                 lastSize = MyXmlTextReader.GetAttribute("size")

@@ -61,17 +61,24 @@ Public Class LiveUpdateTests
         Return lu.upgradeProduct(plm_clsLiveUpdateProtocol.PRODUCT_NAME)
     End Function
 
+    ' Under the Italian settings that 003 passes on, 2.0 is newer than 1.25.
     <Fact>
     Public Sub UpgradeDownloadsExtractsAndRecordsTheNewVersion()
-        PublishVersion("2.5")
+        PublishVersion("1.25")
+        PublishVersion("2.0")
         RegisterDevice()
         Dim lu As New plm_clsLiveUpdateProtocol
-
-        Assert.Equal(1, Upgrade(lu))
-        Assert.Equal("versione 2.5", File.ReadAllText(Path.Combine(appDir, "readme.txt")))
+        Dim culture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
+        Globalization.CultureInfo.CurrentCulture = New Globalization.CultureInfo("it-IT")
+        Try
+            Assert.Equal(1, Upgrade(lu))
+        Finally
+            Globalization.CultureInfo.CurrentCulture = culture
+        End Try
+        Assert.Equal("versione 2.0", File.ReadAllText(Path.Combine(appDir, "readme.txt")))
         Assert.False(File.Exists(Path.Combine(appDir, "info.xml")))
-        Assert.False(File.Exists(Path.Combine(appDir, "MoneyPalm_V2.5.zip")))
-        Assert.Equal("MoneyPalm|2.5|" & Date.Today.ToString("yyyy-MM-dd"), lu.getActualProductInfo())
+        Assert.False(File.Exists(Path.Combine(appDir, "MoneyPalm_V2.0.zip")))
+        Assert.Equal("MoneyPalm|2.0|" & Date.Today.ToString("yyyy-MM-dd"), lu.getActualProductInfo())
     End Sub
 
     <Fact>
