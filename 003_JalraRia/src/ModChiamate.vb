@@ -1,5 +1,7 @@
 ''' <summary>
-''' Each Do routine creates a new form, so no state carries over from one opening to the next.
+''' Each Do routine creates a new form, so no state carries over from one opening to the next. A
+''' dialog is disposed when it closes: under Mono it keeps the screen it was opened from as its
+''' owner, and one left to the finalizer lays that screen out on the finalizer's thread.
 ''' </summary>
 Module ModChiamate
 
@@ -7,6 +9,7 @@ Module ModChiamate
         Dim MyFormConteggio As New dtlConteggio()
         MyFormConteggio.AttivaForm(LocaleKey, ApparecchioKey)
         MyFormConteggio.ShowDialog()
+        MyFormConteggio.Dispose()
 
     End Sub
 
@@ -14,11 +17,13 @@ Module ModChiamate
         Dim MyFormMissione As New fMissione
         MyFormMissione.AttivaForm()
         MyFormMissione.ShowDialog()
+        MyFormMissione.Dispose()
     End Sub
     Public Sub DoSincronizzazione()
         Dim MyFormSincronizzazione As New fSincronizzazione
         MyFormSincronizzazione.AttivaForm(False)
         MyFormSincronizzazione.ShowDialog()
+        MyFormSincronizzazione.Dispose()
     End Sub
 
     Public Sub DoRiepilogo()
@@ -63,6 +68,7 @@ Module ModChiamate
     Public Sub DoLogin(ByRef frmCaller As System.Windows.Forms.Form)
         Dim frmLogin As New fLogin
         frmLogin.ShowDialog()
+        frmLogin.Dispose()
 
     End Sub
 
@@ -70,12 +76,14 @@ Module ModChiamate
         Dim MyFormStampaIncassi As New fStampa
         MyFormStampaIncassi.AttivaStampaIncassi(Curlocale)
         MyFormStampaIncassi.ShowDialog()
+        MyFormStampaIncassi.Dispose()
     End Sub
 
     Public Sub DoStampa(ByVal Tipo As String, ByVal Elemento As Integer)
         Dim MyMySelectStampa As New fStampa
         MyMySelectStampa.AttivaStampaGenerica(Tipo, Elemento)
         MyMySelectStampa.ShowDialog()
+        MyMySelectStampa.Dispose()
     End Sub
 
 End Module
