@@ -572,8 +572,8 @@ Public Class dtlSpostamento
         Try
             ' Fills the height above the buttons. For example, a 320-high form, Y 40 and a 38-high
             ' button give 320 - 40 - 2 - 46 = 232.
-            TabBase.Height = Me.Height - TabBase.Location.Y - 2 - (cmdSalva.Height + 8)
-            TabBase.Width = Me.Width - TabBase.Location.X - 2
+            TabBase.Height = Me.ClientSize.Height - TabBase.Location.Y - 2 - (cmdSalva.Height + 8)
+            TabBase.Width = Me.ClientSize.Width - TabBase.Location.X - 2
 
             ' ZoomFactor scales the 5-pixel margin to the screen DPI.
             AListApparecchi.Width = CInt(TabBase.Width - (5 * ZoomFactor))

@@ -298,8 +298,8 @@ Public Class fApparecchio
         Try
             ' The list is kept 2 pixels inside each side of the form and ends 2 pixels above the
             ' bottom. Any layout error during resize is ignored.
-            Me.aListMenuA.Width = Me.Width - 4
-            Me.aListMenuA.Height = Me.Height - Me.aListMenuA.Location.Y - 2
+            Me.aListMenuA.Width = Me.ClientSize.Width - 4
+            Me.aListMenuA.Height = Me.ClientSize.Height - Me.aListMenuA.Location.Y - 2
         Catch
         End Try
 

@@ -59,9 +59,9 @@ Public Class fDtlLettura
 
     Private Sub fdtlQrCode_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Try
-            BasePanel.Width = Me.Width - 2
+            BasePanel.Width = Me.ClientSize.Width - 2
             ' Leaves room for the button row below the panel, e.g. 320 - 2 - 38 - 4 = 276.
-            BasePanel.Height = Me.Height - 2 - Me.cmdSalva.Height - 4
+            BasePanel.Height = Me.ClientSize.Height - 2 - Me.cmdSalva.Height - 4
             cmdSalva.Top = BasePanel.Bottom + 2
             cmdAnnulla.Top = BasePanel.Bottom + 2
             CmdLeggi.Top = BasePanel.Bottom + 2

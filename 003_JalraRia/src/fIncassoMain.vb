@@ -472,8 +472,8 @@ Public Class fIncassoMain
     ''' </summary>
     Private Sub fIncassoMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         Try
-            aListMenuA.Width = Me.Width - 2
-            aListMenuA.Height = Me.Height - aListMenuA.Top
+            aListMenuA.Width = Me.ClientSize.Width - 2
+            aListMenuA.Height = Me.ClientSize.Height - aListMenuA.Top
         Catch
 
         End Try

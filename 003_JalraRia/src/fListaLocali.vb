@@ -332,8 +332,8 @@ Public Class fListaLocali
 
     Private Sub fListaLocali_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Try
-            aListMenu.Height = Me.Height - aListMenu.Location.Y - 2
-            aListMenu.Width = Me.Width - aListMenu.Location.X - 2
+            aListMenu.Height = Me.ClientSize.Height - aListMenu.Location.Y - 2
+            aListMenu.Width = Me.ClientSize.Width - aListMenu.Location.X - 2
         Catch ex As Exception
         End Try
     End Sub

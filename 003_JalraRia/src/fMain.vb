@@ -153,8 +153,8 @@ Public Class fMain
     ''' </summary>
     Private Sub fMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Try
-            aListMenu.Height = Me.Height - aListMenu.Location.Y - 2
-            aListMenu.Width = Me.Width - aListMenu.Location.X - 2
+            aListMenu.Height = Me.ClientSize.Height - aListMenu.Location.Y - 2
+            aListMenu.Width = Me.ClientSize.Width - aListMenu.Location.X - 2
             LblUser.Width = 173 * ZoomFactor
             lblData.Width = 82 * ZoomFactor
             lblData.Left = LblUser.Left + LblUser.Width

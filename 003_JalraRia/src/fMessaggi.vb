@@ -103,8 +103,8 @@ Public Class fMessaggi
         Try
             ' The list fills the form with a 2-pixel margin; for example, a height of 294 with Y =
             ' 3 gives 289.
-            Me.aListMenu.Height = Me.Height - Me.aListMenu.Location.Y - 2
-            Me.aListMenu.Width = Me.Width - Me.aListMenu.Location.X - 2
+            Me.aListMenu.Height = Me.ClientSize.Height - Me.aListMenu.Location.Y - 2
+            Me.aListMenu.Width = Me.ClientSize.Width - Me.aListMenu.Location.X - 2
         Catch ex As Exception
 
         End Try

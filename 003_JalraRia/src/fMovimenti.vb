@@ -137,8 +137,8 @@ Public Class fMovimenti
         Try
             ' Leaves a 2-pixel margin on the right and bottom; any error while resizing is
             ' ignored.
-            Me.aListMenu.Height = Me.Height - Me.aListMenu.Location.Y - 2
-            Me.aListMenu.Width = Me.Width - Me.aListMenu.Location.X - 2
+            Me.aListMenu.Height = Me.ClientSize.Height - Me.aListMenu.Location.Y - 2
+            Me.aListMenu.Width = Me.ClientSize.Width - Me.aListMenu.Location.X - 2
         Catch Excp As Exception
         End Try
     End Sub

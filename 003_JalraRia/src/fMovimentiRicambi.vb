@@ -107,8 +107,8 @@ Public Class fMovimentiRicambi
     Private Sub fMovimentiRicambi_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Try
             ' Leaves a 2-pixel margin to the right and bottom edges.
-            aListMenu.Height = Me.Height - aListMenu.Location.Y - 2
-            aListMenu.Width = Me.Width - aListMenu.Location.X - 2
+            aListMenu.Height = Me.ClientSize.Height - aListMenu.Location.Y - 2
+            aListMenu.Width = Me.ClientSize.Width - aListMenu.Location.X - 2
         Catch ex As Exception
         End Try
 

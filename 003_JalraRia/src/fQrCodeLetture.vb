@@ -110,8 +110,8 @@ Public Class fQrCodeLetture
     Private Sub fqrCode_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Try
             ' This keeps a 2-pixel margin; for example, a height of 294 gives 294 - 3 - 2 = 289.
-            aListMenu.Height = Me.Height - aListMenu.Location.Y - 2
-            aListMenu.Width = Me.Width - aListMenu.Location.X - 2
+            aListMenu.Height = Me.ClientSize.Height - aListMenu.Location.Y - 2
+            aListMenu.Width = Me.ClientSize.Width - aListMenu.Location.X - 2
         Catch ex As Exception
 
         End Try

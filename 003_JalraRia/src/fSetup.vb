@@ -88,8 +88,8 @@ Public Class fSetup
   Private Sub fSetup_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
     Try
       ' Keeps a 2-pixel margin: a 240-wide form with the view at X 2 gives width 236.
-      OptSetup.Height = Me.Height - OptSetup.Location.Y - 2
-      OptSetup.Width = Me.Width - OptSetup.Location.X - 2
+      OptSetup.Height = Me.ClientSize.Height - OptSetup.Location.Y - 2
+      OptSetup.Width = Me.ClientSize.Width - OptSetup.Location.X - 2
     Catch ex As Exception
     End Try
   End Sub

@@ -180,11 +180,11 @@ Public Class fdtlAcconto
 
     Private Sub fdtlAcconto_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
         Try
-            DataPanel.Height = Me.Height - DataPanel.Location.Y - 44
-            DataPanel.Width = Me.Width - 2
+            DataPanel.Height = Me.ClientSize.Height - DataPanel.Location.Y - 44
+            DataPanel.Width = Me.ClientSize.Width - 2
 
-            cmdSalva.Top = Me.Height - cmdSalva.Height - 1
-            cmdAnnulla.Top = Me.Height - cmdAnnulla.Height - 1
+            cmdSalva.Top = Me.ClientSize.Height - cmdSalva.Height - 1
+            cmdAnnulla.Top = Me.ClientSize.Height - cmdAnnulla.Height - 1
 
             CmbTipoAcconto.Width = DataPanel.Width - 2 - DataPanel.VScrollBarProperties.Width - CmbTipoAcconto.Left
             CmbSocieta.Width = DataPanel.Width - 2 - DataPanel.VScrollBarProperties.Width - CmbSocieta.Left

@@ -107,10 +107,10 @@ Public Class fdtlAttivita
         ' Any error here is ignored and the layout stays as it was.
         Try
             'imposto la larghezza e l'altezza del pannello dei campi che tengo con lo scroll
-            Me.BasePanel.Width = Me.Width - 2
+            Me.BasePanel.Width = Me.ClientSize.Width - 2
             ' The panel leaves room for the buttons below it. With a height of 320 and a button
             ' height of 38, that gives 320 - 2 - 38 - 6 = 274.
-            Me.BasePanel.Height = Me.Height - 2 - Me.cmdSalva.Height - 6
+            Me.BasePanel.Height = Me.ClientSize.Height - 2 - Me.cmdSalva.Height - 6
             'Pulsanti Salva / Annulla
             Me.cmdSalva.Top = Me.BasePanel.Bottom + 2
             Me.cmdAnnulla.Top = Me.BasePanel.Bottom + 2

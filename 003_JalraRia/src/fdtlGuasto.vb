@@ -181,11 +181,11 @@ Public Class fdtlGuasto
 
     Private Sub fGuasto_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
         Try
-            BasePanel.Width = Me.Width - 2
-            BasePanel.Height = Me.Height - 2
+            BasePanel.Width = Me.ClientSize.Width - 2
+            BasePanel.Height = Me.ClientSize.Height - 2
             ' Leaves room for the button row, e.g. form height 320 and button 38 give 320 - 2 - 38
             ' - 6 = 274.
-            BasePanel.Height = Me.Height - 2 - cmdSalva.Height - 6
+            BasePanel.Height = Me.ClientSize.Height - 2 - cmdSalva.Height - 6
             cmdSalva.Top = BasePanel.Bottom + 2
             cmdAnnulla.Top = BasePanel.Bottom + 2
             cmdStorico.Top = BasePanel.Bottom + 2

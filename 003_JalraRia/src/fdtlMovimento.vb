@@ -133,10 +133,10 @@ Public Class fdtlMovimento
         Try
 
             'Ridimensiono il panel per scorrere
-            Me.BasePanel.Width = Me.Width - 2
+            Me.BasePanel.Width = Me.ClientSize.Width - 2
             ' The panel leaves room for the buttons below it. With Height 294 and button height
             ' 38, the panel is 294 - 2 - 38 - 4 = 250.
-            Me.BasePanel.Height = Me.Height - 2 - Me.cmdSalva.Height - 4
+            Me.BasePanel.Height = Me.ClientSize.Height - 2 - Me.cmdSalva.Height - 4
 
             Me.cmdSalva.Top = Me.BasePanel.Bottom + 2
             Me.cmdAnnulla.Top = Me.BasePanel.Bottom + 2

@@ -46,10 +46,10 @@ Public Class fdtlQrCode
 
     Private Sub fdtlQrCode_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Try
-            BasePanel.Width = Me.Width - 2
+            BasePanel.Width = Me.ClientSize.Width - 2
             ' For a 320-pixel form with 38-pixel buttons this is 320 - 2 - 38 - 4 = 276, and the
             ' buttons start at 278.
-            BasePanel.Height = Me.Height - 2 - Me.cmdSalva.Height - 4
+            BasePanel.Height = Me.ClientSize.Height - 2 - Me.cmdSalva.Height - 4
 
             cmdSalva.Top = BasePanel.Bottom + 2
             cmdAnnulla.Top = BasePanel.Bottom + 2

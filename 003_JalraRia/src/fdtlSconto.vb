@@ -184,11 +184,11 @@ Public Class fdtlSconto
     Private Sub fdtlSconto_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
         Try
             ' Leaves 40 px below the panel for the Save and Cancel buttons.
-            DataPanel.Height = Me.Height - DataPanel.Location.Y - 40
-            DataPanel.Width = Me.Width - 2
+            DataPanel.Height = Me.ClientSize.Height - DataPanel.Location.Y - 40
+            DataPanel.Width = Me.ClientSize.Width - 2
 
-            cmdSalva.Top = Me.Height - cmdSalva.Height - 1
-            cmdAnnulla.Top = Me.Height - cmdAnnulla.Height - 1
+            cmdSalva.Top = Me.ClientSize.Height - cmdSalva.Height - 1
+            cmdAnnulla.Top = Me.ClientSize.Height - cmdAnnulla.Height - 1
 
             ' Stretches the combo to the panel's inner width, less the scrollbar and the combo's
             ' own left offset.

@@ -255,10 +255,10 @@ Public Class fdtlSospeso
         Try
             ' Leaves 40 px below the panel for the two buttons. Any error while resizing is
             ' ignored.
-            DataPanel.Height = Me.Height - DataPanel.Location.Y - 40
-            DataPanel.Width = Me.Width - 2
-            cmdSalva.Top = Me.Height - cmdSalva.Height - 1
-            cmdAnnulla.Top = Me.Height - cmdAnnulla.Height - 1
+            DataPanel.Height = Me.ClientSize.Height - DataPanel.Location.Y - 40
+            DataPanel.Width = Me.ClientSize.Width - 2
+            cmdSalva.Top = Me.ClientSize.Height - cmdSalva.Height - 1
+            cmdAnnulla.Top = Me.ClientSize.Height - cmdAnnulla.Height - 1
             ' Stretches each combo to the panel edge, less the scrollbar and a 2 px margin.
             CmbMacro.Width = DataPanel.Width - 2 - DataPanel.VScrollBarProperties.Width - CmbMacro.Left
             CmbSocieta.Width = DataPanel.Width - 2 - DataPanel.VScrollBarProperties.Width - CmbSocieta.Left

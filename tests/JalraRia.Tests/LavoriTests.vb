@@ -231,7 +231,8 @@ Public Class LavoriTests
 
     ''' <summary>
     ''' Two bank deposits through the editor, one changed and one deleted, with the footer total
-    ''' following the list; the deposit left names a venue with no collection, and prints.
+    ''' following the list inside the screen; the deposit left names a venue with no collection,
+    ''' and prints.
     ''' </summary>
     <Fact>
     Public Sub IVersamentiSiAggiungonoCambianoECancellanoColTotale()
@@ -252,6 +253,7 @@ Public Class LavoriTests
             u.Risposta = DialogResult.Yes
             Dim lista As New fMovimenti
             lista.AttivaForm("V")
+            Assert.True(lista.aListMenu.Bottom <= lista.ClientSize.Height And lista.aListMenu.Right <= lista.ClientSize.Width)
             ToccaBottone(lista, lista.aListMenu, 0, 1)
             ToccaBottone(lista, lista.aListMenu, 0, 1)
             Assert.Equal(FormatCurrency(350.5, 2), Piede(lista.aListMenu)(1))
