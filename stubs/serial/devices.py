@@ -77,77 +77,54 @@ def be(value, n):
 
 
 CENTS = {5: 1, 10: 2, 20: 3, 50: 4, 100: 5, 200: 6}   # coin value -> BAG_ number
-HOLES = {5: 2, 4: 3, 6: 4}                              # BAG_ number -> BAG_HOLE_ number
-READY, COUNTING, COUNTING_BAGS, BAG_FULL = 1, 3, 4, 5
+READY, COUNTING = 1, 3
 
 
 def creom(fd, path):
-    st = {'status': READY, 'hole': 0, 'clock': 0.0}
-    counts, memory, bagcount, limits = [0] * 8, [0] * 8, {}, {}
+    st = {'status': READY}
+    counts = [0] * 8
 
     def count_queue():
         coins = []
         for line in take_lines(path):
             value, _, n = line.partition(' ')
             coins += [value] * (int(n) if n.isdigit() else 1)
-        for i, value in enumerate(coins):
+        for value in coins:
             try:
                 bag = CENTS.get(round(float(value) * 100))
             except ValueError:
                 bag = None
-            hole = HOLES.get(bag)
-            if st['status'] == COUNTING_BAGS and limits.get(hole) and bagcount.get(hole, 0) >= limits[hole]:
-                st['status'], st['hole'] = BAG_FULL, hole
-                with open(path, 'a') as f:
-                    f.write(''.join(c + '\n' for c in coins[i:]))
-                log('bag full, hole', hole, 'coins left queued', len(coins) - i)
-                break
             if bag is None:
                 log('coin refused', value)
                 continue
             counts[bag] += 1
-            memory[bag] += 1
-            bagcount[hole] = bagcount.get(hole, 0) + 1
         if coins:
             log('counted, totals 0.05 to 2.00:', counts[1:7])
 
     def answer(cmd, data):
-        now = time.localtime(time.time() + st['clock'])
-        date = [now.tm_mday, now.tm_mon] + be(now.tm_year, 2) + [now.tm_hour, now.tm_min]
         ack = 0
         if cmd == 10:
-            return [st['status'], 0, st['hole'], 0]
-        if cmd in (11, 12):
+            return [st['status'], 0, 0, 0]
+        if cmd == 11:
             if st['status'] != READY:
                 return [1]
-            st['status'] = COUNTING if cmd == 11 else COUNTING_BAGS
-            if cmd == 12 and data[0] == 0:
-                bagcount.clear()
+            st['status'] = COUNTING
         elif cmd == 13:
-            if st['status'] not in (COUNTING, COUNTING_BAGS, BAG_FULL):
+            if st['status'] != COUNTING:
                 return [1]
-            st['status'], st['hole'] = READY, 0
-        elif cmd == 14:
-            log('test procedure')
+            st['status'] = READY
         elif cmd == 15:
             counts[:] = [0] * 8
-            bagcount.clear()
-            st['status'], st['hole'] = READY, 0
-        elif cmd in (16, 17, 48):
-            totals = memory if cmd == 48 else [v if data[0] in (0, i) else 0 for i, v in enumerate(counts)]
-            return [ack] + sum((be(v, 4) for v in totals[1:8]), []) + (date if cmd == 17 else [])
-        elif cmd == 49:
-            memory[:] = [0] * 8
+            st['status'] = READY
+        elif cmd == 17:
+            now = time.localtime()
+            date = [now.tm_mday, now.tm_mon] + be(now.tm_year, 2) + [now.tm_hour, now.tm_min]
+            totals = [v if data[0] in (0, i) else 0 for i, v in enumerate(counts)]
+            return [ack] + sum((be(v, 4) for v in totals[1:8]), []) + date
         elif cmd == 53:
             log('print:', ', '.join('%s x %d' % (v / 100, counts[b]) for v, b in CENTS.items()))
-        elif cmd == 64:
-            return [ack] + date
-        elif cmd == 65:
-            st['clock'] = time.mktime((data[2] * 256 + data[3], data[1], data[0], data[4], data[5], 0, 0, 0, -1)) - time.time()
         elif cmd == 96:
-            limits[data[0]] = data[1] * 256 + data[2]
-        elif cmd == 97:
-            counts[7] = memory[7] = data[0] << 24 | data[1] << 16 | data[2] << 8 | data[3]
+            log('bag', data[0], 'holds', data[1] * 256 + data[2], 'coins')
         else:
             return None
         return [ack]
@@ -174,7 +151,7 @@ def creom(fd, path):
             log('command', pkt[2], pkt[3:n - 3].hex(), '->', data)
             if data is not None:
                 os.write(fd, frame(pkt[2], data))
-        if st['status'] in (COUNTING, COUNTING_BAGS):
+        if st['status'] == COUNTING:
             count_queue()
 
 
