@@ -80,7 +80,6 @@ namespace LiveUpdateServer
                 case "requestNewLicense": Reply(stream, "200 OK", "text/xml", "<response></response>"); break;
                 case "checkLicense": Reply(stream, "200 OK", "text/xml", "<response><newToken>INVALID</newToken></response>"); break;
                 case "activateProduct": Reply(stream, "200 OK", "text/xml", "<response><status>ER</status><license></license></response>"); break;
-                case "uploadProduct": Reply(stream, "200 OK", "text/xml", "<response></response>"); break;
                 case "getAvailableProducts": Reply(stream, "200 OK", "text/xml", Catalogue(folder)); break;
                 case "getProduct":
                     query.TryGetValue("product", out product);
