@@ -2,8 +2,8 @@
  * declare, built as libcoredll.so and libCoredll.so (the code spells the name both ways).
  *   GetDiskFreeSpaceEx   the real free space (statvfs) of the folder asked; a CE path's
  *                        backslashes become slashes, so "\" is the host's root, as under MONO_IOMAP
- *   SystemParametersInfo SPI_GETPLATFORMTYPE (257) and SPI_GETOEMINFO (258) give what uname
- *                        reports ("Linux", "Linux x86_64"); other actions return FALSE
+ *   SystemParametersInfo SPI_GETOEMINFO (258) gives what uname reports ("Linux x86_64");
+ *                        other actions return FALSE
  *   Sleep                really sleeps
  *   SetLocalTime         never changes the clock: it appends the requested local time,
  *                        "YYYY-MM-DD HH:MM:SS.mmm", to clock.txt in DEVICE_DIR (default ./device) */
@@ -27,8 +27,8 @@ BOOL SystemParametersInfo(uint32_t action, uint32_t param, char *pv, uint32_t wi
 {
     struct utsname u;
     char text[200];
-    if (!pv || uname(&u) != 0 || (action != 257 && action != 258)) return 0;
-    snprintf(text, sizeof text, action == 257 ? "%s" : "%s %s", u.sysname, u.machine);
+    if (!pv || uname(&u) != 0 || action != 258) return 0;
+    snprintf(text, sizeof text, "%s %s", u.sysname, u.machine);
     put(pv, param, text);
     return 1;
 }
