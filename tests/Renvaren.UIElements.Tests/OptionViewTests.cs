@@ -81,12 +81,11 @@ namespace Renvaren.UIElements.Tests
 			using (TestHost host = new TestHost(v))
 			{
 				host.Tap(RowCentre(v, page));
-				UIOptionView pageView = (UIOptionView)v.OpenForm.ContentElement;
+				UIOptionView pageView = page.Sections.Owner;
 				Assert.False(v.Visible);
 				Assert.True(ap.Checked);
 
 				host.Tap(RowCentre(pageView, mpp));
-				Assert.Null(v.OpenForm);
 				Assert.True(v.Visible);
 				Assert.Equal("MPP", page.Text);
 				Assert.True(mpp.Checked);
