@@ -236,7 +236,6 @@ Public Class fListaLocali
                 btnIndexDelete = 8
             Case "T"
                 Me.Text = "To Do (" & MyJobTodo.Count & ")"
-                btnIndexEdit = 7
                 btnIndexDelete = 8
         End Select
 
