@@ -1,13 +1,11 @@
-Option Strict Off
-Option Explicit On
 Imports System.IO
 Imports System.Reflection
 Imports System.Security.Cryptography
 Imports System.Text
 
 ' key.dat: the device's own copy of the licence code, kept by md_clsLicenza in JalraRia and in PalmLiveUpdate
-' (002 compiles this same file). The text is sealed with this device's data-protection key (ProtectedData, no key
-' in the code), so the file reads back only on the device that wrote it; "" when it is missing or unreadable.
+' (002 compiles this same file). The text is sealed with the user account's data-protection key (ProtectedData,
+' CurrentUser scope; no key in the code), so only that account reads it back; "" when missing or unreadable.
 Public Class md_clsGarveDex
 
     Private Function getCryptedPathFileName(ByVal fileName As String) As String
