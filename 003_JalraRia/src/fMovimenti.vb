@@ -91,7 +91,6 @@ Public Class fMovimenti
                 Dim myMovimento As New md_clsMovimento
                 myMovimento.Tipo = TipoMovimento
                 DtlForm.AttivaForm(myMovimento, 0)
-                ListaFill()
             Case ""
                 Exit Sub
             Case Else
@@ -110,7 +109,6 @@ Public Class fMovimenti
                     Dim myMovimento As New md_clsMovimento
                     myMovimento = MyJobMovimenti(WorkKey)
                     DtlForm.AttivaForm(myMovimento, 0)
-                    ListaFill()
                     Cursor.Current = Cursors.Default
                 ElseIf e.CellIndex = 9 Then
                     'cancella
@@ -124,7 +122,7 @@ Public Class fMovimenti
         End Select
     End Sub
 
-    Private Sub fMovimenti_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+    Private Sub fMovimenti_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus, Me.Activated
         If ToLoad Then
             ' Cleared before refilling so each save or cancel in the detail form causes one
             ' rebuild only.

@@ -197,7 +197,7 @@ Public Class LavoriTests
             scheda.txtLettura.Text = CodiceQr
             Attendi(Function() scheda.txtString.Text <> "")
             scheda.cmdSalva.PerformClick()
-            lista.GetType().GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(lista, New Object() {EventArgs.Empty})
+            Attiva(lista)
             Assert.Equal(2, lista.aListMenu.DataRows.Count)
         End Using
         GenFileManager.LoadFileWork(0, 0)
@@ -250,6 +250,7 @@ Public Class LavoriTests
             lista.AttivaForm("V")
             ToccaBottone(lista, lista.aListMenu, 0, 1)
             ToccaBottone(lista, lista.aListMenu, 0, 1)
+            Attiva(lista)
             Assert.Equal(FormatCurrency(350.5, 2), Piede(lista.aListMenu)(1))
             ToccaBottone(lista, lista.aListMenu, 2, 8)
             ToccaBottone(lista, lista.aListMenu, 1, 9)
@@ -546,6 +547,13 @@ Friend Module Pacchetto
     ''' </summary>
     Public Sub ToccaBottone(ByVal f As Form, ByVal Lista As AdvancedList, ByVal Riga As Integer, ByVal Cella As Integer)
         f.GetType().GetMethod(Lista.Name & "_ButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {Lista, New CellEventArgs(Lista.DataRows(Riga), Riga, Cella)})
+    End Sub
+
+    ''' <summary>
+    ''' The activation that a window manager gives a screen when the one over it closes.
+    ''' </summary>
+    Public Sub Attiva(ByVal f As Form)
+        f.GetType().GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {EventArgs.Empty})
     End Sub
 
     Public Function Chiavi(ByVal Lista As AdvancedList) As String()
