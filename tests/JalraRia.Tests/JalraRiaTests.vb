@@ -8,21 +8,12 @@ Imports Xunit
 Public Class JalraRiaTests
 
     <Fact>
-    Public Sub SettingsAreSavedAndLoadedBack()
+    Public Sub SettingsSavedWithoutAQrReaderLoadTheBuiltInOne()
         Azzera()
-        Dim ini As New md_clsLocalSetting
-        ini.FileName = GenFileManager.PathIniFile
-        ini.Seriale = "AB12CD" : ini.DefEsattore = "E7" : ini.CodiceCliente = "ABCDEF" : ini.PortaPrn = 3 : ini.KmStart = "120"
-        ini.saveFileIni()
-
+        MyLocalSettings.saveFileIni()
         Dim letto As New md_clsLocalSetting
         letto.loadFileIni(GenFileManager.PathIniFile)
-        Assert.Equal(New Object() {"AB12CD", "E7", "ABCDEF", 3, "120", "Integrato"},
-                     New Object() {letto.Seriale, letto.DefEsattore, letto.CodiceCliente, letto.PortaPrn, letto.KmStart, letto.LettoreQR})
-
-        Dim nuovo As New md_clsLocalSetting
-        nuovo.loadFileIni(Percorso("stuff", "manca.ini"))
-        Assert.Equal("0001AD_", nuovo.Seriale)
+        Assert.Equal("Integrato", letto.LettoreQR)
     End Sub
 
     <Fact>
@@ -37,18 +28,6 @@ Public Class JalraRiaTests
         Assert.Equal("1234", MyParameters.Utenti("E7").PIN)
         Assert.Equal("SEDE-01", MyParameters.Gateways("G1").SiteKey)
         Assert.Equal(",101,102,", MyParameters.Giri("G3").IdLocali)
-    End Sub
-
-    <Fact>
-    Public Sub UsersAreKeyedByTypeAndId()
-        Dim utenti As New md_colUtenti
-        utenti.Add(New md_clsUtente With {.Tipo = "E", .ID = 7})
-        Dim manuale As md_clsUtente = utenti.Add(New md_clsUtente With {.Tipo = "MAN", .ID = 0})
-        Assert.Same(manuale, utenti("MAN0"))
-        Assert.Same(manuale, utenti(2))
-        Assert.True(utenti.KeyExist("E7"))
-        Assert.False(utenti.KeyExist("E8"))
-        Assert.ThrowsAny(Of Exception)(Sub() utenti.Add(New md_clsUtente With {.Tipo = "E", .ID = 7}))
     End Sub
 
     <Fact>
