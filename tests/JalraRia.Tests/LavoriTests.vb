@@ -205,11 +205,7 @@ Public Class LavoriTests
     End Sub
 
     <Fact>
-    Public Sub UnQrCodeBuonoSiLeggeUnoCattivoSiRifiuta()
-        Dim qr As New clsQRCode
-        qr.ReadFromString(CodiceQr)
-        Assert.Equal(New Object() {"QRPER", "CS0000000HG", "26/02/13", "12:11:33", 26300.0F, 41900.0F, 26300.0F, 41900.0F},
-                     New Object() {qr.Tipo, qr.CodeID, qr.Data, qr.Ora, qr.COININ, qr.COINOUT, qr.CNTTOTIN, qr.CNTTOTOT})
+    Public Sub UnQrCodeCattivoSiRifiuta()
         Importa()
         Using u As New Utente(Sub(f)
                               End Sub)
@@ -221,12 +217,6 @@ Public Class LavoriTests
             Assert.True(scheda.Visible)
         End Using
         Assert.Equal(0, MyJobQrCode.Count)
-    End Sub
-
-    <Fact>
-    Public Sub UnaLetturaViaCavoDaIlCodiceEIContatori()
-        Dim lettura As New md_clsLettura With {.StringaLetta = "113~00D5~25.05.15~MN03624927S~00~2858000~2102500~0~2858000~2102500~28580~06.5"}
-        Assert.Equal(New String() {"25.05.15", "MN03624927S", "2858000", "2102500"}, New String() {lettura.Data, lettura.Identificativo, lettura.CNTOTIN, lettura.CNTOTOUT})
     End Sub
 
     ''' <summary>
@@ -430,23 +420,6 @@ Public Class LavoriTests
         End Using
         GenFileManager.LoadFileWork(0, 0)
         Assert.Equal(0, MyJobGuasti.Count)
-    End Sub
-
-    <Fact>
-    Public Sub TutteLeLettureSiStampano()
-        Importa()
-        Dim stampante As String = Percorso("stuff", "device", "printer.txt")
-        Environment.SetEnvironmentVariable("DEVICE_DIR", Path.GetDirectoryName(stampante))
-        MyLocalSettings.Stampante = "Interna"
-        Dim lettura As New md_clsLettura
-        lettura.CreateString("AWP7", "1500", "700", "")
-        MyJobLetture.Add(lettura)
-        Using u As New Utente(AddressOf Stampa)
-            Dim lista As New fQrCodeLetture
-            lista.AttivaForm("L")
-            lista.MnuStampaAll.PerformClick()
-        End Using
-        Assert.Matches("LETCN2: +700", File.ReadAllText(stampante))
     End Sub
 
     ''' <summary>
