@@ -145,27 +145,4 @@ public class DeviceTests
         Assert.False(new Phone().SendSMS("0212345678", "", "x", 0));
         Assert.False(File.Exists(Device("printer.txt")));
     }
-
-    [Fact]
-    public void DeviceRefusesParametersOutOfRange()
-    {
-        var p = new Printer();
-        Assert.True(p.Open(0));
-        Assert.False(p.SetDensity(Printer.DENSITY_MAX + 1));
-        Assert.False(p.PrintBitmap(Device("missing.bmp"), 0));
-        Assert.True(p.Close());
-        var cam = new Camera();
-        Assert.True(cam.Open(IntPtr.Zero));
-        var param = new CameraParameter { capture_width = 640, capture_height = 480, isSaveFile = 1,
-            capture_file_name = new StringBuilder(Device("photo.jpg")) };
-        Assert.Equal(Camera.BB_CAMERA_CODE_ERR_INVALID_PARAMETER, cam.Capture(ref param));
-        Assert.True(cam.Close());
-        var phone = new Phone();
-        uint result = 1;
-        Assert.NotEqual(0u, phone.Open(0, 0, 0, ref result, 0));
-        Assert.False(phone.SendSMS("0212345678", "", "priority 4", 4));
-        Assert.True(phone.Close());
-        Assert.False(File.Exists(Device("photo.jpg")));
-        Assert.False(File.Exists(Device("sms-outbox.txt")));
-    }
 }

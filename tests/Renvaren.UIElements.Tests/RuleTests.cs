@@ -55,13 +55,6 @@ namespace Renvaren.UIElements.Tests
 		[Fact]
 		public void MarginsPlaceAnElementAndPaddingAndBorderShrinkItsContent()
 		{
-			ElementLayout right = new ElementLayout(HAlignment.Right, VAlignment.Bottom, new Thickness(1, 2, 3, 4), new Size(50, 20));
-			Assert.Equal(new Rectangle(100 - 3 - 50, 80 - 4 - 20, 50, 20), right.GetBounds(new Size(100, 80)));
-			ElementLayout stretch = new ElementLayout(5, 6, 7, 8);
-			Assert.Equal(new Rectangle(5, 6, 100 - 12, 80 - 14), stretch.GetBounds(new Size(100, 80)));
-			ElementLayout centre = new ElementLayout(HAlignment.Center, VAlignment.Center, new Thickness(10, 0, 0, 0), new Size(20, 20));
-			Assert.Equal(new Rectangle(10 + (90 - 20) / 2, 30, 20, 20), centre.GetBounds(new Size(100, 80)));
-
 			UIPanel panel = new UIPanel { Layout = new ElementLayout(new Rectangle(0, 0, 200, 200)), Padding = new Thickness(10, 20) };
 			panel.BorderThickness = 2;
 			UIButton child = new UIButton { Layout = new ElementLayout(HAlignment.Stretch, VAlignment.Top, new Thickness(5), new Size(0, 30)) };

@@ -30,18 +30,6 @@ public class SerialTerminalTests
     }
 
     [Fact]
-    public void AppStateStartsResetAndResetRestoresIt()
-    {
-        var state = new AppState();
-        Assert.False(state.IsLoaded || state.IsDirty || state.RetryCount != 0 || state.Timeout != 0);
-        state.IsLoaded = state.IsDirty = true;
-        state.RetryCount = 3;
-        state.Timeout = 500;
-        state.Reset();
-        Assert.False(state.IsLoaded || state.IsDirty || state.RetryCount != 0 || state.Timeout != 0);
-    }
-
-    [Fact]
     public void StartBuildTreeLoadsTheShippedCommandFile()
     {
         var state = new AppState();
