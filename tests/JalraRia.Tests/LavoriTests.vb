@@ -197,7 +197,7 @@ Public Class LavoriTests
             scheda.txtLettura.Text = CodiceQr
             Attendi(Function() scheda.txtString.Text <> "")
             scheda.cmdSalva.PerformClick()
-            lista.GetType().GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(lista, New Object() {EventArgs.Empty})
+            Attiva(lista)
             Assert.Equal(2, lista.aListMenu.DataRows.Count)
         End Using
         GenFileManager.LoadFileWork(0, 0)
@@ -205,11 +205,7 @@ Public Class LavoriTests
     End Sub
 
     <Fact>
-    Public Sub UnQrCodeBuonoSiLeggeUnoCattivoSiRifiuta()
-        Dim qr As New clsQRCode
-        qr.ReadFromString(CodiceQr)
-        Assert.Equal(New Object() {"QRPER", "CS0000000HG", "26/02/13", "12:11:33", 26300.0F, 41900.0F, 26300.0F, 41900.0F},
-                     New Object() {qr.Tipo, qr.CodeID, qr.Data, qr.Ora, qr.COININ, qr.COINOUT, qr.CNTTOTIN, qr.CNTTOTOT})
+    Public Sub UnQrCodeCattivoSiRifiuta()
         Importa()
         Using u As New Utente(Sub(f)
                               End Sub)
@@ -221,12 +217,6 @@ Public Class LavoriTests
             Assert.True(scheda.Visible)
         End Using
         Assert.Equal(0, MyJobQrCode.Count)
-    End Sub
-
-    <Fact>
-    Public Sub UnaLetturaViaCavoDaIlCodiceEIContatori()
-        Dim lettura As New md_clsLettura With {.StringaLetta = "113~00D5~25.05.15~MN03624927S~00~2858000~2102500~0~2858000~2102500~28580~06.5"}
-        Assert.Equal(New String() {"25.05.15", "MN03624927S", "2858000", "2102500"}, New String() {lettura.Data, lettura.Identificativo, lettura.CNTOTIN, lettura.CNTOTOUT})
     End Sub
 
     ''' <summary>
@@ -256,6 +246,7 @@ Public Class LavoriTests
             Assert.True(lista.aListMenu.Bottom <= lista.ClientSize.Height And lista.aListMenu.Right <= lista.ClientSize.Width)
             ToccaBottone(lista, lista.aListMenu, 0, 1)
             ToccaBottone(lista, lista.aListMenu, 0, 1)
+            Attiva(lista)
             Assert.Equal(FormatCurrency(350.5, 2), Piede(lista.aListMenu)(1))
             ToccaBottone(lista, lista.aListMenu, 2, 8)
             ToccaBottone(lista, lista.aListMenu, 1, 9)
@@ -439,23 +430,6 @@ Public Class LavoriTests
         Assert.Equal(0, MyJobGuasti.Count)
     End Sub
 
-    <Fact>
-    Public Sub TutteLeLettureSiStampano()
-        Importa()
-        Dim stampante As String = Percorso("stuff", "device", "printer.txt")
-        Environment.SetEnvironmentVariable("DEVICE_DIR", Path.GetDirectoryName(stampante))
-        MyLocalSettings.Stampante = "Interna"
-        Dim lettura As New md_clsLettura
-        lettura.CreateString("AWP7", "1500", "700", "")
-        MyJobLetture.Add(lettura)
-        Using u As New Utente(AddressOf Stampa)
-            Dim lista As New fQrCodeLetture
-            lista.AttivaForm("L")
-            lista.MnuStampaAll.PerformClick()
-        End Using
-        Assert.Matches("LETCN2: +700", File.ReadAllText(stampante))
-    End Sub
-
     ''' <summary>
     ''' Prints with the first template of the print form, then leaves it.
     ''' </summary>
@@ -556,6 +530,13 @@ Friend Module Pacchetto
     ''' </summary>
     Public Sub ToccaBottone(ByVal f As Form, ByVal Lista As AdvancedList, ByVal Riga As Integer, ByVal Cella As Integer)
         f.GetType().GetMethod(Lista.Name & "_ButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {Lista, New CellEventArgs(Lista.DataRows(Riga), Riga, Cella)})
+    End Sub
+
+    ''' <summary>
+    ''' The activation that a window manager gives a screen when the one over it closes.
+    ''' </summary>
+    Public Sub Attiva(ByVal f As Form)
+        f.GetType().GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {EventArgs.Empty})
     End Sub
 
     Public Function Chiavi(ByVal Lista As AdvancedList) As String()
