@@ -52,7 +52,7 @@ Public Class MoneyGateTests
         Assert.Equal(Sede.Indirizzo, MyParameters.Gateways("MAN").URL)
         Assert.Equal("E7", MyLocalSettings.DefEsattore)
         Assert.True(MyLocaliLst.KeyExist("L101"))
-        Assert.False(MyLocaliLst.KeyExist("L102"))
+        Assert.True(MyLocaliLst.KeyExist("L102"))
         Assert.Equal(9001, MyJobGuasti(1).IdGuasto)
         Assert.Equal(7001, MyJobMove(1).PianificazioneId)
         Assert.True(File.Exists(Percorso("stuff", "print", "template_0.mdp")))
@@ -123,6 +123,7 @@ Public Class MoneyGateTests
     Public Sub AggiornaSendsTheWorkThenMergesNewFaultsAndFetchesTheirVenue()
         Using u As New Utente(Sub(f)
                               End Sub)
+            SenzaIlLocale102()
             Ricevi()
             ' The head office adds venue 102 to the round and opens a fault there.
             Sede.Modifica("PARAM", Function(x) x.Replace(",101,</IDSLOC>", ",101,102,</IDSLOC>"))
@@ -174,6 +175,7 @@ Public Class MoneyGateTests
     Public Sub SearchWithTheHeadOfficeListsRemoteVenuesAndATapFetchesOne()
         Using u As New Utente(Sub(f)
                               End Sub)
+            SenzaIlLocale102()
             Ricevi()
             MyLocalSettings.EnableMoneyGateSearch = 1
             Dim lista As New fListaLocali
@@ -212,6 +214,7 @@ Public Class MoneyGateTests
     Public Sub MachineHistoryComesFromTheHeadOfficeWhenTheDeviceHasNone()
         Using u As New Utente(Sub(f)
                               End Sub)
+            SenzaIlLocale102()
             Ricevi()
             GenFileManager.AddLocaleUpdate(102)
             Dim guasto As New fdtlGuasto
@@ -318,6 +321,13 @@ Public Class MoneyGateTests
         Attendi(Function() Not ws.isBusy)
         Assert.True(GenFileManager.WsGetASO(ws.WsContent))
         Assert.True(GenFileManager.workIsLoaded)
+    End Sub
+
+    ''' <summary>
+    ''' The head office's rounds leave venue 102 out, so the device has not got it.
+    ''' </summary>
+    Private Sub SenzaIlLocale102()
+        Sede.Modifica("PARAM", Function(x) x.Replace(",101,102,", ",101,"))
     End Sub
 
     ''' <summary>
