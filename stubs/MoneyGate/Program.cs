@@ -118,8 +118,9 @@ namespace MoneyGate
             }
         }
 
-        // The day's package: parameters, the user's rounds for that day, their venues with faults and
-        // moves, the warehouse, the maintenance history of the machines sent, and the print templates.
+        // The day's package: parameters, the user's rounds for that day, their venues with faults,
+        // moves and to-dos, the warehouse, the maintenance history of the machines sent, the print
+        // templates and the head office's messages.
         static XmlElement GetAso(XmlDocument doc, XmlDocument param, XmlNode user, string day)
         {
             var aso = Root(doc, "ASO");
@@ -132,6 +133,8 @@ namespace MoneyGate
             foreach (var round in rounds) Add(Add(gl, "GLI"), "ID", Value(round, "ID"));
             var venues = VenuesOf(rounds);
             AddWork(aso, venues);
+            var todos = Add(aso, "TD");
+            foreach (var todo in Items(Load("TD"), "TD/TDI").Where(t => venues.Contains(Value(t, "IDLOC")))) Copy(todos, todo);
             var locali = Add(aso, "LOCALI");
             foreach (var venue in Items(Load("LOCALI"), "LOCALI/L").Where(l => venues.Contains(Value(l, "ID")))) Copy(locali, venue);
             var magaz = Load("MAGAZ");
@@ -141,6 +144,8 @@ namespace MoneyGate
             foreach (var item in Items(Load("MANUT"), "MANUT/MAN/MANI").Where(i => machines.Contains(Value(i, "IDAPP") + "|" + Value(i, "CAT")))) Copy(man, item);
             var templates = Load("TEMPLATE");
             if (templates != null) Copy(aso, templates.DocumentElement);
+            var messages = Load("MSG");
+            if (messages != null) Copy(aso, messages.DocumentElement);
             return aso;
         }
 

@@ -55,6 +55,8 @@ Public Class MoneyGateTests
         Assert.True(MyLocaliLst.KeyExist("L102"))
         Assert.Equal(9001, MyJobGuasti(1).IdGuasto)
         Assert.Equal(7001, MyJobMove(1).PianificazioneId)
+        Assert.Equal(New String() {"101 Controllare insegna", "102 Ritirare il contratto firmato"}, Enumerable.Range(1, MyJobTodo.Count).Select(Function(i) MyJobTodo(i).Idlocale & " " & MyJobTodo(i).Descrizione))
+        Assert.Equal(New String() {"OUT Passare in ufficio per il nuovo listino", "OUT Da lunedi il giro Torino parte alle 8"}, Enumerable.Range(1, MyMessage.Count).Select(Function(i) MyMessage(i).Direzione & " " & MyMessage(i).Messaggio))
         Assert.True(File.Exists(Percorso("stuff", "print", "template_0.mdp")))
         Assert.Empty(Directory.GetFiles(Percorso("stuff", "in")))
     End Sub
