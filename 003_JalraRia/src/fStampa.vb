@@ -281,7 +281,7 @@ Public Class fStampa
         End If
         For i = stRow To EnRow
             O = MyJobLetture.Item(i)
-            CurTemplate.AddData("LETTDATA", MAIN_FormatData(O.Data), Riga, 0)
+            CurTemplate.AddData("LETTDATA", MAIN_FormatData(O.DataLettura), Riga, 0)
             CurTemplate.AddData("LETTTIPO", O.Tipo, Riga, 0)
             CurTemplate.AddData("LETIDE", O.Identificativo, Riga, 0)
             CurTemplate.AddData("LETCN1", O.CNTOTIN, Riga, 0)

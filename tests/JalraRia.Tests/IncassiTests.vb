@@ -57,7 +57,7 @@ Friend Module Giro
         "<ELI><KY>E2</KY><TG>BCLOC</TG><AL>C</AL><FS>N</FS></ELI></EL></BKI></BK></PRN>"
 
     Public Const ListaLetture As String = "<PRN><TITLE>Letture</TITLE><AREA>LET</AREA><BK>" &
-        "<BKI><KY>B1</KY><TG>DM</TG><EL><ELI><KY>E1</KY><TG>LETIDE</TG><AL>L</AL><FS>N</FS></ELI>" &
+        "<BKI><KY>B1</KY><TG>DM</TG><EL><ELI><KY>E0</KY><TG>LETTDATA</TG><AL>L</AL><FS>N</FS></ELI><ELI><KY>E1</KY><TG>LETIDE</TG><AL>L</AL><FS>N</FS></ELI>" &
         "<ELI><KY>E2</KY><TG>LETCN1</TG><CP>IN</CP><AL>R</AL><FS>N</FS></ELI>" &
         "<ELI><KY>E3</KY><TG>LETCN2</TG><CP>OUT</CP><AL>R</AL><FS>N</FS></ELI></EL></BKI></BK></PRN>"
 
@@ -386,7 +386,7 @@ Public Class IncassiTests
 
     ''' <summary>
     ''' "Stampa" on the collected venue fills the receipt and sends it to the built-in printer,
-    ''' keeping a spool copy; the readings list prints both counters of each reading.
+    ''' keeping a spool copy; the readings list prints the date and both counters of each reading.
     ''' </summary>
     <Fact>
     Public Sub PrintTemplatesAreFilledAndSentToTheBuiltInPrinter()
@@ -410,7 +410,7 @@ Public Class IncassiTests
         Assert.Equal(New String() {"[opt 0x10]" & Space(12) & "RICEVUTA", "Locale: Bar Centrale",
                                    "IDA5001 AWP Uno", "Esattore" & Space(18) & "100,00", "IDA5002 AWP Due", "Esattore" & Space(18) & "128,00",
                                    "[opt 0x10]TOTALE" & Space(20) & "228,00", "[barcode 0x49 h=75 w=3 align=2] LOC00000101"}, righe.Take(8).Select(Function(r) r.Split(vbLf)(0)))
-        Assert.Contains("IDA5001" & vbCrLf & "IN" & Space(24) & "150000" & vbCrLf & "OUT" & Space(23) & "115000" & vbCrLf, Stampato())
+        Assert.Contains("15/12/2026" & vbCrLf & "IDA5001" & vbCrLf & "IN" & Space(24) & "150000" & vbCrLf & "OUT" & Space(23) & "115000" & vbCrLf, Stampato())
         Assert.Contains("<PRN>LLRICEVUTA", File.ReadAllText(Directory.GetFiles(Percorso("stuff", "spool"), "prn_INC*.spool").Single()).Replace(" ", ""))
     End Sub
 End Class
