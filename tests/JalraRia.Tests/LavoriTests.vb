@@ -243,6 +243,7 @@ Public Class LavoriTests
             u.Risposta = DialogResult.Yes
             Dim lista As New fMovimenti
             lista.AttivaForm("V")
+            lista.Size = New Drawing.Size(240, 320)
             Assert.True(lista.aListMenu.Bottom <= lista.ClientSize.Height And lista.aListMenu.Right <= lista.ClientSize.Width)
             ToccaBottone(lista, lista.aListMenu, 0, 1)
             ToccaBottone(lista, lista.aListMenu, 0, 1)
