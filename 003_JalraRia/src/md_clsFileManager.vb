@@ -522,8 +522,6 @@ Public Class md_clsFileManager
 					w_XmlWr.WriteEndElement()
 				End If
 
-				If MyMessage.DaInviare > 0 Then MyMessage.SetXMLMsg(w_XmlWr, True)
-
 				' Profiles come from MyParameters, not from the work data. They are written only
 				' to the work file: WsSendWorkData sends neither PR nor SAC.
 				If MyParameters.Profili.Count > 0 Then
@@ -2399,7 +2397,8 @@ Public Class md_clsFileManager
 
 	''' <summary>
 	''' Builds the end-of-work upload from the work file on disk, not from memory, so unsaved
-	''' changes are left out; SaveFileWork has to run first. workIsLoaded is cleared and not set
+	''' changes are left out; SaveFileWork has to run first. The messages still to send, which the
+	''' message file keeps, are added from memory. workIsLoaded is cleared and not set
 	''' again here.
 	''' </summary>
 	Public Function WsSendWorkComplete() As String
@@ -2421,6 +2420,11 @@ Public Class md_clsFileManager
 
 			'Parte principale
 			stringWriter.Append(MyXML.SelectSingleNode("WORK").InnerXml)
+			If MyMessage.DaInviare > 0 Then
+				Using MsgWriter As XmlWriter = XmlWriter.Create(stringWriter, New XmlWriterSettings With {.ConformanceLevel = ConformanceLevel.Fragment})
+					MyMessage.SetXMLMsg(MsgWriter, True)
+				End Using
+			End If
 
 
 			Try

@@ -85,8 +85,9 @@ Public Class MoneyGateTests
 
     ''' <summary>
     ''' Work made on a day without venues is sent before the day is received again: a spare-part
-    ''' move, two activities or a message written on the device. The head office's own messages
-    ''' are not sent back, and alone they send nothing.
+    ''' move, two activities or a message written on the device, which outlives the day's package
+    ''' received after it. The head office's own messages are not sent back, and alone they send
+    ''' nothing.
     ''' </summary>
     <Theory>
     <InlineData("MA/MAI", 1)>
@@ -98,16 +99,17 @@ Public Class MoneyGateTests
                               End Sub)
             Sede.Modifica("GUASTI", Function(x) "<GUASTI/>")
             Sede.Modifica("MOVE", Function(x) "<MOVE/>")
+            MyMessage.Clear()
+            If Voci = "MSG/MSGI" And Quante > 0 Then MyMessage.Add(New md_clsMessaggio With {.Messaggio = "Serve un ricambio", .ToSend = 1})
+            MyMessage.saveMsgFile()
             Ricevi()
-            If Voci = "MSG/MSGI" Then MyMessage.Add(New md_clsMessaggio With {.Direzione = "OUT", .Messaggio = "Passare in ufficio"})
             For i As Integer = 1 To Quante
                 Select Case Voci
                     Case "MA/MAI" : MyJobRicambiMove.Add(New md_clsRicambioMovimento With {.CodiceRicambio = "R77", .CodiceProvenienza = "MAG", .ToSend = 1})
                     Case "AT/ATI" : MyJobAttivita.Add(New md_clsAttivita With {.Idlocale = 101, .Descrizione = "Pulizia " & i})
-                    Case "MSG/MSGI" : MyMessage.Add(New md_clsMessaggio With {.Messaggio = "Serve un ricambio", .ToSend = 1})
                 End Select
             Next
-            GenFileManager.SaveFileWork("Test")
+            If Voci <> "MSG/MSGI" Then GenFileManager.SaveFileWork("Test")
             Dim s As fSincronizzazione = Sincronizzazione()
             Sincronizza(s.CmdInizializza)
             Attendi(Function() Fine(s))
