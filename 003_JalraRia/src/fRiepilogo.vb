@@ -93,6 +93,9 @@ Public Class fRiepilogo
 
 
         End Select
+        ' The list utilities anchor the list to nothing, which under Mono moves it as the form
+        ' takes its size; here it keeps its place below the title.
+        Me.aListMenu.Anchor = AnchorStyles.Top Or AnchorStyles.Left
 
     End Sub
 
