@@ -122,7 +122,9 @@ Public Class fMovimenti
         End Select
     End Sub
 
-    Private Sub fMovimenti_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus, Me.Activated
+    ' The editor is modal: when it closes, Mono activates neither this form nor gives it the
+    ' focus, which goes back to the list.
+    Private Sub fMovimenti_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus, Me.Activated, aListMenu.GotFocus
         If ToLoad Then
             ' Cleared before refilling so each save or cancel in the detail form causes one
             ' rebuild only.
