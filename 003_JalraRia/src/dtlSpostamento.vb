@@ -53,8 +53,8 @@ Public Class dtlSpostamento
     End Sub
 
     ''' <summary>
-    ''' Passes the counter fields to Add, not the counter objects, for both the meter and hopper
-    ''' collections. Both collections are indexed from 1.
+    ''' Replaces Dest's meters and hopper counters with copies of the source's. Both collections are
+    ''' indexed from 1.
     ''' </summary>
     Private Sub CopySpostamento(ByRef source As md_clsSpostamento, ByRef Dest As md_clsSpostamento)
 
@@ -75,6 +75,8 @@ Public Class dtlSpostamento
         Dest.ToSend = source.ToSend
 
         Dim xC As Integer
+        Dest.Contatori.Clear()
+        Dest.ContatoriHopper.Clear()
         For xC = 1 To source.Contatori.Count()
             Dim oCont As md_clsContatore = source.Contatori(xC)
             Dest.Contatori.Add(oCont.Tipo, oCont.cnOld, oCont.cnNew, oCont.Prezzo)

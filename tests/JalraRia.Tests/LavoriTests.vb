@@ -117,6 +117,33 @@ Public Class LavoriTests
     End Sub
 
     ''' <summary>
+    ''' A move saved and opened again keeps the counter typed on it.
+    ''' </summary>
+    <Fact>
+    Public Sub UnoSpostamentoRiapertoSalvaIlContatoreCambiato()
+        Importa()
+        Using u As New Utente(Sub(f)
+                                  If TypeOf f Is dtlContatore Then
+                                      CType(f, dtlContatore).txtAttuale.Text = "740"
+                                      CType(f, dtlContatore).cmdSalva.PerformClick()
+                                  End If
+                              End Sub)
+            Dim lista As fListaLocali = ApriLista("S")
+            Utente.ToccaRiga(lista, lista.aListMenu, 1)
+            Dim scheda As dtlSpostamento = Aperta(Of dtlSpostamento)()
+            Utente.ToccaRiga(scheda, scheda.AListApparecchi, 0)
+            scheda.cmdSalva.PerformClick()
+            lista.AttivaForm("S")
+            Utente.ToccaRiga(lista, lista.aListMenu, 0)
+            scheda = Aperta(Of dtlSpostamento)()
+            Utente.ToccaRiga(scheda, scheda.aListaVairiabili, scheda.aListaVairiabili.DataRows.Cast(Of Row).First(Function(r) r(r.FieldCount - 1) = "CN_C1").Index)
+            scheda.cmdSalva.PerformClick()
+        End Using
+        GenFileManager.LoadFileWork(0, 0)
+        Assert.Equal(New Object() {1, 740.0}, New Object() {MyJobMove.Count, MyJobMove(1).Contatori("C1").cnNew})
+    End Sub
+
+    ''' <summary>
     ''' An uninstall to the warehouse, a move from another venue, a save refused without a machine,
     ''' and the moves list searched by a venue's name.
     ''' </summary>
