@@ -32,16 +32,8 @@ Public Class MoneyGateTests
                                         g.txtAdress.Text = Sede.Indirizzo : g.txtUID.Text = "mrossi" : g.TxtUPWD.Text = "segreta" : g.TxtSK.Text = "SEDE-01"
                                         IsRegistered = True
                                         g.cmdSalva.PerformClick()
-                                    Case "fSincronizzazione"
-                                        Dim s As fSincronizzazione = f
-                                        Sincronizza(s.CmdInizializza)
-                                        Quando(Function() Fine(s), Sub() s.MnuBack.PerformClick())
-                                    Case "fLogin"
-                                        Dim login As fLogin = f
-                                        login.CmbUtenti.SelectedIndex = 0
-                                        login.TxtPin.Text = "1234"
-                                        login.cmdLogin.PerformClick()
                                     Case "fMain" : CType(f, fMain).MnuUscita.PerformClick()
+                                    Case Else : RiceviEAccedi(f)
                                 End Select
                             End Sub, Function(f) Not TypeOf f Is fMain OrElse CType(f, fMain).aListMenu.DataRows.Count > 0)
         Using u
@@ -120,6 +112,25 @@ Public Class MoneyGateTests
                 Assert.Equal(Quante, inviato.SelectNodes("UPLOAD/WORK/" & Voci & "[TOS='1']").Count)
             End If
             s.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A sync started from the messages' own menu reloads them under new keys, and the list is
+    ''' rebuilt when the screen comes back, so a row still opens.
+    ''' </summary>
+    <Fact>
+    Public Sub ASyncFromTheMessagesMenuRebuildsTheirList()
+        Using u As New Utente(AddressOf RiceviEAccedi)
+            Ricevi()
+            Dim lista As New fMessaggi
+            lista.AttivaForm()
+            lista.MnuSincronizzazione.PerformClick()
+            Attiva(lista)
+            ToccaBottone(lista, lista.aListMenu, 1, 7)
+            Assert.Equal("Passare in ufficio per il nuovo listino", Aperta(Of fDtlMessaggio)().txtMsg.Text)
+            Aperta(Of fDtlMessaggio)().Dispose()
+            lista.Dispose()
         End Using
     End Sub
 
@@ -402,6 +413,23 @@ Public Class MoneyGateTests
     Private Shared Sub Sincronizza(ByVal Bottone As Renvaren.Controls.OutlookControls.ImageButton)
         Bottone.PerformClick()
         IsRegistered = True
+    End Sub
+
+    ''' <summary>
+    ''' Plays the sync screen (Invia e Ricevi, then Back once it is done) and the login after it.
+    ''' </summary>
+    Private Shared Sub RiceviEAccedi(ByVal f As Form)
+        Select Case f.GetType().Name
+            Case "fSincronizzazione"
+                Dim s As fSincronizzazione = f
+                Sincronizza(s.CmdInizializza)
+                Quando(Function() Fine(s), Sub() s.MnuBack.PerformClick())
+            Case "fLogin"
+                Dim login As fLogin = f
+                login.CmbUtenti.SelectedIndex = 0
+                login.TxtPin.Text = "1234"
+                login.cmdLogin.PerformClick()
+        End Select
     End Sub
 
     ''' <summary>
