@@ -425,8 +425,12 @@ namespace Renvaren.Controls.AdvancedList
         {
             if (t.BackColor.A > 0) using (Brush b = new SolidBrush(t.BackColor)) g.FillRectangle(b, r);
             foreach (CellTemplate cell in t.CellTemplates)
-                if (cell.Visible)
-                    cell.Draw(g, new Rectangle(r.X + cell.Location.X, r.Y + cell.Location.Y, cell.Size.Width, cell.Size.Height), data, font);
+            {
+                // A cell reaching past the row's right edge is drawn to that edge, so right-aligned text ends in view.
+                int width = Math.Min(cell.Size.Width, r.Width - cell.Location.X);
+                if (cell.Visible && width > 0)
+                    cell.Draw(g, new Rectangle(r.X + cell.Location.X, r.Y + cell.Location.Y, width, cell.Size.Height), data, font);
+            }
         }
 
         protected override void OnPaint(PaintEventArgs e)
