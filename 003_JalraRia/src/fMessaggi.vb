@@ -91,7 +91,7 @@ Public Class fMessaggi
     End Sub
 
 
-    Private Sub fMovimentiRicambi_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus, MyBase.Activated, aListMenu.GotFocus
+    Private Sub fMovimentiRicambi_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus, MyBase.Activated
         If ToLoad Then
             ' The flag is cleared first, so the list is rebuilt only once after each return.
             ToLoad = False
@@ -124,8 +124,8 @@ Public Class fMessaggi
     End Sub
 
     Private Sub MnuSincronizzazione_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuSincronizzazione.Click
-        ToLoad = True
         DoSincronizzazione()
+        ListaFill()
     End Sub
 
     Private Sub MnuSetup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuSetup.Click

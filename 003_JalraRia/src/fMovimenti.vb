@@ -153,8 +153,8 @@ Public Class fMovimenti
         DoRiepilogo()
     End Sub
     Private Sub MnuSincronizzazione_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuSincronizzazione.Click
-        ToLoad = True
         DoSincronizzazione()
+        ListaFill()
     End Sub
     Private Sub MnuSetup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuSetup.Click
         DoSetup()

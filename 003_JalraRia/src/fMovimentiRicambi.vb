@@ -97,7 +97,7 @@ Public Class fMovimentiRicambi
     End Sub
 
 
-    Private Sub fMovimentiRicambi_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus, Me.Activated, aListMenu.GotFocus
+    Private Sub fMovimentiRicambi_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus, Me.Activated
         If ToLoad Then
             ToLoad = False
             ListaFill()
@@ -128,8 +128,8 @@ Public Class fMovimentiRicambi
     End Sub
 
     Private Sub MnuSincronizzazione_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuSincronizzazione.Click
-        ToLoad = True
         DoSincronizzazione()
+        ListaFill()
     End Sub
 
     Private Sub MnuSetup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuSetup.Click

@@ -100,7 +100,7 @@ Public Class fQrCodeLetture
         End If
 
     End Sub
-    Private Sub fqrCode_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus, Me.Activated, aListMenu.GotFocus
+    Private Sub fqrCode_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus, Me.Activated
         ' The flag is cleared before refilling, so each pending change reloads the list only once.
         If ToLoad Then
             ToLoad = False
@@ -128,8 +128,8 @@ Public Class fQrCodeLetture
         ModChiamate.DoRiepilogo()
     End Sub
     Private Sub MnuSincronizzazione_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuSincronizzazione.Click
-        ToLoad = True
         ModChiamate.DoSincronizzazione()
+        ListaFill()
     End Sub
     Private Sub MnuSetup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuSetup.Click
         ModChiamate.DoSetup()

@@ -117,7 +117,7 @@ Public Class MoneyGateTests
 
     ''' <summary>
     ''' A sync started from the messages' own menu reloads them under new keys, and the list is
-    ''' rebuilt when the screen comes back, so a row still opens.
+    ''' rebuilt when the sync screen closes, so a row still opens.
     ''' </summary>
     <Fact>
     Public Sub ASyncFromTheMessagesMenuRebuildsTheirList()
@@ -126,7 +126,6 @@ Public Class MoneyGateTests
             Dim lista As New fMessaggi
             lista.AttivaForm()
             lista.MnuSincronizzazione.PerformClick()
-            Attiva(lista)
             ToccaBottone(lista, lista.aListMenu, 1, 7)
             Assert.Equal("Passare in ufficio per il nuovo listino", Aperta(Of fDtlMessaggio)().txtMsg.Text)
             Aperta(Of fDtlMessaggio)().Dispose()
