@@ -315,17 +315,17 @@ namespace Cydevik.SELVEMEX.Printer
         }
 
         /// <summary>
-        /// The driver's result is discarded. This returns ERROR_NOT_OPENED when there is no handle
-        /// and 0 in every other case, including when the feed failed.
+        /// Returns ERROR_NOT_OPENED when there is no handle, otherwise the driver's result cast to
+        /// uint, which is 0 only when the feed succeeded.
         /// </summary>
         public uint FeedUntilMark() 
         {
             if (IsOpened() == false)
                 return ERROR_NOT_OPENED;
 
-            _BBPrinterFeedUntilMark(m_nPrinterHandle);
+            int errCode = _BBPrinterFeedUntilMark(m_nPrinterHandle);
             
-            return 0;
+            return (uint)errCode;
             
         }
 
