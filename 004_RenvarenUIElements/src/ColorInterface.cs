@@ -28,9 +28,9 @@ namespace Renvaren.UIElements
 			m_colorBoxSize = colorBox;
 			m_colorPickerMode = mode;
 
-			// SimpleList uses the default color list; every other mode given here uses the default
-			// color sets.
-			m_listView.DataSource = (m_colorPickerMode == ColorPickerMode.SimpleList) ? ColorList.DefaultColors : ColorList.DefaultColorSets;
+			// ColorSets uses the default color sets; every other mode given here uses the default
+			// color list.
+			m_listView.DataSource = (m_colorPickerMode == ColorPickerMode.ColorSets) ? ColorList.DefaultColorSets : ColorList.DefaultColors;
 		}
 
 		public ColorInterface(UIListView view, ColorList customData, Size colorBox)
