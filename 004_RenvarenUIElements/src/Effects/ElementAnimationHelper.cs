@@ -80,7 +80,7 @@ namespace Renvaren.UIElements.Effects
 		{
 			get
 			{
-				if (m_bbGrp == null)
+				if (m_bbGrp == null && m_ctrl != null)
 				{
 					m_backBuffer = VirtualBackBufferManager.GetBackBuffer("BackBuffer");
 					if (m_backBuffer != null)
