@@ -201,9 +201,8 @@ namespace Renvaren.UIElements
 		public void WriteXml(UIWriter writer, string name)
 		{
 			writer.WriteStartElement(name);
-			// A size of 100 is left out whatever the type, so an Absolute line of 100 pixels is
-			// read back as Percentage 100.
-			if (m_size != 100)
+			// A Percentage size of 100 is left out, because ReadXml restores it as the default.
+			if (m_size != 100 || this.m_valueType != GridLineValueType.Percentage)
 			{
 				if (this.m_valueType == GridLineValueType.Percentage)
 				{
