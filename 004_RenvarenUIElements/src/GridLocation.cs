@@ -183,9 +183,9 @@ namespace Renvaren.UIElements
 		/// <returns></returns>
         public override int GetHashCode()
         {
-			// The hash uses the raw spans, so two locations equal by == (span 0 and span 1) can
-			// hash differently.
-			return m_row ^ RotateLeft(m_column, 8) ^ RotateLeft(m_rowSpan, 16) ^ RotateLeft(m_columnSpan, 24);
+			// The hash uses the span getters, so two locations equal by == (span 0 and span 1)
+			// hash alike.
+			return m_row ^ RotateLeft(m_column, 8) ^ RotateLeft(RowSpan, 16) ^ RotateLeft(ColumnSpan, 24);
         }
 
         private int RotateLeft(int value, int nBits)
