@@ -138,6 +138,13 @@ namespace Renvaren.UIElements
 			base.OnRemoveComplete(index, value);
 		}
 
+		protected override void OnSetComplete(Int32 index, Object oldValue, Object newValue)
+		{
+			OnRemoveComplete(index, oldValue);
+			OnInsertComplete(index, newValue);
+			base.OnSetComplete(index, oldValue, newValue);
+		}
+
 		protected override void OnClear()
 		{
 			// Clear does not raise the remove-complete callbacks, so each section is reported by
