@@ -109,7 +109,9 @@ namespace Renvaren.UIElements.Themes
 			}
 			public virtual void WriteXml(UIWriter writer, string name)
 			{
-				// Value must not be null here, since its type is read before any check.
+				// A null value has nothing to write, so no element is written for it.
+				if (Value == null)
+					return;
 				System.Type valueType = Value.GetType();
 				// A nested style writes its own XML in place of a Property element.
 				if (Value is UIBaseStyle)
