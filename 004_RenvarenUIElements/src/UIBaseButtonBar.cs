@@ -204,6 +204,23 @@ namespace Renvaren.UIElements
 			}
 
 			/// <summary>
+			/// Called when an element has been replaced in the collection.
+			/// </summary>
+			/// <param name="index">index at which the element was replaced</param>
+			/// <param name="oldValue">The element that was replaced</param>
+			/// <param name="newValue">The new element</param>
+			protected override void OnSetComplete(int index, object oldValue, object newValue)
+			{
+				UIBarItem oldElement = oldValue as UIBarItem;
+				if (oldElement != null && m_owner != null)
+					((UIBaseButtonBar)m_owner).OnButtonRemoved(new UIBarItemEventArgs(oldElement));
+				UIBarItem newElement = newValue as UIBarItem;
+				if (newElement != null && m_owner != null)
+					((UIBaseButtonBar)m_owner).OnButtonAdded(new UIBarItemEventArgs(newElement));
+				base.OnSetComplete(index, oldValue, newValue);
+			}
+
+			/// <summary>
 			/// Called when the collection is about to be cleared. This process removes all objects.
 			/// </summary>
 			protected override void OnClear()
@@ -236,7 +253,7 @@ namespace Renvaren.UIElements
 							element.Dispose();
 					}
 				}
-				base.OnClear();
+				InnerList.Clear();
 			}
 
 			/// <summary>
