@@ -294,7 +294,7 @@ namespace Renvaren.UIElements
 							continue;
 						}
 					}
-					else if((skipValue == GetElementAtPointSkip.Disabled && child.IsEnabledVisible) ||
+					else if((skipValue == GetElementAtPointSkip.Disabled && !child.IsEnabledVisible) ||
 						(skipValue == GetElementAtPointSkip.Transparent && UIBrush.IsTransparentBrush(UIAppearance.GetBrush(child.m_baseAppearance.Normal))))
 						continue;
 
