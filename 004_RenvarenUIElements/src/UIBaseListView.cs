@@ -447,7 +447,7 @@ namespace Renvaren.UIElements
 		{
 			// The selected template wins over the alternate one. The alternate template is used
 			// for odd rows only when one is set.
-			if (itemIndex >= 0 && itemIndex == SelectedIndex)
+			if (itemIndex >= 0 && itemIndex == SelectedIndex && SelectedDataTemplate != null)
 				return SelectedDataTemplate;
 			// This tests slot 1 directly rather than through the virtual AlternateDataTemplate
 			// property.
@@ -1035,8 +1035,8 @@ namespace Renvaren.UIElements
 			int row, col;
 			if (TouchScrollDirection == ScrollDirection.Horizontal)
 			{
-				row = iIndex / m_rows;
-				col = iIndex % m_rows;
+				col = iIndex / m_rows;
+				row = iIndex % m_rows;
 			}
 			else
 			{
@@ -1316,7 +1316,7 @@ namespace Renvaren.UIElements
 						continue;
 					}
                     origin.Y = Y;
-					for (int i = iX; origin.Y < drawY.EndClipPos && i < m_rows; i++)
+					for (int i = iX; origin.Y < drawY.EndClipPos && i < m_rows && ToIndex(i, iY) < DataObjectCount; i++)
 					{
 						int dataIndex = ToIndex(i, iY);
 						bool bCur = (m_selectedIndex == dataIndex);
@@ -1560,9 +1560,8 @@ namespace Renvaren.UIElements
 						if (m_rows <= 0)
 							m_rows = 1;
 						// Horizontal layout fills as many rows as fit in the viewport height, with
-						// at least 1. Integer division can leave the last partial column
-						// uncounted.
-						m_columns = DataObjectCount / m_rows;
+						// at least 1. A last partial column is counted as a full column.
+						m_columns = (DataObjectCount + m_rows - 1) / m_rows;
 					}
 				}
 				else
@@ -1770,7 +1769,7 @@ namespace Renvaren.UIElements
 			// checks. With no rows, the result is always rejected.
 			if (m_rows == 1 && m_dynamicRowsList != null)
 				row = m_dynamicRowsList.GetRowAtPosition(p.Y, ref m_viewY);
-			else if (m_rows > 1)
+			else if (m_rows > 0)
 			{
 				Size docSize = DocumentSize;
 				if (p.X < 0 || p.Y < 0 || p.X >= docSize.Width || p.Y >= docSize.Height)
