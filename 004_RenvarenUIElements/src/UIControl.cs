@@ -854,6 +854,7 @@ namespace Renvaren.UIElements
 						{
 							BindingContext context = new BindingContext();
 							this.BindingContext = context;
+							return context;
 						}
 					}
 				}
@@ -1048,6 +1049,8 @@ namespace Renvaren.UIElements
 							if (fe != null)
 								fe.m_fSkipValidation = true;
 							Focus();
+							if (fe != null)
+								fe.m_fSkipValidation = false;
 							// The flag is cleared before returning false so this control validates
 							// again the next time it loses focus; the finally block clears it a
 							// second time with the same result.
