@@ -315,7 +315,7 @@ namespace Renvaren.UIElements
 			else
 			{
 				if (m_btnType == DateTimeButtons.Button_None)
-					buttonBar.AddButton(FormButtonsType.ButtonCustom2, "None", HAlignment.Center);
+					buttonBar.AddButton(FormButtonsType.ButtonCustom2, m_noneValueText, HAlignment.Center);
 				else if (m_btnType == DateTimeButtons.Buttons_OKCancel)
 				{
 					buttonBar.AddButton(FormButtonsType.ButtonOK, "OK", HAlignment.Center);
@@ -329,7 +329,7 @@ namespace Renvaren.UIElements
 				}
 				else if (m_btnType == DateTimeButtons.Buttons_NoneToday)
 				{
-					buttonBar.AddButton(FormButtonsType.ButtonCustom2, "None", HAlignment.Center);
+					buttonBar.AddButton(FormButtonsType.ButtonCustom2, m_noneValueText, HAlignment.Center);
 					buttonBar.AddButton(FormButtonsType.ButtonCustom1, timeControl ? "Now" : "Today", HAlignment.Center);
 				}
 			}
