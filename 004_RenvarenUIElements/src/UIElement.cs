@@ -3536,7 +3536,7 @@ namespace Renvaren.UIElements
         /// <param name="state">Element state</param>
         internal void ResetBackground(ElementState state)
         {
-            if ((m_privateFlags & ElementInternalFlags.AppearanceCloned) == 0)
+            if ((m_privateFlags & ElementInternalFlags.AppearanceCloned) != 0)
             {
                 this.ResetActualDrawObjects(DrawObjects.Flags.BkgndChanged);
 				UIAppearance a = m_baseAppearance.Appearance(state);
