@@ -136,6 +136,9 @@ namespace Renvaren.UIElements
 			get { return _Image; }
 			set 
 			{
+				if (_DisposeImage && _Image != null && _Image != value)
+					_Image.Dispose();
+				_DisposeImage = false;
 				_Image = value;
 				if (AutoSize)
 					ResetAutoSizeValue();
@@ -288,8 +291,8 @@ namespace Renvaren.UIElements
 						case ImageSourceType.Stream:
 							if (o is System.IO.Stream)
 							{
-								_DisposeImage = true;
 								this.Image = new Bitmap((System.IO.Stream)o);
+								_DisposeImage = true;
 								return;
 							}
 							break;
@@ -303,8 +306,8 @@ namespace Renvaren.UIElements
 								{
 									if (System.IO.File.Exists(path))
 									{
-										_DisposeImage = true;
 										this.Image = new Bitmap(path);
+										_DisposeImage = true;
 									}
 									else
 									{
