@@ -117,8 +117,14 @@ namespace Renvaren.UIElements
 			switch (e.ListChangedType)
 			{
 				case ListChangedType.Reset:
+					OnItemCountChanged();
+					break;
 				case ListChangedType.ItemAdded:
+					OnItemCountChanged();
+					ShiftRows(e.NewIndex, 1);
+					break;
 				case ListChangedType.ItemDeleted:
+					ShiftRows(e.NewIndex, -1);
 					OnItemCountChanged();
 					break;
 				// A move changes the heights at both indices; the count stays the same.
@@ -129,6 +135,23 @@ namespace Renvaren.UIElements
 				case ListChangedType.ItemChanged:
 					Reset(e.NewIndex);
 					break;
+			}
+		}
+
+		private void ShiftRows(int index, int delta)
+		{
+			if (m_rowInfo == null || index < 0 || index >= m_rowInfo.Length)
+				return;
+			int len = m_rowInfo.Length - index - 1;
+			if (delta > 0)
+			{
+				Array.Copy(m_rowInfo, index, m_rowInfo, index + 1, len);
+				m_rowInfo[index] = MeasureHeight;
+			}
+			else
+			{
+				Array.Copy(m_rowInfo, index + 1, m_rowInfo, index, len);
+				m_rowInfo[m_rowInfo.Length - 1] = MeasureHeight;
 			}
 		}
 
@@ -211,14 +234,16 @@ namespace Renvaren.UIElements
 					using (Graphics gx = m_listView.ElementContainer.CreateGraphics())
 					{
 						int height = CalculateRowHeight(gx, null, row);
-						if (oldH != height)
+						int oldHeight = oldH & ~(CustomHeight | MeasureHeight);
+						if (oldHeight != height)
 						{
 							height += m_listView.CellPadding.Vertical;
+							oldHeight += m_listView.CellPadding.Vertical;
 							// Rows before the cached first visible row move its position by the
 							// height difference.
 							if (m_firstVisibleRow.Index > row)
 							{
-								m_firstVisibleRow.Position -= oldH;
+								m_firstVisibleRow.Position -= oldHeight;
 								m_firstVisibleRow.Position += height;
 							}
 							else if (m_firstVisibleRow.Index == row)
@@ -232,7 +257,7 @@ namespace Renvaren.UIElements
 							{
 								if (row < m_lastRow.Index)
 								{
-									m_lastRow.Position -= oldH;
+									m_lastRow.Position -= oldHeight;
 									m_lastRow.Position += height;
 								}
 								else
@@ -275,8 +300,8 @@ namespace Renvaren.UIElements
 				if ((ret & CustomHeight) == CustomHeight)//custom height
 				{
 					// A selected row with a custom height that does not stretch is measured again,
-					// since selection can change its size; tmp must not be null here.
-					if (iIndex == m_listView.SelectedIndex && tmp.VerticalAlignment != VAlignment.Stretch)
+					// since selection can change its size; without a template the fixed height is used.
+					if (iIndex == m_listView.SelectedIndex && tmp != null && tmp.VerticalAlignment != VAlignment.Stretch)
 						return (ushort)m_listView.MeasureTemplateHeight(gx, tmp, iIndex);
 					return (ret & ~(CustomHeight | MeasureHeight));
 				}
