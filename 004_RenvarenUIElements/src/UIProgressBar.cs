@@ -1327,9 +1327,13 @@ namespace Renvaren.UIElements
 				Rectangle barRect = GetBarRectangle();
 				Rectangle oldR = Rectangle.Empty, newR = Rectangle.Empty;
 
-				// Both rectangles are computed from the current field state, so they are equal
-				// here. If either fails, the whole bar rectangle is invalidated instead.
-				if (GetBarRectangle(oldPos, barRect, ref oldR) && GetBarRectangle(m_value, barRect, ref newR))
+				// The old rectangle is computed with the value briefly set back to oldPos. If
+				// either fails, the whole bar rectangle is invalidated instead.
+				int curPos = m_value;
+				m_value = oldPos;
+				bool oldOk = GetBarRectangle(oldPos, barRect, ref oldR);
+				m_value = curPos;
+				if (oldOk && GetBarRectangle(m_value, barRect, ref newR))
 				{
 					// The union of the old and new bar rectangles covers both the removed fill and
 					// the added fill.
