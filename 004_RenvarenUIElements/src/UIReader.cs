@@ -594,7 +594,10 @@ namespace Renvaren.UIElements
 		{
 			PropertyDescriptor pd = TypeDescriptor.GetProperties(parent).Find(propertyName, false);
 			if (pd == null)
+			{
+				SkipToEndElement();
 				return false;
+			}
 			else
 			{
 				try
@@ -618,7 +621,10 @@ namespace Renvaren.UIElements
 								collection = (IList)ci.Invoke(new object[0]);
 							}
 							else
+							{
+								SkipToEndElement();
 								return false;
+							}
 
 							pd.SetValue(parent, collection);
 						}
@@ -636,6 +642,10 @@ namespace Renvaren.UIElements
 							this.ReadCollection(collection, "Item", null);
 						}
 					}
+					else
+					{
+						SkipToEndElement();
+					}
 				}
 				catch (Exception)
 				{ 
@@ -645,6 +655,17 @@ namespace Renvaren.UIElements
 
 			// Always returns false, even when the property was read.
 			return false;
+		}
+
+		private void SkipToEndElement()
+		{
+			// Only a start tag is skipped, so a second call for the same element stays put.
+			if (NodeType != XmlNodeType.Element || IsEmptyElement)
+				return;
+			int depth = Depth;
+			while (Read() && !(NodeType == XmlNodeType.EndElement && Depth == depth))
+			{
+			}
 		}
 
 		private Type GetType(string elementType)
