@@ -91,10 +91,10 @@ namespace Renvaren.UIElements
 				//----------------------
 				if ((count = DataObjectCount) > 0)
 				{
-					// A negative index gets 10 added before the modulo. Any index still negative
-					// afterwards keeps a negative remainder.
+					// A negative index is reduced modulo count and then shifted by count, so the
+					// modulo below gives a value from 0 to count minus 1.
 					if (iIndex < 0)
-						iIndex += 10;
+						iIndex = iIndex % count + count;
 					//----------------------
 					iIndex = iIndex % count;
 				}
@@ -226,7 +226,7 @@ namespace Renvaren.UIElements
 		/// <summary>
 		/// Gets/sets the EnableLoopScroll.
 		/// </summary>
-		[DefaultValue(false)]
+		[DefaultValue(true)]
 		public bool EnableLoopScroll
 		{
 			get
