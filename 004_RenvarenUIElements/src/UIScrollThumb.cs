@@ -168,10 +168,15 @@ namespace Renvaren.UIElements
             int totalSize = _gripLineThickness + _gripSpacing;
             if (totalSize <= 0)
                 return;
-            // The dot bitmap is static and shared by all thumbs and by DrawPixel. It is sized only
-            // on first use, so a thumb with a different thickness reuses the first bitmap size.
-            if (_fakePixel == null)
+            // The dot bitmap is static and shared by all thumbs and by DrawPixel. It is rebuilt
+            // whenever its size does not match the grip line thickness.
+            if (_fakePixel == null || _fakePixel.Width != _gripLineThickness || _fakePixel.Height != _gripLineThickness)
+            {
+                if (_fakePixel != null)
+                    _fakePixel.Dispose();
                 _fakePixel = new Bitmap(_gripLineThickness, _gripLineThickness);
+                _fakePixelColor = Color.Transparent;
+            }
             // The bitmap is recolored only when the color changes, since SetPixel is slow.
             if (_fakePixelColor != _gripColor)
             {
@@ -228,7 +233,7 @@ namespace Renvaren.UIElements
             if (_fakePixel == null)
                 _fakePixel = new Bitmap(1, 1);
             _fakePixel.SetPixel(0, 0, c);
-            gr.DrawImage(_fakePixel, x, y);
+            gr.DrawImage(_fakePixel, new Rectangle(x, y, 1, 1), new Rectangle(0, 0, 1, 1), GraphicsUnit.Pixel);
         }
     }
 }
