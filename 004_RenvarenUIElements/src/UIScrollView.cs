@@ -66,7 +66,7 @@ namespace Renvaren.UIElements
 				m_docMinSize = uiScrollView.m_docMinSize;
 				// Scroller visibility belongs to the source instance; the copy starts with no
 				// visible scrollers and recalculates them through UpdateScrollIndicators.
-				m_scrollViewFlags &= ~(ScrollViewFlags.HasScrollers | ScrollViewFlags.DrawScrollers);
+				m_scrollViewFlags &= ~ScrollViewFlags.HasScrollers;
 			}
 		}
 
@@ -2847,6 +2847,7 @@ namespace Renvaren.UIElements
 					{
 						// The old scroller is detached from position events before being replaced.
 						m_horizontalScroller.ScrollPositionChanged -= new UIScrollPositionChangedEventHandler(OnScrollPositionChanged);
+						m_horizontalScroller.Disposed -= new EventHandler(OnHorizontalScrollerDisposed);
 					}
 
 					m_horizontalScroller = value;
@@ -2885,6 +2886,7 @@ namespace Renvaren.UIElements
 					if (m_verticalScroller != null)
 					{
 						m_verticalScroller.ScrollPositionChanged -= new UIScrollPositionChangedEventHandler(OnScrollPositionChanged);
+						m_verticalScroller.Disposed -= new EventHandler(OnVerticalScrollerDisposed);
 					}
 
 					m_verticalScroller = value;
