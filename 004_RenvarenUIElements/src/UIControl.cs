@@ -618,6 +618,7 @@ namespace Renvaren.UIElements
 					if (styleAppearance != null)
 					{
 						UIAppearance.CopyText(ref a, styleAppearance);
+						m_baseAppearance.StoreAppearance(state, a);
 						return;
 					}
 				}

@@ -3547,6 +3547,7 @@ namespace Renvaren.UIElements
                     if (st != null)
                     {
                         UIAppearance.CopyBrush(ref a, st);
+                        m_baseAppearance.StoreAppearance(state, a);
                         return;
                     }
                 }

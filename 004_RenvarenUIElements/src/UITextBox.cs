@@ -175,6 +175,7 @@ namespace Renvaren.UIElements
 				if (null != (baseAppearance = Style.UIBaseAppearance.Appearance(state)))
 				{
 					UIAppearance.CopyBrush(ref d, baseAppearance);
+					this.StoreAppearance(state, d);
 					return;
 				}
 			}
@@ -221,6 +222,7 @@ namespace Renvaren.UIElements
 				if (null != (baseAppearance = Style.UIBaseAppearance.Appearance(state)))
 				{
 					UIAppearance.CopyText(ref d, baseAppearance);
+					this.StoreAppearance(state, d);
 					return;
 				}
 			}
@@ -258,6 +260,18 @@ namespace Renvaren.UIElements
 				return (Focused == null) ? Focused = new UIAppearance() : Focused;
 			else 
 				return (Pressed == null) ? Pressed = new UIAppearance() : Pressed;
+		}
+
+		internal void StoreAppearance(ElementState state, UIAppearance ap)
+		{
+			if (state == ElementState.Normal)
+				Normal = ap;
+			else if (state == ElementState.Disabled)
+				Disabled = ap;
+			else if (state == ElementState.Focused)
+				Focused = ap;
+			else 
+				Pressed = ap;
 		}
 
 		public void SetText(ElementState state, UIText txt)
