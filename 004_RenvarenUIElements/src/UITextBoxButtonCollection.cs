@@ -148,9 +148,16 @@ namespace Renvaren.UIElements
 			}
 			set
 			{
-				// The setter goes straight to the inner list, with no preparation, event hooks or
-				// Inserted/Removed events, and the replaced button keeps its handlers.
+				// The setter replaces the button in the inner list without Inserted/Removed events.
+				// The replaced button is unhooked, and the new button is prepared and hooked.
+				UITextBoxButton oldButton = (UITextBoxButton)List[ index ];
 				List[ index ] = value;
+				if( oldButton != value )
+				{
+					RemoveButtonEvents( oldButton );
+					PrepareButton( value, true );
+					AddButtonEvents( value );
+				}
 			}
 		}
 
@@ -195,7 +202,7 @@ namespace Renvaren.UIElements
 			if( button != null )
 			{
 				// The scale step is skipped at 1:1 to avoid needless relayout.
-				if( m_scaleFactor.Width != 1f || m_scaleFactor.Height != 1f )
+				if( scale && ( m_scaleFactor.Width != 1f || m_scaleFactor.Height != 1f ) )
 				{
 					button.Scale( m_scaleFactor );
 				}
