@@ -48,7 +48,7 @@ namespace Renvaren.UIElements
 			{
 				if (m_firsColum != value)
 				{
-					if (m_firsColum < 0)
+					if (value < 0)
 						throw new ArgumentException("Value must be a positive number.");
 
 					m_firsColum = value;
@@ -68,7 +68,7 @@ namespace Renvaren.UIElements
 			{
 				if (m_colums != value)
 				{
-					if (m_colums < 1)
+					if (value < 1)
 						throw new ArgumentException("Value must be a positive number.");
 
 					m_colums = value;
@@ -91,7 +91,7 @@ namespace Renvaren.UIElements
 			{
 				if (m_rows != value)
 				{
-					if (m_rows < 1)
+					if (value < 1)
 						throw new ArgumentException("Value must be a positive number.");
 
 					m_rows = value;
