@@ -140,6 +140,7 @@ namespace Renvaren.UIElements.Tests
 			b.Name = "Ok";
 			b.BackColor = Color.Red;
 			panel.Children.Add(b);
+			panel.Children.Add(new UIDateTimePicker { Name = "Day", Value = new DateTime(2026, 12, 15) });
 			panel.Children.Add(new UICheckBox { Name = "Tick", Text = "Tick", Checked = true });
 			MemoryStream ms = new MemoryStream();
 			using (UIWriter w = new UIWriter(ms, Encoding.UTF8))
@@ -152,6 +153,7 @@ namespace Renvaren.UIElements.Tests
 			Assert.Equal("B", rb.Text);
 			Assert.Equal(b.Layout, rb.Layout);
 			Assert.Equal(Color.Red.ToArgb(), rb.BackColor.ToArgb());
+			Assert.Equal(new DateTime(2026, 12, 15), ((UIDateTimePicker)read.ElementByName("Day")).Value.Date);
 			Assert.True(((UICheckBox)read.ElementByName("Tick")).Checked);
 		}
 	}
