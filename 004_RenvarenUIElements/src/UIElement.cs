@@ -3563,9 +3563,8 @@ namespace Renvaren.UIElements
             if (appearance != null)
             {
 				UIBrush b = appearance.m_brush;
-				UIBrush bkgnd = b;
-				if (b != null && !bkgnd.HasPropertyChangedEvent)
-					bkgnd.PropertyChanged += new UIBrushEventHandler(OnBackgroundChanged);
+				if (b != null && !b.HasPropertyChangedEvent)
+					b.PropertyChanged += new UIBrushEventHandler(OnBackgroundChanged);
             }
         }
 
@@ -3574,9 +3573,8 @@ namespace Renvaren.UIElements
             if (appearance != null)
             {
 				UIBrush b = appearance.m_brush;
-				UIBrush bkgnd = b;
-				if (b != null && bkgnd.HasPropertyChangedEvent)
-					bkgnd.PropertyChanged -= new UIBrushEventHandler(OnBackgroundChanged);
+				if (b != null && b.HasPropertyChangedEvent)
+					b.PropertyChanged -= new UIBrushEventHandler(OnBackgroundChanged);
             }
         }
 

@@ -52,18 +52,17 @@ namespace Renvaren.UIElements
 			Copy(src);
 			if (src != null)
 			{
-				UIScrollView uiScrollView = src;
-				m_touchScrollSensitivity = uiScrollView.m_touchScrollSensitivity;
-				m_allowedScrollDirection = uiScrollView.m_allowedScrollDirection;
-				m_touchScrollDirection = uiScrollView.m_touchScrollDirection;
-				m_scrollPosition = uiScrollView.m_scrollPosition;
-				m_touchScrollFriction = uiScrollView.m_touchScrollFriction;
-				m_scrollViewFlags = uiScrollView.m_scrollViewFlags;
-				m_viewOrigin = uiScrollView.m_viewOrigin;
-				m_snapMode = uiScrollView.m_snapMode;
-				m_gridSize = uiScrollView.m_gridSize;
-				m_documentSize = uiScrollView.m_documentSize;
-				m_docMinSize = uiScrollView.m_docMinSize;
+				m_touchScrollSensitivity = src.m_touchScrollSensitivity;
+				m_allowedScrollDirection = src.m_allowedScrollDirection;
+				m_touchScrollDirection = src.m_touchScrollDirection;
+				m_scrollPosition = src.m_scrollPosition;
+				m_touchScrollFriction = src.m_touchScrollFriction;
+				m_scrollViewFlags = src.m_scrollViewFlags;
+				m_viewOrigin = src.m_viewOrigin;
+				m_snapMode = src.m_snapMode;
+				m_gridSize = src.m_gridSize;
+				m_documentSize = src.m_documentSize;
+				m_docMinSize = src.m_docMinSize;
 				// Scroller visibility belongs to the source instance; the copy starts with no
 				// visible scrollers and recalculates them through UpdateScrollIndicators.
 				m_scrollViewFlags &= ~ScrollViewFlags.HasScrollers;
