@@ -645,12 +645,12 @@ namespace Renvaren.UIElements
 		}
 
 		/// <summary>
-		/// Scales clientRect down to the part the current Value fills and returns false when a
-		/// block style yields no block. The division by range only runs when m_value &lt;
+		/// Scales clientRect down to the part that value fills and returns false when a
+		/// block style yields no block. The division by range only runs when value &lt;
 		/// m_maximum, which needs m_maximum &gt; m_minimum, so an empty range never divides by zero
 		/// and a full bar keeps the whole length.
 		/// </summary>
-		private bool CalculateBarRectangle(ref Rectangle clientRect, bool bBlocks)
+		private bool CalculateBarRectangle(ref Rectangle clientRect, bool bBlocks, int value)
 		{
 			int range = m_maximum - m_minimum;
 			if(bBlocks)
@@ -663,15 +663,15 @@ namespace Renvaren.UIElements
 					int rectLeft = clientRect.Right;
 					int width = clientRect.Width;
 					int testWidth = width;
-					if(m_value < m_maximum)
+					if(value < m_maximum)
 					{
 						// Example: width 150, Minimum 0, Maximum 100, Value 33 gives 150 * 33 /
 						// 100 = 49 pixels. The multiply runs before the divide so the integer
 						// division does not truncate the ratio to zero.
-						testWidth = (testWidth * (m_value - m_minimum)) / range;
+						testWidth = (testWidth * (value - m_minimum)) / range;
 						// A value just above Minimum still shows one pixel, so any progress past
 						// the start stays visible.
-						if(testWidth == 0 && m_value > m_minimum)
+						if(testWidth == 0 && value > m_minimum)
 							testWidth = 1;
 					}
 
@@ -704,10 +704,10 @@ namespace Renvaren.UIElements
 					int height = clientRect.Height;
 					int testHeight = height;
 
-					if(m_value < m_maximum)
+					if(value < m_maximum)
 					{
-						testHeight = (testHeight * (m_value - m_minimum)) / range;
-						if(testHeight == 0 && m_value > m_minimum)
+						testHeight = (testHeight * (value - m_minimum)) / range;
+						if(testHeight == 0 && value > m_minimum)
 							testHeight = 1;
 					}
 
@@ -734,10 +734,10 @@ namespace Renvaren.UIElements
 				if(m_orientation == System.Windows.Forms.Orientation.Horizontal)
 				{
 					int width = clientRect.Width;
-					if(m_value < m_maximum)
+					if(value < m_maximum)
 					{
-						width = (width * (m_value - m_minimum)) / range;
-						if(width == 0 && m_value > m_minimum)
+						width = (width * (value - m_minimum)) / range;
+						if(width == 0 && value > m_minimum)
 							width = 1;
 					}
 					if(_rightToLeft)
@@ -748,10 +748,10 @@ namespace Renvaren.UIElements
 				else
 				{
 					int height = clientRect.Height;
-					if(m_value < m_maximum)
+					if(value < m_maximum)
 					{
-						height = (height * (m_value - m_minimum)) / range;
-						if(height == 0 && m_value > m_minimum)
+						height = (height * (value - m_minimum)) / range;
+						if(height == 0 && value > m_minimum)
 							height = 1;
 					}
 					// For vertical bars, right-to-left means growing from the top, and the default
@@ -815,7 +815,7 @@ namespace Renvaren.UIElements
 			if (_barStyle == ProgressBarBarStyle.Blocks || _barStyle == ProgressBarBarStyle.ContinuousBlocks)
 			{
 				Rectangle barRect = clientRect;
-				if(this.CalculateBarRectangle(ref barRect, true))
+				if(this.CalculateBarRectangle(ref barRect, true, m_value))
 				{
 					if(cornerRadius > 0)
 					{
@@ -843,7 +843,7 @@ namespace Renvaren.UIElements
 			else
 			{
 				Rectangle barRect = clientRect;
-				this.CalculateBarRectangle(ref barRect, false);
+				this.CalculateBarRectangle(ref barRect, false, m_value);
 				DoDrawContinuous(e, clientRect, barRect, usefulArea);
 			}
 			// This step runs after any branch. It disposes the temporary clip region, restores the
@@ -1256,7 +1256,7 @@ namespace Renvaren.UIElements
 			if (_barStyle == ProgressBarBarStyle.Blocks || _barStyle == ProgressBarBarStyle.ContinuousBlocks)
 			{
 				bar = barRect;
-				if(!this.CalculateBarRectangle(ref bar, true))
+				if(!this.CalculateBarRectangle(ref bar, true, pos))
 					return false;
 			}
 			else if (_barStyle == ProgressBarBarStyle.MarqueeBlocks || _barStyle == ProgressBarBarStyle.MarqueeContinuous)
@@ -1264,7 +1264,7 @@ namespace Renvaren.UIElements
 			else
 			{
 				bar = barRect;
-				this.CalculateBarRectangle(ref bar , false);
+				this.CalculateBarRectangle(ref bar , false, pos);
 			}
 			return true;
 		}
@@ -1327,13 +1327,8 @@ namespace Renvaren.UIElements
 				Rectangle barRect = GetBarRectangle();
 				Rectangle oldR = Rectangle.Empty, newR = Rectangle.Empty;
 
-				// The old rectangle is computed with the value briefly set back to oldPos. If
-				// either fails, the whole bar rectangle is invalidated instead.
-				int curPos = m_value;
-				m_value = oldPos;
-				bool oldOk = GetBarRectangle(oldPos, barRect, ref oldR);
-				m_value = curPos;
-				if (oldOk && GetBarRectangle(m_value, barRect, ref newR))
+				// If either rectangle fails, the whole bar rectangle is invalidated instead.
+				if (GetBarRectangle(oldPos, barRect, ref oldR) && GetBarRectangle(m_value, barRect, ref newR))
 				{
 					// The union of the old and new bar rectangles covers both the removed fill and
 					// the added fill.
