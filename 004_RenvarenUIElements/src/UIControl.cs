@@ -608,21 +608,10 @@ namespace Renvaren.UIElements
 			if (HasFlags(ElementInternalFlags.AppearanceCloned))
 			{
 				ResetActualDrawObjects(DrawObjects.Flags.FontChanged);
-				UIAppearance a = m_baseAppearance.Appearance(state);
 				// Reset copies the style's text for that state when there is one, otherwise it
 				// clears the text. Nothing happens while the appearance is still shared with the
 				// style.
-				if (m_baseAppearance.Style != null)
-				{
-					UIAppearance styleAppearance = m_baseAppearance.Style.UIBaseAppearance.Appearance(state);
-					if (styleAppearance != null)
-					{
-						UIAppearance.CopyText(ref a, styleAppearance);
-						m_baseAppearance.StoreAppearance(state, a);
-						return;
-					}
-				}
-				UIAppearance.ResetText(a);
+				m_baseAppearance.SetTextFromStyle(state);
 			}
 		}
 

@@ -3539,19 +3539,7 @@ namespace Renvaren.UIElements
             if ((m_privateFlags & ElementInternalFlags.AppearanceCloned) != 0)
             {
                 this.ResetActualDrawObjects(DrawObjects.Flags.BkgndChanged);
-				UIAppearance a = m_baseAppearance.Appearance(state);
-
-                if (m_baseAppearance.Style != null)
-                {
-                    UIAppearance st = m_baseAppearance.Style.UIBaseAppearance.Appearance(state);
-                    if (st != null)
-                    {
-                        UIAppearance.CopyBrush(ref a, st);
-                        m_baseAppearance.StoreAppearance(state, a);
-                        return;
-                    }
-                }
-                UIAppearance.ResetBrush(a);
+                m_baseAppearance.SetBrushFromStyle(state);
             }
         }
 

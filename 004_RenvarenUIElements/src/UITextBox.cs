@@ -262,7 +262,7 @@ namespace Renvaren.UIElements
 				return (Pressed == null) ? Pressed = new UIAppearance() : Pressed;
 		}
 
-		internal void StoreAppearance(ElementState state, UIAppearance ap)
+		private void StoreAppearance(ElementState state, UIAppearance ap)
 		{
 			if (state == ElementState.Normal)
 				Normal = ap;
