@@ -211,12 +211,8 @@ namespace Renvaren.UIElements
 			/// <param name="newValue">The new element</param>
 			protected override void OnSetComplete(int index, object oldValue, object newValue)
 			{
-				UIBarItem oldElement = oldValue as UIBarItem;
-				if (oldElement != null && m_owner != null)
-					((UIBaseButtonBar)m_owner).OnButtonRemoved(new UIBarItemEventArgs(oldElement));
-				UIBarItem newElement = newValue as UIBarItem;
-				if (newElement != null && m_owner != null)
-					((UIBaseButtonBar)m_owner).OnButtonAdded(new UIBarItemEventArgs(newElement));
+				OnRemoveComplete(index, oldValue);
+				OnInsertComplete(index, newValue);
 				base.OnSetComplete(index, oldValue, newValue);
 			}
 
