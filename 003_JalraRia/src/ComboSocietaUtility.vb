@@ -29,7 +29,7 @@ Public Class ComboSocietaUtility
 
       For CurIndx = 1 To MyParameters.Societa.Count
             ' Wrapping the id in commas keeps id 3 from matching inside ",13,".
-            If SocietaIDS.IndexOf("," & MyParameters.Societa.Item(CurIndx).IdSocieta & ",") > 0 Or SocietaIDS = "" Then
+            If SocietaIDS.IndexOf("," & MyParameters.Societa.Item(CurIndx).IdSocieta & ",") >= 0 Or SocietaIDS = "" Then
             AddItem(MyParameters.Societa.Item(CurIndx).NomeSocieta, MyParameters.Societa.Item(CurIndx).Key)
             If MyParameters.Societa.Item(CurIndx).IdSocieta = CurValue Then
                ' With no match selectedIndex stays 0, which is the first listed company, not
