@@ -74,10 +74,11 @@ Public Class htmlTab : Inherits htmlControl
             Dim _cella As htmlCell
             For Each _row In Rows
                 If _row.Visible Then
+                    Dim RigaHtml As String = ""
                     For Each _cella In _row
-                        RigheHtml = RigheHtml & _cella.ToString(";")
+                        RigaHtml = RigaHtml & _cella.ToString(";")
                     Next
-                    RigheHtml = Right(RigheHtml, Len(RigheHtml) - 1) & vbCrLf
+                    RigheHtml = RigheHtml & Right(RigaHtml, Len(RigaHtml) - 1) & vbCrLf
                 End If
             Next
             Return ColonneHtml & RigheHtml
