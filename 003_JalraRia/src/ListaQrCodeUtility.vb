@@ -255,7 +255,7 @@ Public Class ListaQrCodeUtility
                 GetTemplate.CellTemplates.Add(u.CellBtn("Modifica", "E", 58, 68, 66, 24))
                 GetTemplate.CellTemplates.Add(u.CellBtn("Cancella", "D", 142, 68, 72, 24))
                 GetTemplate.BackColor = TemaMain.BackColor.Selected
-                GetTemplate.Height = 90 * ZoomFactor
+                GetTemplate.Height = 92 * ZoomFactor
 
 
         End Select
