@@ -263,14 +263,14 @@ Module ModNoleggio
             'correctly.
             'Please note that this routine will convert all ascii characters
             'above 127 to  &#ascii code; For example, trade sign(TM)
-            'will be saved in the XML file as "&#153;"
+            'will be saved in the XML file as "&#8482;"
 
             'Ascii code below 31, are control characters
             If Asc(Mid(sString, i, 1)) > 31 Then
-                ' Codes are the ones Asc returns. Control characters up to 31, including tab, CR
-                ' and LF, are dropped, not encoded.
-                If Asc(Mid(sString, i, 1)) > 127 Then
-                    sRet = sRet & "&#" & Asc(Mid(sString, i, 1)) & ";"
+                ' Entities use the Unicode code point from AscW. Control characters up to 31,
+                ' including tab, CR and LF, are dropped, not encoded.
+                If AscW(Mid(sString, i, 1)) > 127 Then
+                    sRet = sRet & "&#" & AscW(Mid(sString, i, 1)) & ";"
                 Else
                     sRet = sRet & Mid(sString, i, 1)
                 End If

@@ -2528,8 +2528,8 @@ Public Class md_clsFileManager
 
 	''' <summary>
 	''' Characters below 32, including tab, CR and LF, are dropped. Characters above 127 become
-	''' numeric references built from Asc: a character whose Asc value is 232 is written as
-	''' "&amp;#232;".
+	''' numeric references to the Unicode code point from AscW: "è" (232) is written as "&amp;#232;"
+	''' and "€" as "&amp;#8364;".
 	''' </summary>
 	Private Function XMLEncode(ByVal sString As String) As String
 		Dim CC As Integer
@@ -2540,10 +2540,10 @@ Public Class md_clsFileManager
 		sString = Replace(sString, """", "&quot;")
 		sString = Replace(sString, "&", "&amp;")
 		For CC = 1 To Len(sString)
-			CurChar = Asc(Mid(sString, CC, 1))
+			CurChar = AscW(Mid(sString, CC, 1))
 			If CurChar > 31 Then
 				If CurChar > 127 Then
-					XMLEncode = XMLEncode & "&#" & CStr(Asc(Mid(sString, CC, 1))) & ";"
+					XMLEncode = XMLEncode & "&#" & CStr(AscW(Mid(sString, CC, 1))) & ";"
 				Else
 					XMLEncode = XMLEncode & Mid(sString, CC, 1)
 				End If
