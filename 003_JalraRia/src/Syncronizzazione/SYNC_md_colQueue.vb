@@ -12,13 +12,13 @@ Public Class SYNC_md_colQueue
     Public ReadOnly Property Add() As SYNC_md_clsQueueMessage
         Get
             Add = New SYNC_md_clsQueueMessage
-            mcol.Add(Add)
 
             'incrementa la chiave
             nextItem = nextItem + 1
 
             'set the properties passed into the method
             Add.Key = "S" + CStr(nextItem)
+            mcol.Add(Add, Add.Key)
 
             ' The last element is the message just appended.
             Return mcol(mcol.Count())
