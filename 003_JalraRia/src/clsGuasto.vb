@@ -36,7 +36,7 @@ Public Class md_clsGuasto
 
     Public Function getIcona() As String
         Dim retValue As String = GeneralIcons.Guasto
-        If Not LCase(StatoGuasto) = "chiuso" Then
+        If LCase(StatoGuasto) = "chiuso" Then
             retValue = GeneralIcons.GuastoChiuso
         End If
         ' Progressivo 0 overrides the state-based icon whatever StatoGuasto holds.
