@@ -125,10 +125,9 @@ Public Class clsPrint
                     Print_Seriale = curSeriale.PrintLine(Me.Cmd_AltezzaNormale & Me.Cmd_InizioLinea & Riga & Me.Cmd_FineLinea)
                 End If
             Case "B" 'gestione del codice a barre
-                ' The send result is ignored. With the default empty commands, the barcode content
+                ' The send result is returned. With the default empty commands, the barcode content
                 ' prints as a plain line.
-                curSeriale.PrintLine(Me.Cmd_BarCodeStart & Riga & Me.Cmd_BarCodeEnd)
-                Print_Seriale = True
+                Print_Seriale = curSeriale.PrintLine(Me.Cmd_BarCodeStart & Riga & Me.Cmd_BarCodeEnd)
             Case "P" 'stampa del bmp (non implementato)
                 ' per ora non posso farlo
                 Print_Seriale = True
