@@ -35,7 +35,7 @@ Public Class clsQRCode
 
     ''' <summary>
     ''' Splits the QR text on commas, and the first field selects the layout. If a field is missing,
-    ''' the exception is logged and swallowed. Fields read before the failure keep their new values.
+    ''' the exception is logged and swallowed and Tipo becomes "Nessuno", as for an unknown code.
     ''' </summary>
     Public Sub ReadFromString(ByVal strQrCode As String)
 
@@ -152,6 +152,7 @@ Public Class clsQRCode
             End Select
         Catch ex As Exception
             MyLocalSettings.Logger.WriteLog("QRCODE Parse [" & strQrCode & "] - Errore" & Err.Description)
+            Tipo = "Nessuno"
         End Try
     End Sub
 End Class
