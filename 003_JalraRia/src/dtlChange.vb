@@ -97,24 +97,31 @@ Public Class dtlChange
     End Sub
     Private Function DATA_Save()
 
+        Dim VecchioTipo As String = ChangeCorrente.Tipo
+        Dim VecchioTaglio As String = ChangeCorrente.Taglio
         ChangeCorrente.Tipo = myCmbTipoUti.Value
         ChangeCorrente.Taglio = myCmbTaglioUti.Value
         ' A change of type or denomination that collides with an existing entry is never saved
-        ' here: either answer returns False. Yes loads the existing entry, and in both cases
-        ' SelKey now names that entry, so the next save edits it instead of adding a duplicate.
+        ' here: the entry gets its own type and denomination back and either answer returns False.
+        ' Yes loads the existing entry and SelKey then names that entry, so the next save edits it
+        ' instead of adding a duplicate.
         If SelKey <> ChangeCorrente.GetKey() Then
             If Change.KeyExist(ChangeCorrente.GetKey) Then
+                Dim ChiaveEsistente As String = ChangeCorrente.GetKey
+                ChangeCorrente.Tipo = VecchioTipo
+                ChangeCorrente.Taglio = VecchioTaglio
                 If MsgBox("Operazione di questo tipo già inserita, vuoi modificare quella esistente?", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    ChangeCorrente = Change.Item(ChangeCorrente.GetKey)
+                    ChangeCorrente = Change.Item(ChiaveEsistente)
                     txtImporto.Text = ChangeCorrente.Importo
+                    SelKey = ChangeCorrente.GetKey
                 End If
-                SelKey = ChangeCorrente.GetKey
                 Return False
             End If
         End If
 
         ' The amount is stored only after the duplicate check, so a rejected save leaves the
         ' entry's amount unchanged.
+        Dim ImportoPrecedente As Double = ChangeCorrente.Importo
         ChangeCorrente.Importo = MAIN_GetNumber(txtImporto.Text)
 
         If SelKey = "" Then
@@ -127,7 +134,7 @@ Public Class dtlChange
 
         Else
             MyLocalSettings.Logger.Trace(Apparecchio.Etichetta & " " & ChangeCorrente.TipoText, "Modifica variazione change",
-                                            "M", 0, ChangeCorrente.Importo, txtImporto.Text)
+                                            "M", 0, ImportoPrecedente, txtImporto.Text)
         End If
 
         Me.Saved = True
@@ -351,6 +358,7 @@ Public Class dtlChange
         Dim TotIntrodotto As Double = 0, TotRitirato As Double = 0
 
         If DATA_Save() Then
+            Call TotaliUpdate()
             TotIntrodotto = MAIN_GetNumber(Me.TotIntrodotto.Text)
             TotRitirato = MAIN_GetNumber(Me.TotPrelevato.Text)
 
