@@ -677,8 +677,6 @@ Public Class fApparecchio
 
             Dim SelKey As String = CType(Me.aListMenuA.SelectedRow(Me.aListMenuA.SelectedRow.FieldCount - 1), String)
 
-            MsgBox("Bottone: " & SelKey)
-
             Dim Label As String = CType(Me.aListMenuA.SelectedRow(1), String)
 
             ProcessKey(SelKey, Label)
