@@ -175,6 +175,7 @@ Public Class fListaLocali
 
         Catch exThrown As Exception
             MyLocalSettings.Logger.WriteLog("ERRORE Lista Fill " & exThrown.Message)
+            aListMenu.EndUpdate()
         End Try
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -195,7 +196,7 @@ Public Class fListaLocali
                 If MyParameters.Giri(K).Loaded Then
                     CmbGiro.Items.Add("Giro del " & MyParameters.Giri(K).Giorno & " - " & MyParameters.Giri(K).Descrizione & StrDup(60, " ") & MyParameters.Giri(K).ID)
                     If CDbl(MyParameters.Giri(K).ID) = MyLocalSettings.SelectedGiro Then
-                        C = K
+                        C = CmbGiro.Items.Count - 1
                     End If
                 End If
             Next
