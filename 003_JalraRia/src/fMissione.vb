@@ -59,6 +59,7 @@ Partial Public Class fMissione
             Me.Close()
 
         Catch ex As Exception
+            MsgBox("Errore durante il salvataggio: " & ex.Message, MsgBoxStyle.Critical, "JalraRia")
         End Try
     End Sub
 
