@@ -183,7 +183,7 @@ Public Class fMovimenti
 
         Dim WorkKey As String = aListMenu.SelectedRow.StringData(aListMenu.SelectedRow.FieldCount - 1)
 
-        If WorkKey = "" Then
+        If WorkKey = "" OrElse WorkKey = "NEW" Then
             MsgBox("Selezionare un elemento", MsgBoxStyle.Information)
             Exit Sub
         End If
