@@ -362,9 +362,6 @@ Public Class fRiepilogo
         Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("TOTALE: ", FormatCurrency(MyJobLocali.Totali("TESA").Importo, 2), "R"))
         Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("", "-------------", "L"))
         Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("JalraRia ver:", My.Resources.Versione, "R"))
-
-        Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("", "-------------", "L"))
-        Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("JalraRia ver:", My.Resources.Versione, "R"))
         Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("", " ", "L"))
         Me.CurTemplate.AddLine("N", Me.CurTemplate.CreateString("", " ", "L"))
 
