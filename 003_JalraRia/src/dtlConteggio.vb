@@ -209,8 +209,8 @@ Public Class dtlConteggio
 
     Private Sub ShowProgress(ByVal Info As String, ByVal isError As Boolean)
         Try
-            ' Newest messages go on top. "hh" gives a 12-hour clock.
-            Lstlog.Items.Insert(0, Format(Date.Now, "hh:mm:ss") & " " & Info)
+            ' Newest messages go on top. "HH" gives a 24-hour clock.
+            Lstlog.Items.Insert(0, Format(Date.Now, "HH:mm:ss") & " " & Info)
             ' DoEvents lets the list repaint during long handlers such as the bag programming in
             ' cmdON_Click.
             Application.DoEvents()

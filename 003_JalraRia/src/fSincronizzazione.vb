@@ -171,9 +171,9 @@ Public Class fSincronizzazione
 
     Private Sub ShowProgress(ByVal Info As String)
         Try
-            ' Newest entry goes on top. "hh" is a 12-hour clock, so 17:05 shows as 05:05. DoEvents
-            ' repaints the list during long processing, and any error here is ignored.
-            Lstlog.Items.Insert(0, Format(System.DateTime.Now, "hh:mm:ss") & " " & Info)
+            ' Newest entry goes on top, on a 24-hour clock. DoEvents repaints the list during long
+            ' processing, and any error here is ignored.
+            Lstlog.Items.Insert(0, Format(System.DateTime.Now, "HH:mm:ss") & " " & Info)
             Application.DoEvents()
         Catch ex As Exception
 

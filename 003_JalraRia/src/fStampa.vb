@@ -152,10 +152,8 @@ Public Class fStampa
         ' template keep the number already assigned, unless something resets it.
         If CurTemplate.PrgressivoStampa = 0 Then CurTemplate.PrgressivoStampa = MyLocalSettings.getNextScontrino
         CurTemplate.AddData("ESDATA", Format$(Date.Now, "dd/MM/yyyy"), 0, 0)
-        ' "hh" is the 12-hour clock with no AM/PM marker, so 15:30 prints as "03:30". The spool
-        ' file name uses "HH" instead.
-        CurTemplate.AddData("ESDATAORA", Format$(Date.Now, "dd/MM/yyyy hh:mm"), 0, 0)
-        CurTemplate.AddData("ESORA", Format$(Date.Now, "hh:mm"), 0, 0)
+        CurTemplate.AddData("ESDATAORA", Format$(Date.Now, "dd/MM/yyyy HH:mm"), 0, 0)
+        CurTemplate.AddData("ESORA", Format$(Date.Now, "HH:mm"), 0, 0)
         CurTemplate.AddData("EGSERIAL", MyLocalSettings.Seriale, 0, 0)
         CurTemplate.AddData("EGCODESA", MyLocalSettings.CurEsattoreNome, 0, 0)
         CurTemplate.AddData("EGNOMESA", MyLocalSettings.CurEsattoreNome, 0, 0)
