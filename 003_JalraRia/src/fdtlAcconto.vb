@@ -54,14 +54,20 @@ Public Class fdtlAcconto
         txtImporto.Text = AccontoCorrente.Importo
     End Sub
     Private Function DATA_Save() As Boolean
+        Dim OldIdSocieta As Long = AccontoCorrente.IdSocieta
+        Dim OldTipo As String = AccontoCorrente.Tipo
+        Dim OldImporto As Double = AccontoCorrente.Importo
         AccontoCorrente.IdSocieta = myCmbSocUti.Value()
         AccontoCorrente.Tipo = myCmbTipoUti.Value()
         If SelKey <> AccontoCorrente.GetKey Then
             If Acconti.KeyExist(AccontoCorrente.GetKey) Then
+                Dim ExistingKey As String = AccontoCorrente.GetKey
+                AccontoCorrente.IdSocieta = OldIdSocieta
+                AccontoCorrente.Tipo = OldTipo
                 ' Whatever the answer, nothing is saved and the form stays open. "Yes" only swaps
                 ' in the existing entry, so the next save edits it.
                 If MsgBox("Acconto di questo tipo già inserito, vuoi modificare quello esistente", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    AccontoCorrente = Acconti.Item(AccontoCorrente.GetKey)
+                    AccontoCorrente = Acconti.Item(ExistingKey)
                     SelKey = AccontoCorrente.GetKey
                 End If
                 Return False
@@ -71,11 +77,13 @@ Public Class fdtlAcconto
         If MAIN_GetSetting("CHKACC") > 0 Then
             If AccontoCorrente.Tipo = "U" Then
                 ' With CHKACC on, a "U" amount may not exceed the "P" total for the same company.
-                ' On failure Importo is capped to that total, but the text box keeps the typed
+                ' On failure the entry keeps its previous values, and the text box keeps the typed
                 ' value.
                 If AccontoCorrente.Importo > Acconti.Totale("P", AccontoCorrente.IdSocieta) Then
                     MsgBox("Non puoi utilizzare un acconto maggiore del saldo precedentemente prelevato", MsgBoxStyle.Critical)
-                    AccontoCorrente.Importo = Acconti.Totale("P", AccontoCorrente.IdSocieta)
+                    AccontoCorrente.Importo = OldImporto
+                    AccontoCorrente.IdSocieta = OldIdSocieta
+                    AccontoCorrente.Tipo = OldTipo
                     Return False
                 End If
             End If
