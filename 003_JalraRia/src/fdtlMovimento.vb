@@ -81,6 +81,12 @@ Public Class fdtlMovimento
 
     Private Function CAMPI_Save() As Boolean
         With CurMovimento
+            'Controllo se il Locale manca ed il tipo è utilizzo allora errore perchè non è possibile recuperare dal fondo cassa
+            If MyCmLocali.LocaleId = 0 And .Tipo = "U" Then
+                MsgBox("L'utilizzo del fondo è ammesso solo se collegato ad un locale", MsgBoxStyle.Exclamation)
+                Return False
+            End If
+
             .IdLocale = MyCmLocali.LocaleId
             .Descrizione = txtDescrizione.Text
             .Importo = MAIN_GetNumber(txtImporto.Text)
@@ -89,12 +95,6 @@ Public Class fdtlMovimento
             ' picked are dropped.
             .Data = Format(DtpData.Value, "yyyyMMddHHmm")
             .Riferimento = TxtRiferimento.Text
-
-            'Controllo se il Locale manca ed il tipo è utilizzo allora errore perchè non è possibile recuperare dal fondo cassa
-            If .IdLocale = 0 And .Tipo = "U" Then
-                MsgBox("L'utilizzo del fondo è ammesso solo se collegato ad un locale", MsgBoxStyle.Exclamation)
-                Return False
-            End If
 
             If .Descrizione = "" Then .Descrizione = CmbCausale.Text
             'Impostazioni vari
