@@ -75,6 +75,12 @@ Public Class fdtlSconto
         txtImporto.Text = ScontoCorrente.Importo
     End Sub
     Private Function DATA_Save() As Boolean
+        Dim Originale As md_clsSconto = ScontoCorrente
+        Dim OldIdSocieta As Long = ScontoCorrente.IdSocieta
+        Dim OldIdConcessionario As Long = ScontoCorrente.IdConcessionario
+        Dim OldTipo As String = ScontoCorrente.Tipo
+        Dim OldIdCausale As Long = ScontoCorrente.IdCausale
+        Dim OldImporto As Double = ScontoCorrente.Importo
         ScontoCorrente.IdSocieta = myCmbSocUti.Value
         ScontoCorrente.IdConcessionario = myCmbConcUti.Value
         ScontoCorrente.Tipo = myCmbTipoUti.Value
@@ -92,6 +98,11 @@ Public Class fdtlSconto
                     txtImporto.Text = ScontoCorrente.Importo
                     SelKey = ScontoCorrente.GetKey
                 End If
+                Originale.IdSocieta = OldIdSocieta
+                Originale.IdConcessionario = OldIdConcessionario
+                Originale.Tipo = OldTipo
+                Originale.IdCausale = OldIdCausale
+                Originale.Importo = OldImporto
                 ' False keeps the dialog open whatever the answer, so the user has to press Save
                 ' again.
                 Return False
