@@ -113,6 +113,10 @@ Public Class fdtlSospeso
             Return False
         End If
 
+        Dim VecchiaSocieta As Long = SospesoCorrente.IdSocieta
+        Dim VecchioTipo As String = SospesoCorrente.Tipo
+        Dim VecchiaCategoria As Long = SospesoCorrente.Categoria
+        Dim VecchiaMacro As Long = SospesoCorrente.Macro
         SospesoCorrente.IdSocieta = myCmbSocUti.Value
         SospesoCorrente.Tipo = myCmbTipoUti.Value
         If SospesoCorrente.Tipo <> "L" Then
@@ -128,6 +132,7 @@ Public Class fdtlSospeso
             prova = Sospesi.Totale("D", 0, 0, SospesoCorrente.Categoria)
             If prova < MAIN_GetNumber(txtImporto.Text) Then
                 If MsgBox("Per questa causale il sospeso precedente è più basso del rientro." & vbCrLf & "Vuoi continuare?", MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then
+                    RipristinaCampi(VecchiaSocieta, VecchioTipo, VecchiaCategoria, VecchiaMacro)
                     Return False
                 End If
             End If
@@ -137,8 +142,10 @@ Public Class fdtlSospeso
         ' may switch to it. Either way the save stops, so Salva must be pressed again.
         If SelKey <> SospesoCorrente.GetKey Then
             If Sospesi.KeyExist(SospesoCorrente.GetKey) Then
+                Dim ChiaveEsistente As String = SospesoCorrente.GetKey
+                RipristinaCampi(VecchiaSocieta, VecchioTipo, VecchiaCategoria, VecchiaMacro)
                 If MsgBox("Sospeso di questo tipo già inserito, vuoi modificare quello esistente", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-                    SospesoCorrente = Sospesi(SospesoCorrente.GetKey)
+                    SospesoCorrente = Sospesi(ChiaveEsistente)
                     ' The typed amount is replaced by the stored one.
                     txtImporto.Text = SospesoCorrente.Importo
                     SelKey = SospesoCorrente.GetKey
@@ -174,6 +181,13 @@ Public Class fdtlSospeso
         Return True
 
     End Function
+
+    Private Sub RipristinaCampi(ByVal IdSocieta As Long, ByVal Tipo As String, ByVal Categoria As Long, ByVal Macro As Long)
+        SospesoCorrente.IdSocieta = IdSocieta
+        SospesoCorrente.Tipo = Tipo
+        SospesoCorrente.Categoria = Categoria
+        SospesoCorrente.Macro = Macro
+    End Sub
 
     Private Sub cmdSalva_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSalva.Click
         If DATA_Save() Then
