@@ -212,7 +212,7 @@ Public Class md_clsApparecchio
                 Case 0, 1, 2, 5, 6
                     Ret = 0
                 Case 3, 4, 7, 8
-                    If TotUscite > 0 Then
+                    If TotUscite > 0 And TotEntrate <> 0 Then
                         Ret = Math.Round(TotUscite / TotEntrate * 100, 2)
                     End If
             End Select
@@ -506,13 +506,13 @@ Public Class md_clsApparecchio
 
     Public ReadOnly Property HopperSaldoAggiornatoSoc() As Double
         Get
-            Return HopperSaldoSoc + RefillSocieta + HopperSaldoRefillLoc
+            Return HopperSaldoSoc + RefillSocieta + HopperSaldoRefillSoc
         End Get
     End Property
 
     Public ReadOnly Property HopperSaldoAggiornatoLoc() As Double
         Get
-            Return HopperSaldoLoc + RefillLocale + HopperSaldoRefillSoc
+            Return HopperSaldoLoc + RefillLocale + HopperSaldoRefillLoc
         End Get
     End Property
 
@@ -859,7 +859,7 @@ Public Class md_clsApparecchio
                 VLTIN = Contatori("C1").Valore
                 VLTPayout = Contatori("C2").Valore
                 VLTBet = Contatori("C3").Valore
-                VLTPayoutE = Contatori("C3").Valore
+                VLTPayoutE = Contatori("C4").Valore
 
             Case 10
                 VLTBet = Contatori("C1").Valore
