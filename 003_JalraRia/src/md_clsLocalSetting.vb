@@ -133,9 +133,10 @@ Public Class md_clsLocalSetting
             ' A missing key or value throws and is caught here, leaving vecchio at 0, so the
             ' in-memory value is used.
             vecchio = Val(registro.GetValue("Counter").ToString)
-            registro.Close()
         Catch ex As System.Exception
 
+        Finally
+            If registro IsNot Nothing Then registro.Close()
         End Try
         If vecchio > Counter Then
             Counter = vecchio
@@ -155,9 +156,10 @@ Public Class md_clsLocalSetting
         Try
             registro = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\\MD\\Settings")
             vecchio = Val(registro.GetValue("Scontrino").ToString)
-            registro.Close()
         Catch ex As System.Exception
 
+        Finally
+            If registro IsNot Nothing Then registro.Close()
         End Try
         If vecchio > Scontrino Then
             Scontrino = vecchio
