@@ -563,7 +563,7 @@ Public Class md_clsLocale
                     If Me.Apparecchi(I).Comma = ndEnumCls.nolCommaEnum.nolComma6 Then nTot += Me.Apparecchi(I).ParteSocieta
                 End If
             Next
-            nTot = nTot - Me.Sconti.Totale("C6", IdSocieta, IdConcessionario) - Me.Sconti.Totale("BN", IdSocieta, IdConcessionario)
+            nTot = nTot - Me.Sconti.Totale("C6", IdSocieta, IdConcessionario)
 
             Return nTot
         End Get
@@ -798,10 +798,10 @@ Public Class md_clsLocale
         Dim Key As String
 
         For I = 1 To Me.LeggeStabilita.Count
-            Key = "L_C:" & Me.LeggeStabilita(I).ID & "_S:" & Me.Sospesi.SocietaDefault
-            If Me.Sospesi.KeyExist("L" & Me.LeggeStabilita(I).ID) Then
+            Key = "L_C:" & Me.LeggeStabilita(I).ID & If(Me.Sospesi.SocietaDefault > 0, "_S:" & Me.Sospesi.SocietaDefault, "")
+            If Me.Sospesi.KeyExist(Key) Then
                 S = Me.LeggeStabilita(I).ConcessionarioCode
-                Me.Sospesi.Item("L" & Me.LeggeStabilita(I).ID).Caption = Me.LeggeStabilita(I).ConcessionarioCode
+                Me.Sospesi.Item(Key).Caption = Me.LeggeStabilita(I).ConcessionarioCode
             End If
         Next
     End Sub
