@@ -83,7 +83,7 @@ Public Class md_clsLog
     Private Sub Log(ByVal logMessage As String, ByVal w As IO.TextWriter)
         ' Write the string to the file.
         w.Write("b." & My.Resources.Versione & " - ")
-        w.Write(Format(Date.Now(), "yyyMMdd hh:mm:ss"))
+        w.Write(Format(Date.Now(), "yyyMMdd HH:mm:ss"))
         w.WriteLine(vbTab & logMessage)
     End Sub
 
