@@ -164,7 +164,7 @@ Public Class md_clsStampe
 
         Public Function Add(ByVal newObj As clsPrn_Block) As clsPrn_Block
             newObj.Index = mcol.Count + 1
-            _NextIndex = 1
+            _NextIndex += 1
             mcol.Add(newObj, newObj.Key)
             Return newObj
         End Function
@@ -348,6 +348,7 @@ Public Class md_clsStampe
             writer.WriteElementString("TEXT", Description)
             writer.WriteElementString("AREA", Area)
             writer.WriteElementString("ALLFILTER", CStr(CanFilter))
+            writer.WriteElementString("FILTER", FilterText)
             writer.WriteStartElement("BK")
             Dim a As Integer
             Dim b As Integer
