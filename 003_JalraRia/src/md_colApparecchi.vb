@@ -39,8 +39,7 @@ Public Class md_colApparecchi
         Try
 
             Cosa = " Inizio"
-            'Aggiorna Il somma progressivo 
-            SommaProgressivo = SommaProgressivo + NewObj.Progressivo
+            Dim Prog As Single = NewObj.Progressivo
             If NewObj.Progressivo > 0 Then
                 Cosa = "Refresh"
                 NewObj.Refresh()
@@ -55,6 +54,8 @@ Public Class md_colApparecchi
             End If
             Cosa = "Add Element"
             mcol.Add(NewObj, NewObj.Key)
+            'Aggiorna Il somma progressivo 
+            SommaProgressivo = SommaProgressivo + Prog
         Catch ex As Exception
             ' Tells a duplicate key apart from other failures in the log. Cosa names the step that
             ' failed.
