@@ -9,6 +9,7 @@ Public Class md_colQrCodes
         nextItem = nextItem + 1
         ' The key is type + code + counter, e.g. "QR1" + "ABC" + "_5" gives "QR1ABC_5".
         lQrCode.Key = lQrCode.Tipo & lQrCode.Identificativo & "_" & CStr(nextItem)
+        mcol.Add(lQrCode, lQrCode.Key)
         Return lQrCode
     End Function
 
