@@ -9,14 +9,14 @@ Public Class md_uc_RichiestaInserimento
 
 #Region "Private Variables"
     Private ptHPosition As Integer
-    Private ptMyFont As Font
+    Private ptMyFont As Font = Control.DefaultFont
     Private ptMyBackColor As Color
 
 #End Region
 
 #Region "Public Properties"
     ''' <summary>
-    ''' Requires ptMyFont to be set already. Font.Size is converted to Integer on read.
+    ''' ptMyFont starts as the default control font. Font.Size is converted to Integer on read.
     ''' </summary>
     Public Property fontSize As Integer
         Get
