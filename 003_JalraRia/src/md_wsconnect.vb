@@ -34,12 +34,15 @@ Public Class md_wsconnect
 
             MyURLs = CurGateway.URL
 
-            MyURLs = Replace(MyURLs, DefProtocollo, "", 1, -1, CompareMethod.Text)
+            Dim Protocollo As String = DefProtocollo
+            If MyURLs.StartsWith("https://", StringComparison.OrdinalIgnoreCase) Then Protocollo = "https://"
+
+            MyURLs = Replace(MyURLs, Protocollo, "", 1, -1, CompareMethod.Text)
             MyURLs = Replace(MyURLs, "MoneyGate/Service.asmx", "", 1, -1, CompareMethod.Text)
 
             If Right(MyURLs, 1) <> "/" Then MyURLs = MyURLs & "/"
 
-            MyWs.Url = DefProtocollo & MyURLs & "MoneyGate/Service.asmx"
+            MyWs.Url = Protocollo & MyURLs & "MoneyGate/Service.asmx"
 
             WsAction = ""
             WsMessage = ""
@@ -141,7 +144,7 @@ Public Class md_wsconnect
 
             If MyXml Is Nothing = False Then AnalizzaRisposta(MyXml) Else WsMessage = "Errore risposta" : WsError = True
 
-        Catch ex As WebException
+        Catch ex As Exception
             WsMessage = "Errore connessione"
             MyLocalSettings.Logger.WriteLog("Errore Web " & ex.Message)
             WsError = True
@@ -181,8 +184,8 @@ Public Class md_wsconnect
         WsMessage = ""
         If WsCurTime = "" Then WsMessage = "Data non disponibile" : Return False
 
-        Dim DtMin As String = Format(DateTime.Now.AddMinutes(-5), "yyyyMMddhhmm")
-        Dim DtMax As String = Format(DateTime.Now.AddMinutes(5), "yyyyMMddhhmm")
+        Dim DtMin As String = Format(DateTime.Now.AddMinutes(-5), "yyyyMMddHHmm")
+        Dim DtMax As String = Format(DateTime.Now.AddMinutes(5), "yyyyMMddHHmm")
 
         If WsCurTime >= DtMin And WsCurTime <= DtMax Then Return True
 
