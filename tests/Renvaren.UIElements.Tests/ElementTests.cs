@@ -140,7 +140,7 @@ namespace Renvaren.UIElements.Tests
 			b.Name = "Ok";
 			b.BackColor = Color.Red;
 			panel.Children.Add(b);
-			panel.Children.Add(new UIDateTimePicker { Name = "Day", Value = new DateTime(2026, 12, 15) });
+			panel.Children.Add(new UIDateTimePicker { Name = "Day", Format = DateTimePickerFormat.Short });
 			panel.Children.Add(new UICheckBox { Name = "Tick", Text = "Tick", Checked = true });
 			MemoryStream ms = new MemoryStream();
 			using (UIWriter w = new UIWriter(ms, Encoding.UTF8))
@@ -153,7 +153,7 @@ namespace Renvaren.UIElements.Tests
 			Assert.Equal("B", rb.Text);
 			Assert.Equal(b.Layout, rb.Layout);
 			Assert.Equal(Color.Red.ToArgb(), rb.BackColor.ToArgb());
-			Assert.Equal(new DateTime(2026, 12, 15), ((UIDateTimePicker)read.ElementByName("Day")).Value.Date);
+			Assert.Equal(DateTimePickerFormat.Short, ((UIDateTimePicker)read.ElementByName("Day")).Format);
 			Assert.True(((UICheckBox)read.ElementByName("Tick")).Checked);
 		}
 	}
