@@ -265,7 +265,7 @@ Public Class IncassiTests
 
     ''' <summary>
     ''' A rounding in the venue's favour moves money from the company share to the venue's, and
-    ''' the collector carries that much less.
+    ''' the collector carries that much less; the company's comma 6 and other shares still add up to it.
     ''' </summary>
     <Fact>
     Public Sub RoundingsMoveMoneyFromTheCompanyToTheVenue()
@@ -276,6 +276,8 @@ Public Class IncassiTests
         Assert.True(bar.Sconti.Add("C6", 1, 0, 0, 5).Progressivo > 0)
         Assert.Equal(New Double() {prima(0) - 5, prima(1) + 5, prima(2) - 5}, {bar.IncassoEsattore, bar.IncassoLocale, bar.IncassoSocieta})
         Assert.Equal(prima(1) + 5, bar.IncassoLocaleC6)
+        Assert.True(bar.Sconti.Add("BN", 1, 0, 0, 3).Progressivo > 0)
+        Assert.Equal(bar.IncassoSocieta, bar.IncassoSocietaC6 + bar.IncassoSocietaNonC6)
     End Sub
 
     ''' <summary>
