@@ -793,14 +793,12 @@ Public Class md_clsLocale
     End Sub
 
     Public Sub UpdateCaptionPrelievoLDS()
-        Dim S As String
         Dim I As Int32
         Dim Key As String
 
         For I = 1 To Me.LeggeStabilita.Count
             Key = "L_C:" & Me.LeggeStabilita(I).ID & If(Me.Sospesi.SocietaDefault > 0, "_S:" & Me.Sospesi.SocietaDefault, "")
             If Me.Sospesi.KeyExist(Key) Then
-                S = Me.LeggeStabilita(I).ConcessionarioCode
                 Me.Sospesi.Item(Key).Caption = Me.LeggeStabilita(I).ConcessionarioCode
             End If
         Next
