@@ -2543,7 +2543,7 @@ Public Class md_clsFileManager
 			CurChar = AscW(Mid(sString, CC, 1))
 			If CurChar > 31 Then
 				If CurChar > 127 Then
-					XMLEncode = XMLEncode & "&#" & CStr(AscW(Mid(sString, CC, 1))) & ";"
+					XMLEncode = XMLEncode & "&#" & CStr(CurChar) & ";"
 				Else
 					XMLEncode = XMLEncode & Mid(sString, CC, 1)
 				End If
