@@ -1174,6 +1174,8 @@ namespace Renvaren.UIElements
 			// With no source, layout and block properties are not read either.
 			if(String.IsNullOrEmpty(src))
 				return;
+			// The image itself comes from the resources at the end of the markup.
+			reader.RegisterImageLoad(brush, "Image", src);
 
 			string val;
 			if(!String.IsNullOrEmpty(val = reader.GetAttribute("ImageLayout")))

@@ -352,9 +352,9 @@ namespace Renvaren.UIElements
 			{
 				if (value != CheckState)
 				{
-					// CheckedChanged fires only when the pressed flag actually flips, e.g. not for
-					// Unchecked to Indeterminate; CheckStateChanged fires on every change.
-					bool bChk = IsPressed;
+					// CheckedChanged fires only when Checked actually flips, e.g. not for Checked
+					// to Indeterminate; CheckStateChanged fires on every change.
+					bool bChk = Checked;
 					SetFlags(ElementInternalFlags.Pressed, false);
 					SetFlags(LabelInternalFlags.Indeterminate, false);
 					if (value == CheckState.Checked)
@@ -363,7 +363,7 @@ namespace Renvaren.UIElements
 						if (value == CheckState.Indeterminate)
 							SetFlags(LabelInternalFlags.Indeterminate, true);
 
-					if (bChk != IsPressed)
+					if (bChk != Checked)
 						OnCheckedChanged(EventArgs.Empty);
 					OnCheckStateChanged(EventArgs.Empty);
 					Invalidate();

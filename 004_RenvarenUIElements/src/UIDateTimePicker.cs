@@ -340,14 +340,13 @@ namespace Renvaren.UIElements
 				{
 					string oldFormat = m_customFormat;
 					m_customFormat = value;
-					// Setting an empty string while Format is not Custom still sets Format to
-					// Custom, because only the Custom case falls back to Long.
+					// An empty string leaves Long, Short and Time as they are.
 					if (string.IsNullOrEmpty(m_customFormat) && m_format == DateTimePickerFormat.Custom)
 					{
 						// default back to long format if custom is empty and format is custom
 						m_format = DateTimePickerFormat.Long;
 					}
-					else
+					else if (!string.IsNullOrEmpty(m_customFormat))
 					{
 						m_format = DateTimePickerFormat.Custom;
 					}

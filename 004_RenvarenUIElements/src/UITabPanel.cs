@@ -278,11 +278,10 @@ namespace Renvaren.UIElements
 		/// <param name="changingEvent"><b>True</b> if the tab page should raise <see cref="SelectedIndexChanging"/> event.</param>
 		private void Select(int index, bool animate, bool force, bool changingEvent)
 		{
-			// An unchanged index returns here before any clamping, so an index already clamped to
-			// the current one does nothing; callers that must re-show a page after removal rely on
-			// the index having shifted. With no pages, every request is ignored and the index
-			// stays as it was.
-			if (index == this.m_selectedIndex || this.m_tabPages.Count == 0)
+			// An unchanged index returns here before any clamping unless force is set, so an
+			// index already clamped to the current one does nothing. With no pages, every request
+			// is ignored and the index stays as it was.
+			if ((index == this.m_selectedIndex && !force) || this.m_tabPages.Count == 0)
 			{
 				return;
 			}
@@ -552,7 +551,7 @@ namespace Renvaren.UIElements
 			this.Toolbar.Items.Insert(index, tabPage.ToolbarItem);								
 			if (noTabs)
 			{
-				this.SelectedIndex = 0;
+				this.Select(0, false, true, true);
 			}
 		}
 
@@ -570,10 +569,9 @@ namespace Renvaren.UIElements
 			tabPage.LayoutChanged -= new System.EventHandler(this.OnTabPageLayoutChanged);
 			tabPage.Disposed -= new System.EventHandler(this.OnTabPageDisposed);
 			this.Children.Remove(tabPage);
-			// During disposal the selection is left alone. Otherwise force is passed, but the
-			// early return still applies when the index is unchanged; removing the selected page
-			// leaves the index equal to the removed one, so the page that shifted into that slot
-			// is only shown if the index differs.
+			// During disposal the selection is left alone. Otherwise force is passed, so removing
+			// the selected page shows the page that shifted into that slot. A page swapped in
+			// through the indexer is still in the list here, and nothing is selected for it.
 			if (!this.IsDisposed)
 			{
 				// Removing the last page while it is selected moves the selection to the new last
@@ -582,7 +580,7 @@ namespace Renvaren.UIElements
 				{
 					this.Select(this.TabPages.Count - 1, false, true, false);
 				}
-				else if (this.SelectedIndex == index)
+				else if (this.SelectedIndex == index && this.TabPages[index] != tabPage)
 				{
 					this.Select(index, false, true, false);
 				}

@@ -52,6 +52,16 @@ namespace Renvaren.UIElements.Tests
 				Assert.False(one.Visible);
 				Assert.Equal(1, tabs.Toolbar.SelectedIndex);
 				Assert.Equal(1, changes);
+				// Removing the selected page shows the one that takes its place; a page added
+				// after the last one is gone is shown too.
+				tabs.SelectedIndex = 0;
+				tabs.TabPages.Remove(one);
+				Assert.Same(two, tabs.SelectedPage);
+				Assert.True(two.Visible);
+				tabs.TabPages.Remove(two);
+				UITabPage three = new UITabPage { Text = "Three" };
+				tabs.TabPages.Add(three);
+				Assert.True(three.Visible);
 			}
 		}
 
@@ -88,6 +98,10 @@ namespace Renvaren.UIElements.Tests
 				picker.DroppedDown = false;
 				Assert.Equal(new DateTime(2025, 3, 9), picker.Value);
 			}
+			// An empty custom format leaves a standard format as it is.
+			picker.Format = DateTimePickerFormat.Short;
+			picker.CustomFormat = "";
+			Assert.Equal(DateTimePickerFormat.Short, picker.Format);
 		}
 
 		[Fact]
@@ -115,6 +129,10 @@ namespace Renvaren.UIElements.Tests
 				host.Tap(box);
 				Assert.False(box.Checked);
 				Assert.Equal(2, changed);
+				box.ThreeState = true;
+				box.CheckState = CheckState.Indeterminate;
+				Assert.True(box.Checked);
+				Assert.Equal(3, changed);
 				host.Tap(sw);
 				Assert.True(sw.Checked);
 			}
@@ -142,6 +160,7 @@ namespace Renvaren.UIElements.Tests
 			panel.Children.Add(b);
 			panel.Children.Add(new UIDateTimePicker { Name = "Day", Format = DateTimePickerFormat.Short });
 			panel.Children.Add(new UICheckBox { Name = "Tick", Text = "Tick", Checked = true });
+			panel.BackgroundImage = new Bitmap(3, 2);
 			MemoryStream ms = new MemoryStream();
 			using (UIWriter w = new UIWriter(ms, Encoding.UTF8))
 				w.Save(panel);
@@ -155,6 +174,7 @@ namespace Renvaren.UIElements.Tests
 			Assert.Equal(Color.Red.ToArgb(), rb.BackColor.ToArgb());
 			Assert.Equal(DateTimePickerFormat.Short, ((UIDateTimePicker)read.ElementByName("Day")).Format);
 			Assert.True(((UICheckBox)read.ElementByName("Tick")).Checked);
+			Assert.Equal(new Size(3, 2), read.BackgroundImage.Size);
 		}
 	}
 }
