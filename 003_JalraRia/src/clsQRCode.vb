@@ -5,8 +5,8 @@ Public Class clsQRCode
     Public DataInizio, OraInizio As String ' La stringa arriva nella forma 2009-05-02T02.03
 
     'La versione è QR1 dovrebbe arrivarmi così:
-    Public COININ As Single
-    Public COINOUT As Single
+    Public COININ As Double
+    Public COINOUT As Double
     Public Hopper1 As Single
     Public Hopper2 As Single
     Public Hopper1Reale As Single

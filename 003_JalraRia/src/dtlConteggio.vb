@@ -130,6 +130,12 @@ Public Class dtlConteggio
     End Function
 
     Private Sub DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles serialPort.DataReceived
+        ' The port raises this on its own thread; the reply is then read on the UI thread, as
+        ' the poll below reads it.
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New EventHandler(AddressOf TmrRicevi_Tick), Me, EventArgs.Empty)
+            Exit Sub
+        End If
 
         Dim cCheck As Integer
         Dim l_data As Integer = serialPort.BytesToRead
@@ -417,6 +423,11 @@ Public Class dtlConteggio
         Me.Close()
     End Sub
 
+    Private Sub dtlConteggio_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+        ' Annulla and Salva leave the port free whether or not the device was switched off.
+        If serialPort.IsOpen Then serialPort.Close()
+    End Sub
+
     Private Sub cmdSalva_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSalva.Click
         If SAVE_data() Then
             Me.Close()
@@ -539,8 +550,12 @@ Public Class dtlConteggio
             ActiveControl.Text = ""
         End If
         If e.Key.Text = "CE" Then
-            ActiveControl.Text = Strings.Left(ActiveControl.Text, Len(ActiveControl.Text) - 1)
-            CallByName(ActiveControl, "SelectionStart", CallType.Let, ActiveControl.Text.Length - 1)
+            If Len(ActiveControl.Text) > 1 Then
+                ActiveControl.Text = Strings.Left(ActiveControl.Text, Len(ActiveControl.Text) - 1)
+                CallByName(ActiveControl, "SelectionStart", CallType.Let, ActiveControl.Text.Length)
+            Else
+                ActiveControl.Text = ""
+            End If
         End If
         ' OK hides the keyboard and refreshes the total, because focus may stay on the field.
         If e.Key.Text = "OK" Then

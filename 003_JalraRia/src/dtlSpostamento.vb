@@ -646,6 +646,7 @@ Public Class dtlSpostamento
 
     Private Sub DATI_Select()
 
+        If aListaVairiabili.SelectedRow Is Nothing Then Exit Sub
         Dim Key As String, Etichetta As String
         Key = aListaVairiabili.SelectedRow(aListaVairiabili.SelectedRow.FieldCount() - 1)
         Etichetta = aListaVairiabili.SelectedRow(1)
@@ -710,7 +711,9 @@ Public Class dtlSpostamento
     End Sub
 
     Private Sub aListaVairiabili_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles aListaVairiabili.MouseUp
-        AlreadyDone = True
-        DATI_Select()
+        If Not aListaVairiabili.SelectedRow Is Nothing Then
+            AlreadyDone = True
+            DATI_Select()
+        End If
     End Sub
 End Class

@@ -27,15 +27,19 @@ Public Class fDtlLettura
 
     End Sub
     Private Function CAMPI_Save() As Boolean
+        Dim StringaPrima As String = CurLettura.StringaLetta
+        Dim ToSendPrima As Byte = CurLettura.ToSend
         With CurLettura
             .StringaLetta = txtString.Text
             .ToSend = 1
         End With
         ' StringaLetta must be assigned before this check, because the parsed fields such as
-        ' Identificativo come from it, as DATA_Update shows. On failure CurLettura keeps the new
-        ' string and ToSend, but is neither added nor saved.
+        ' Identificativo come from it, as DATA_Update shows. On failure CurLettura gets its string
+        ' and ToSend back, and is neither added nor saved.
         If CurLettura.Identificativo = "" Then
             MsgBox("La stringa letta non contiene dati validi", vbCritical + vbOKOnly)
+            CurLettura.StringaLetta = StringaPrima
+            CurLettura.ToSend = ToSendPrima
             Return False
         End If
 

@@ -700,8 +700,8 @@ Public Class fIncassoMain
                 If MyJobQrCode.Item(LoopLet).Identificativo.ToLower = CurLocale.Apparecchi.Item(LoopApp).Identificativo.ToLower Then
                     NewObject = New clsQRCode
                     NewObject.ReadFromString(MyJobQrCode.Item(LoopLet).Info)
-                    CurLocale.Apparecchi.Item(LoopApp).Contatori("C1").cnNew = CSng(NewObject.COININ) / 100 * CurLocale.Apparecchi.Item(LoopApp).Contatori("C1").Prezzo
-                    CurLocale.Apparecchi.Item(LoopApp).Contatori("C2").cnNew = CSng(NewObject.COINOUT) / 100 * CurLocale.Apparecchi.Item(LoopApp).Contatori("C2").Prezzo
+                    CurLocale.Apparecchi.Item(LoopApp).Contatori("C1").cnNew = CDbl(NewObject.COININ) / 100 * CurLocale.Apparecchi.Item(LoopApp).Contatori("C1").Prezzo
+                    CurLocale.Apparecchi.Item(LoopApp).Contatori("C2").cnNew = CDbl(NewObject.COINOUT) / 100 * CurLocale.Apparecchi.Item(LoopApp).Contatori("C2").Prezzo
                     CurLocale.Apparecchi.Item(LoopApp).LetturaAutomatica = 2
                     CurLocale.Apparecchi.Item(LoopApp).Refresh()
                     CurLocale.Apparecchi.Item(LoopApp).SetOn()

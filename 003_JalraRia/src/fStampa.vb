@@ -671,6 +671,7 @@ Public Class fStampa
         ' Each kept machine then becomes a sub-row of its locale.
         For i = 0 To MyJobLocali.Count - 1
             MyLocale = MyJobLocali.Item(i + 1)
+            CntApp = 1
             CurTemplate.AddData("BCLOC", MyLocale.GetBarCode, i, 0)
             CurTemplate.AddData("LOCNAME", MyLocale.Nome, i, 0)
             CurTemplate.AddData("LOCDEN", MyLocale.Denominazione, i, 0)
@@ -802,37 +803,37 @@ Public Class fStampa
             CurTemplate.AddData("TOTBONIFICO", FormatNumber(MyLocale.Sospesi.Totale("I", IdSocieta, 0, 0), 2), i, 0)
             CurTemplate.AddData("TOTBONATT", FormatNumber(MyLocale.Sospesi.Totale("B", IdSocieta, 0, 0), 2), i, 0)
             CurTemplate.AddData("TOTESATTORE", FormatNumber(MyLocale.IncassoEsattore(IdSocieta, IdConcessionario), 2), i, 0)
-            CurTemplate.AddData("TOTACCSALGEN", FormatNumber(MyLocale.Acconti.Saldo(IdSocieta), 2), 0, 0)
-            CurTemplate.AddData("TOTACCPREGEN", FormatNumber(MyLocale.Acconti.Totale("P", IdSocieta), 2), 0, 0)
-            CurTemplate.AddData("TOTACCNEWGEN", FormatNumber(MyLocale.Acconti.Totale("N", IdSocieta), 2), 0, 0)
-            CurTemplate.AddData("TOTACCUTIGEN", FormatNumber(MyLocale.Acconti.Totale("U", IdSocieta), 2), 0, 0)
-            CurTemplate.AddData("TOTACCSALAPP", FormatNumber(MyLocale.Apparecchi.SaldoAcconti(IdSocieta), 2), 0, 0)
-            CurTemplate.AddData("TOTACCPREAPP", FormatNumber(MyLocale.Apparecchi.TotaleAcconti("P", IdSocieta), 2), 0, 0)
-            CurTemplate.AddData("TOTACCNEWAPP", FormatNumber(MyLocale.Apparecchi.TotaleAcconti("N", IdSocieta), 2), 0, 0)
-            CurTemplate.AddData("TOTACCUTIAPP", FormatNumber(MyLocale.Apparecchi.TotaleAcconti("U", IdSocieta), 2), 0, 0)
-            CurTemplate.AddData("TOTACCLOC", FormatNumber(MyLocale.Apparecchi.SaldoAcconti(IdSocieta) + MyLocale.Acconti.Saldo(IdSocieta), 2), 0, 0)
-            CurTemplate.AddData("TOTSOSATT", FormatNumber(MyLocale.Sospesi.Saldo(IdSocieta), 2), 0, 0)
-            CurTemplate.AddData("TOTSOSLOC", FormatNumber(MyLocale.Sospesi.Totale("P", IdSocieta), 2), 0, 0)
-            CurTemplate.AddData("TOTSOSNEW", FormatNumber(MyLocale.Sospesi.Totale("S", IdSocieta), 2), 0, 0)
-            CurTemplate.AddData("TOTRIE", FormatNumber(MyLocale.Sospesi.Totale("R", IdSocieta), 2), 0, 0)
+            CurTemplate.AddData("TOTACCSALGEN", FormatNumber(MyLocale.Acconti.Saldo(IdSocieta), 2), i, 0)
+            CurTemplate.AddData("TOTACCPREGEN", FormatNumber(MyLocale.Acconti.Totale("P", IdSocieta), 2), i, 0)
+            CurTemplate.AddData("TOTACCNEWGEN", FormatNumber(MyLocale.Acconti.Totale("N", IdSocieta), 2), i, 0)
+            CurTemplate.AddData("TOTACCUTIGEN", FormatNumber(MyLocale.Acconti.Totale("U", IdSocieta), 2), i, 0)
+            CurTemplate.AddData("TOTACCSALAPP", FormatNumber(MyLocale.Apparecchi.SaldoAcconti(IdSocieta), 2), i, 0)
+            CurTemplate.AddData("TOTACCPREAPP", FormatNumber(MyLocale.Apparecchi.TotaleAcconti("P", IdSocieta), 2), i, 0)
+            CurTemplate.AddData("TOTACCNEWAPP", FormatNumber(MyLocale.Apparecchi.TotaleAcconti("N", IdSocieta), 2), i, 0)
+            CurTemplate.AddData("TOTACCUTIAPP", FormatNumber(MyLocale.Apparecchi.TotaleAcconti("U", IdSocieta), 2), i, 0)
+            CurTemplate.AddData("TOTACCLOC", FormatNumber(MyLocale.Apparecchi.SaldoAcconti(IdSocieta) + MyLocale.Acconti.Saldo(IdSocieta), 2), i, 0)
+            CurTemplate.AddData("TOTSOSATT", FormatNumber(MyLocale.Sospesi.Saldo(IdSocieta), 2), i, 0)
+            CurTemplate.AddData("TOTSOSLOC", FormatNumber(MyLocale.Sospesi.Totale("P", IdSocieta), 2), i, 0)
+            CurTemplate.AddData("TOTSOSNEW", FormatNumber(MyLocale.Sospesi.Totale("S", IdSocieta), 2), i, 0)
+            CurTemplate.AddData("TOTRIE", FormatNumber(MyLocale.Sospesi.Totale("R", IdSocieta), 2), i, 0)
             For CntApp = 1 To 3
                 CurTemplate.AddData("SOSDTL" & CntApp, FormatNumber(MyLocale.Sospesi.Totale("S", IdSocieta, CntApp), 2), i, 0)
                 CurTemplate.AddData("SOPDTL" & CntApp, FormatNumber(MyLocale.Sospesi.Totale("P", IdSocieta, CntApp), 2), i, 0)
                 CurTemplate.AddData("RIEDTL" & CntApp, FormatNumber(MyLocale.Sospesi.Totale("R", IdSocieta, CntApp), 2), i, 0)
-                CurTemplate.AddData("TOTSOSATT" & CntApp, FormatNumber(MyLocale.Sospesi.Saldo(IdSocieta, CntApp), 2), 0, 0)
+                CurTemplate.AddData("TOTSOSATT" & CntApp, FormatNumber(MyLocale.Sospesi.Saldo(IdSocieta, CntApp), 2), i, 0)
             Next
             CurTemplate.AddData("TOTREFS", FormatNumber(MyLocale.TotaleRefillSocieta(IdSocieta, IdConcessionario), 2), i, 0)
             CurTemplate.AddData("TOTREFL", FormatNumber(MyLocale.TotaleRefillLocale(IdSocieta, IdConcessionario), 2), i, 0)
             CurTemplate.AddData("TOTCHAI", FormatNumber(MyLocale.TotaleChangeIntrodotto(IdSocieta, IdConcessionario), 2), i, 0)
             CurTemplate.AddData("TOTCHAP", FormatNumber(MyLocale.TotaleChangeRitirato(IdSocieta, IdConcessionario), 2), i, 0)
             CurTemplate.AddData("TXTBONIFICO", MyLocale.MsgAntiriciclaggio, i, 0)
-            CurTemplate.AddData("LDSDEB", FormatNumber(MyLocale.LeggeStabilita.DebitoTotale, 2), 0, 0)
-            CurTemplate.AddData("LDSVERP", FormatNumber(MyLocale.LeggeStabilita.VersatoTotale, 2), 0, 0)
-            CurTemplate.AddData("LDSVERA", FormatNumber(MyLocale.Sospesi.Totale("L", 0), 2), 0, 0)
-            CurTemplate.AddData("LDSVERT", FormatNumber(MyLocale.Sospesi.Totale("L", 0) + MyLocale.LeggeStabilita.VersatoTotale, 2), 0, 0)
-            CurTemplate.AddData("LDSRESI", FormatNumber(MyLocale.LeggeStabilita.Residuo - MyLocale.Sospesi.Totale("L", 0), 2), 0, 0)
-            CurTemplate.AddData("LDSMDR", MyLocale.LeggeStabilita.ModoRecupero, 0, 0)
-            CurTemplate.AddData("LDSNET", FormatNumber(MyLocale.IncassoLocale - MyLocale.Sospesi.Totale("L", 0), 2), 0, 0)
+            CurTemplate.AddData("LDSDEB", FormatNumber(MyLocale.LeggeStabilita.DebitoTotale, 2), i, 0)
+            CurTemplate.AddData("LDSVERP", FormatNumber(MyLocale.LeggeStabilita.VersatoTotale, 2), i, 0)
+            CurTemplate.AddData("LDSVERA", FormatNumber(MyLocale.Sospesi.Totale("L", 0), 2), i, 0)
+            CurTemplate.AddData("LDSVERT", FormatNumber(MyLocale.Sospesi.Totale("L", 0) + MyLocale.LeggeStabilita.VersatoTotale, 2), i, 0)
+            CurTemplate.AddData("LDSRESI", FormatNumber(MyLocale.LeggeStabilita.Residuo - MyLocale.Sospesi.Totale("L", 0), 2), i, 0)
+            CurTemplate.AddData("LDSMDR", MyLocale.LeggeStabilita.ModoRecupero, i, 0)
+            CurTemplate.AddData("LDSNET", FormatNumber(MyLocale.IncassoLocale - MyLocale.Sospesi.Totale("L", 0), 2), i, 0)
         Next
         MyLocalSettings.Logger.WriteLog("Print Incassi Gen: data loaded for printing")
         CurTemplate.CreatePrint()
@@ -892,12 +893,10 @@ Public Class fStampa
         Dim stringDec As String = CurTemplate.Title
         Select Case TipoStampa
             Case "INC"
-                If CmbTipoApparecchio.SelectedIndex > 0 Then
+                If CmbTipoApparecchio.SelectedIndex > -1 Then
                     ' The type code is the last six characters of the item, trimmed. For example,
-                    ' "Solo Comma 6" plus padding plus "C6" yields "C6". Codes longer than six
-                    ' characters would be cut. Index 0, "(tutti)", leaves FilterText as it is:
-                    ' either the template's own value or the code set by an earlier print with the
-                    ' same template.
+                    ' "Solo Comma 6" plus padding plus "C6" yields "C6", and "(tutti)" yields
+                    ' "ALL". Codes longer than six characters would be cut.
                     CurTemplate.FilterText = Trim(Strings.Right(CmbTipoApparecchio.SelectedItem, 6))
                 End If
                 If ElementoSelected > -1 Then   'stampa singola

@@ -1833,7 +1833,7 @@ Public Class md_clsFileManager
 	Private Sub SetXMLClsLetture(ByRef curObj As md_clsLettura, ByRef Writer As System.Xml.XmlWriter)
 		Writer.WriteStartElement("LSI")
 		Writer.WriteElementString("DATA", curObj.DataLettura)
-		Writer.WriteElementString("ST", XMLEncode(curObj.StringaLetta))
+		Writer.WriteElementString("ST", curObj.StringaLetta)
 		Writer.WriteElementString("TOS", CStr(curObj.ToSend))
 		Writer.WriteEndElement()
 	End Sub
@@ -2379,6 +2379,8 @@ Public Class md_clsFileManager
 		MyJobQrCode = New md_colQrCodes
 		MyJobLetture = New md_colLetture
 		MyJobMovimenti = New md_colMovimenti
+		MyJobRicambiMove = New md_colRicambioMovimenti
+		MyJobSacchi = New md_colSacchi
 		Dim CurLocal As Integer
 		For CurLocal = 1 To MyLocaliLst.Count
 			MyLocaliLst(CurLocal).Spostamenti = 0

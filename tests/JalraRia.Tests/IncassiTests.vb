@@ -46,7 +46,7 @@ Friend Module Giro
     ' A cable reading of AWP Uno and a QR code of AWP Due, counters in cents.
     Public Const LettureEQrCode As String =
         "<LS><LSI><DATA>202612150900</DATA><ST>113~0008~15.12.26~IDA5001~00~150000~115000~~0000~0~0~0~NULL~</ST></LSI></LS>" &
-        "<QR><QRI><CODE>IDA5002</CODE><TP>QRPER</TP><INFO>QRPER,15.12.2026,IDA5002,09.00,01.12.2026,09.00,240000,170000,0,0,0,0,0,0,0,0</INFO></QRI></QR>"
+        "<QR><QRI><CODE>IDA5002</CODE><TP>QRPER</TP><INFO>QRPER,15.12.2026,IDA5002,09.00,01.12.2026,09.00,240000,123456789,0,0,0,0,0,0,0,0</INFO></QRI></QR>"
 
     Public Const Ricevuta As String = "<PRN><TITLE>Ricevuta incasso</TITLE><AREA>INC</AREA><FILTER>ALL</FILTER><BK>" &
         "<BKI><KY>B1</KY><TG>T</TG><EL><ELI><KY>E1</KY><TG>EFTEXT</TG><DV>RICEVUTA</DV><AL>C</AL><FS>L</FS></ELI>" &
@@ -353,7 +353,7 @@ Public Class IncassiTests
             Assert.Equal(2, u.Messaggi.Count)
         End Using
         Assert.Equal(New Double() {1500, 1150, 1}, {bar.Apparecchi(1).Contatori("C1").cnNew, bar.Apparecchi(1).Contatori("C2").cnNew, bar.Apparecchi(1).LetturaAutomatica})
-        Assert.Equal(New Double() {2400, 1700, 2}, {bar.Apparecchi(2).Contatori("C1").cnNew, bar.Apparecchi(2).Contatori("C2").cnNew, bar.Apparecchi(2).LetturaAutomatica})
+        Assert.Equal(New Double() {2400, 1234567.89, 2}, {bar.Apparecchi(2).Contatori("C1").cnNew, bar.Apparecchi(2).Contatori("C2").cnNew, bar.Apparecchi(2).LetturaAutomatica})
     End Sub
 
     ''' <summary>
@@ -414,5 +414,23 @@ Public Class IncassiTests
                                    "[opt 0x10]TOTALE" & Space(20) & "228,00", "[barcode 0x49 h=75 w=3 align=2] LOC00000101"}, righe.Take(8).Select(Function(r) r.Split(vbLf)(0)))
         Assert.Contains("15/12/2026" & vbCrLf & "IDA5001" & vbCrLf & "IN" & Space(24) & "150000" & vbCrLf & "OUT" & Space(23) & "115000" & vbCrLf, Stampato())
         Assert.Contains("<PRN>LLRICEVUTA", File.ReadAllText(Directory.GetFiles(Percorso("stuff", "spool"), "prn_INC*.spool").Single()).Replace(" ", ""))
+
+        ' The print of all venues, first of the change machines only, then of all types: each
+        ' venue's machines and totals stand in its own row.
+        Leggi(Prendi(102).Apparecchi(1), 1300, 900)
+        Dim tutti As Action(Of Form) = Sub(f)
+                                           Dim s As fStampa = f
+                                           Tocca(s, s.aListMenuA, 0, 0, "RowSelect")
+                                           s.CmbTipoApparecchio.SelectedIndex = 4
+                                           s.MnuPrintAll.PerformClick()
+                                           s.CmbTipoApparecchio.SelectedIndex = 0
+                                           s.MnuPrintAll.PerformClick()
+                                           s.MnuBack.PerformClick()
+                                       End Sub
+        Using u As New Utente(Copione(tutti))
+            DoStampa("INC", -1)
+            Assert.Empty(Errori)
+        End Using
+        Assert.Contains("IDA5011 AWP Sole" & vbCrLf, Stampato())
     End Sub
 End Class

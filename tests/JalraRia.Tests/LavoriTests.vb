@@ -136,6 +136,7 @@ Public Class LavoriTests
             lista.AttivaForm("S")
             Utente.ToccaRiga(lista, lista.aListMenu, 0)
             scheda = Aperta(Of dtlSpostamento)()
+            Gestore(scheda, "aListaVairiabili_MouseUp", scheda.aListaVairiabili, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
             Utente.ToccaRiga(scheda, scheda.aListaVairiabili, scheda.aListaVairiabili.DataRows.Cast(Of Row).First(Function(r) r(r.FieldCount - 1) = "CN_C1").Index)
             scheda.cmdSalva.PerformClick()
         End Using

@@ -138,6 +138,7 @@ Public Class MoneyGateTests
         Using u As New Utente(Sub(f)
                               End Sub)
             Ricevi()
+            MyJobRicambiMove.Add(New md_clsRicambioMovimento With {.CodiceRicambio = "R77", .CodiceProvenienza = "MAG", .ToSend = 1})
             Raccogli(1250)
             IsRegistered = False
             Dim s As fSincronizzazione = Sincronizzazione()
@@ -147,7 +148,7 @@ Public Class MoneyGateTests
             s.CmdInizializza.PerformClick()
             Attendi(Function() Not s.TmrOK.Enabled)
             Assert.Equal(New String() {"0001_SendWorkComplete.xml"}, Sede.Ricevuti().Select(Function(x) Path.GetFileName(x)))
-            Assert.Equal(0, MyJobLocali.Count)
+            Assert.Equal(New Integer() {0, 0}, {MyJobLocali.Count, MyJobRicambiMove.Count})
             Assert.Empty(Directory.GetFiles(Percorso("stuff", "in")))
             s.Close()
         End Using

@@ -87,6 +87,20 @@ Public Class SerialTests
         Assert.Equal(New String() {"MN77000042Z", "4100", "2300"}, New String() {MyJobLetture(1).Identificativo, MyJobLetture(1).CNTOTIN, MyJobLetture(1).CNTOTOUT})
         Assert.Contains("MN77000042Z", File.ReadAllText(Percorso("stuff", MyLocalSettings.Seriale & "_work.lst")))
         Assert.True(Attendi(Function() Dev.Testo("awp.log").Contains("acknowledged")))
+
+        ' An edit that leaves no code is refused and the reading keeps its string; one with an
+        ' accent and an ampersand is saved and read back as typed.
+        Dim letta As String = MyJobLetture(1).StringaLetta
+        Directory.CreateDirectory(Percorso("stuff", "recovery"))
+        Dim modifica As New fDtlLettura
+        modifica.AttivaForm(MyJobLetture(1))
+        modifica.txtString.Text = "illeggibile"
+        modifica.cmdSalva.PerformClick()
+        Assert.Equal(letta, MyJobLetture(1).StringaLetta)
+        modifica.txtString.Text = letta & "Caffè & Bar"
+        modifica.cmdSalva.PerformClick()
+        GenFileManager.LoadFileWork(0, 100)
+        Assert.Equal(letta & "Caffè & Bar", MyJobLetture(1).StringaLetta)
     End Sub
 
     ''' <summary>
@@ -119,6 +133,14 @@ Public Class SerialTests
         Assert.Equal(New Double() {1, 2, 0.5}, sacchi.Select(Function(s) s.ImportoUnitario))
         Assert.Equal(New Integer() {7, 10, 3}, sacchi.Select(Function(s) s.Quantità))
         Assert.All(sacchi, Sub(s) Assert.Equal(CByte(1), s.Automatico))
+
+        ' Leaving with the device on frees its port.
+        Dim d As New dtlConteggio
+        d.AttivaForm("L101", "")
+        d.Show()
+        d.cmdON.PerformClick()
+        d.cmdAnnulla.PerformClick()
+        Assert.False(CType(GetType(dtlConteggio).GetProperty("serialPort", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d), IO.Ports.SerialPort).IsOpen)
     End Sub
 
     <Fact>

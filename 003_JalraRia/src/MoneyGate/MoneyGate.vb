@@ -27,7 +27,7 @@ Namespace MoneyGate
             MyBase.New
             ' Every new instance starts at this fixed endpoint. A device that must reach another
             ' server has to set Url on the instance before the first call.
-            Me.Url = "http://192.168.1.151/MoneyGate/service.asmx"
+            Me.Url = "https://192.168.1.151/MoneyGate/service.asmx"
         End Sub
         
         ''' <summary>
