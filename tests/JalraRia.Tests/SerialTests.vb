@@ -88,19 +88,20 @@ Public Class SerialTests
         Assert.Contains("MN77000042Z", File.ReadAllText(Percorso("stuff", MyLocalSettings.Seriale & "_work.lst")))
         Assert.True(Attendi(Function() Dev.Testo("awp.log").Contains("acknowledged")))
 
-        ' An edit that leaves no code is refused and the reading keeps its string; one with an
-        ' accent and an ampersand is saved and read back as typed.
-        Dim letta As String = MyJobLetture(1).StringaLetta
+        ' Read again: a reading with no code is refused and the reading keeps its string; one whose
+        ' code holds an ampersand is saved and read back as sent.
         Directory.CreateDirectory(Percorso("stuff", "recovery"))
+        Dim letta As String = MyJobLetture(1).StringaLetta
         Dim modifica As New fDtlLettura
         modifica.AttivaForm(MyJobLetture(1))
-        modifica.txtString.Text = "illeggibile"
-        modifica.cmdSalva.PerformClick()
-        Assert.Equal(letta, MyJobLetture(1).StringaLetta)
-        modifica.txtString.Text = letta & "Caffè & Bar"
-        modifica.cmdSalva.PerformClick()
+        For Each codice As String In {"", "MN77&42"}
+            File.WriteAllText(Path.Combine(Dev.Dati, "awp-counters.txt"), "CODE=" & codice & vbLf & "IN=4100" & vbLf & "OUT=2300" & vbLf)
+            modifica.CmdLeggi.PerformClick()
+            modifica.cmdSalva.PerformClick()
+            If codice = "" Then Assert.Equal(letta, MyJobLetture(1).StringaLetta)
+        Next
         GenFileManager.LoadFileWork(0, 100)
-        Assert.Equal(letta & "Caffè & Bar", MyJobLetture(1).StringaLetta)
+        Assert.Equal("MN77&42", MyJobLetture(1).Identificativo)
     End Sub
 
     ''' <summary>
