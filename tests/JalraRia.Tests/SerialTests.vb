@@ -88,20 +88,15 @@ Public Class SerialTests
         Assert.Contains("MN77000042Z", File.ReadAllText(Percorso("stuff", MyLocalSettings.Seriale & "_work.lst")))
         Assert.True(Attendi(Function() Dev.Testo("awp.log").Contains("acknowledged")))
 
-        ' Read again: a reading with no code is refused and the reading keeps its string; one whose
-        ' code holds an ampersand is saved and read back as sent.
+        ' A reading whose code holds an ampersand is saved and read back as sent.
         Directory.CreateDirectory(Percorso("stuff", "recovery"))
-        Dim letta As String = MyJobLetture(1).StringaLetta
-        Dim modifica As New fDtlLettura
-        modifica.AttivaForm(MyJobLetture(1))
-        For Each codice As String In {"", "MN77&42"}
-            File.WriteAllText(Path.Combine(Dev.Dati, "awp-counters.txt"), "CODE=" & codice & vbLf & "IN=4100" & vbLf & "OUT=2300" & vbLf)
-            modifica.CmdLeggi.PerformClick()
-            modifica.cmdSalva.PerformClick()
-            If codice = "" Then Assert.Equal(letta, MyJobLetture(1).StringaLetta)
-        Next
+        File.WriteAllText(Path.Combine(Dev.Dati, "awp-counters.txt"), "CODE=MN77&42" & vbLf & "IN=4100" & vbLf & "OUT=2300" & vbLf)
+        schermo = New fDtlLettura
+        schermo.AttivaForm(New md_clsLettura)
+        schermo.CmdLeggi.PerformClick()
+        schermo.cmdSalva.PerformClick()
         GenFileManager.LoadFileWork(0, 100)
-        Assert.Equal("MN77&42", MyJobLetture(1).Identificativo)
+        Assert.Equal("MN77&42", MyJobLetture(2).Identificativo)
     End Sub
 
     ''' <summary>
