@@ -639,7 +639,6 @@ Public Class fStampa
         Dim IdConcessionario As Long = 0
         Dim CntApp As Integer
         Dim MyLocale As md_clsLocale
-        CntApp = 1
         MyLocalSettings.Logger.WriteLog("Print incassi: start merge incassi tutti [" & CurTemplate.FilterText & "]")
         If cmbSocieta.SelectedIndex > -1 Then
             Dim GenDett As md_clsSocieta = MyParameters.Societa("S" & Trim(Strings.Right(cmbSocieta.SelectedItem, 5)))
