@@ -75,6 +75,12 @@ namespace Renvaren.UIElements
 				if (this.DropDownContent != value)
 				{
 					this.DropDownContent = value;
+					// A form handed in gets the same handlers as the one the picker makes.
+					if (value != null)
+					{
+						value.ButtonPressed += OnButtonPressed;
+						value.ClickOuside += OnClickOuside;
+					}
 					// Replacing the form raises ValueChanged even though Value and IsNone are
 					// unchanged.
 					this.OnValueChanged();
@@ -174,7 +180,7 @@ namespace Renvaren.UIElements
 
 		protected virtual bool ShouldSerializeRollerForeColor()
 		{
-			return this.DateTimeForm.ShouldSerializeForeColor();
+			return this.DropDownRoller.ShouldSerializeForeColor();
 		}
 		
 		[DefaultValue("Tahoma, 17pt, style=Regular")]

@@ -88,7 +88,7 @@ namespace Renvaren.UIElements.Tests
 			DateTime day = new DateTime(2024, 3, 9);
 			picker.Value = day;
 			Assert.Equal(day.ToLongDateString(), picker.Text);
-			using (new TestHost(picker))
+			using (TestHost host = new TestHost(picker))
 			{
 				picker.DroppedDown = true;
 				Assert.Equal(day, picker.DateTimeForm.DateTimeRoller.Value);
@@ -97,6 +97,12 @@ namespace Renvaren.UIElements.Tests
 				years.Select(2025 - rollers.MinDate.Year, true, 0);
 				picker.DroppedDown = false;
 				Assert.Equal(new DateTime(2025, 3, 9), picker.Value);
+				// A form handed in through DateTimeForm closes the picker from its own buttons.
+				picker.DateTimeForm = new UIDateTimeForm { FormButtons = DateTimeButtons.Buttons_OKCancel };
+				picker.DroppedDown = true;
+				Rectangle bar = picker.DateTimeForm.ButtonBar.ElementToContainer();
+				host.Tap(new Point(bar.X + bar.Width / 2 + 30, bar.Y + bar.Height / 2));
+				Assert.False(picker.DroppedDown);
 			}
 			// An empty custom format leaves a standard format as it is.
 			picker.Format = DateTimePickerFormat.Short;
@@ -158,7 +164,7 @@ namespace Renvaren.UIElements.Tests
 			b.Name = "Ok";
 			b.BackColor = Color.Red;
 			panel.Children.Add(b);
-			panel.Children.Add(new UIDateTimePicker { Name = "Day", Format = DateTimePickerFormat.Short });
+			panel.Children.Add(new UIDateTimePicker { Name = "Day", Format = DateTimePickerFormat.Short, RollerForeColor = Color.Blue });
 			panel.Children.Add(new UICheckBox { Name = "Tick", Text = "Tick", Checked = true });
 			panel.BackgroundImage = new Bitmap(3, 2);
 			MemoryStream ms = new MemoryStream();
@@ -173,6 +179,7 @@ namespace Renvaren.UIElements.Tests
 			Assert.Equal(b.Layout, rb.Layout);
 			Assert.Equal(Color.Red.ToArgb(), rb.BackColor.ToArgb());
 			Assert.Equal(DateTimePickerFormat.Short, ((UIDateTimePicker)read.ElementByName("Day")).Format);
+			Assert.Equal(Color.Blue.ToArgb(), ((UIDateTimePicker)read.ElementByName("Day")).RollerForeColor.ToArgb());
 			Assert.True(((UICheckBox)read.ElementByName("Tick")).Checked);
 			Assert.Equal(new Size(3, 2), read.BackgroundImage.Size);
 		}
