@@ -19,6 +19,8 @@ Public Class dtlConteggio
     Private creom As New ClsCreom_XL4_protocol
     Private creom_ready As Boolean
     Private ConteggioAutomatico As Byte
+    ' Bytes of a reply that has not yet arrived whole.
+    Private rxBuffer() As Byte = New Byte() {}
 
     ''' <summary>
     ''' KeyLocale must exist in MyJobLocali. An empty machine key leaves ApparecchioID and
@@ -139,10 +141,15 @@ Public Class dtlConteggio
 
         Dim cCheck As Integer
         Dim l_data As Integer = serialPort.BytesToRead
-        Dim txPacket(l_data - 1) As Byte
-        For cCheck = 0 To l_data - 1
+        Dim txPacket(rxBuffer.Length + l_data - 1) As Byte
+        rxBuffer.CopyTo(txPacket, 0)
+        For cCheck = rxBuffer.Length To txPacket.Length - 1
             txPacket(cCheck) = CType(serialPort.ReadByte, Byte)
         Next
+        ' Byte 1 is the reply's length. A reply split across receive events waits for the rest.
+        rxBuffer = txPacket
+        If txPacket.Length < 2 OrElse txPacket.Length < txPacket(1) Then Exit Sub
+        rxBuffer = New Byte() {}
 
         If creom.parsePacket(txPacket) Then
             ' Byte 2 of the received packet is the command code this handler switches on.

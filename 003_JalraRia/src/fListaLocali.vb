@@ -702,9 +702,6 @@ Public Class fListaLocali
             Exit Sub
         End If
 
-        ' 1-based position of the selected row in the list.
-        LanWin = aListMenu.SelectedRow.Index + 1
-
         SelectedLocal = aListMenu.SelectedRow(aListMenu.SelectedRow.FieldCount - 1)
 
         ' Info rows and local venue rows have no job to print.
@@ -713,14 +710,25 @@ Public Class fListaLocali
             Exit Sub
         End If
 
+        ' A search hides rows, so the job's 1-based position in its own list is found by the row's
+        ' key.
         Select Case TipoLista
             Case "I"
                 DoStampaIncassi(MyJobLocali(SelectedLocal))
             Case "G"
+                For LanWin = 1 To MyJobGuasti.Count
+                    If MyJobGuasti(LanWin).Key = SelectedLocal Then Exit For
+                Next
                 DoStampa("GUA", LanWin)
             Case "S"
+                For LanWin = 1 To MyJobMove.Count
+                    If MyJobMove(LanWin).Key = SelectedLocal Then Exit For
+                Next
                 DoStampa("SPO", LanWin)
             Case "A"
+                For LanWin = 1 To MyJobAttivita.Count
+                    If MyJobAttivita(LanWin).Key = SelectedLocal Then Exit For
+                Next
                 DoStampa("ATT", LanWin)
             Case "T"
 

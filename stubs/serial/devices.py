@@ -8,7 +8,8 @@ the device's side of what the program's code shows:
                     the request and the "150~000c~113" acknowledgement, which it logs)
   creom   DEV FILE  coin counter (ClsCreom_XL4_protocol, PORTCONT): answers each command frame with
                     a reply frame (ACK, length, command, data, CRC16 high/low, ETX, as the class
-                    packs and parses them); while counting it takes the coins queued in FILE, one
+                    packs and parses them), sent in two parts 0.3 s apart, as a reply that arrives
+                    split across receive events; while counting it takes the coins queued in FILE, one
                     line each ("2.00", or "0.50 12" for twelve coins), and counts them
   scanner DEV FILE  QR scanner (PORTSCAN): sends each line queued in FILE as one code, then empties FILE
   printer DEV FILE  serial printer (clsPrint, PORTPRN): appends every byte it receives to FILE
@@ -150,7 +151,10 @@ def creom(fd, path):
             data = answer(pkt[2], pkt[3:n - 3])
             log('command', pkt[2], pkt[3:n - 3].hex(), '->', data)
             if data is not None:
-                os.write(fd, frame(pkt[2], data))
+                reply = frame(pkt[2], data)
+                os.write(fd, reply[:3])
+                time.sleep(0.3)
+                os.write(fd, reply[3:])
         if st['status'] == COUNTING:
             count_queue()
 

@@ -433,7 +433,7 @@ Public Class LavoriTests
     End Sub
 
     ''' <summary>
-    ''' The faults' list searched and filtered by round, its fault printed and then deleted.
+    ''' The faults' list searched and filtered by round, a fault printed and then deleted.
     ''' </summary>
     <Fact>
     Public Sub LaListaDeiLocaliCercaFiltraPerGiroStampaECancella()
@@ -447,16 +447,27 @@ Public Class LavoriTests
             lista.txtCerca.Text = "Sole"
             Attendi(Function() lista.aListMenu.DataRows.Count = 2)
             Assert.Equal(New String() {"NONE", "LL2"}, Chiavi(lista.aListMenu))
+            ' A new fault at that venue is the one row that the search shows, and prints as itself.
+            Utente.ToccaRiga(lista, lista.aListMenu, 1)
+            Dim scheda As fdtlGuasto = Aperta(Of fdtlGuasto)()
+            scheda.cmbApparecchio.SelectedIndex = 1
+            scheda.txtDescrizione.Text = "Display spento"
+            scheda.cmdSalva.PerformClick()
+            Attiva(lista)
+            Assert.Equal(New String() {"G2", "LL2"}, Chiavi(lista.aListMenu))
+            lista.aListMenu.DataRows(0).Selected = True
+            lista.MnuStampaSel.PerformClick()
+            Assert.Matches("GUATXT: +Display spento", File.ReadAllText(stampante))
             lista.txtCerca.Text = ""
             lista.CmbGiro.SelectedIndex = 1
-            Assert.Equal(New String() {"G1", "LL1"}, Chiavi(lista.aListMenu))
+            Assert.Equal(New String() {"G1", "G2", "LL1"}, Chiavi(lista.aListMenu))
             lista.aListMenu.DataRows(0).Selected = True
             lista.MnuStampaSel.PerformClick()
             Assert.Matches("GUATXT: +Gettoniera bloccata", File.ReadAllText(stampante))
             ToccaBottone(lista, lista.aListMenu, 0, 8)
         End Using
         GenFileManager.LoadFileWork(0, 0)
-        Assert.Equal(0, MyJobGuasti.Count)
+        Assert.Equal(New String() {"Display spento"}, Enumerable.Range(1, MyJobGuasti.Count).Select(Function(i) MyJobGuasti(i).Descrizione))
     End Sub
 
     ''' <summary>
